@@ -49,7 +49,8 @@ Err_Renamed:
 	'UPGRADE_NOTE: Class_Terminate was upgraded to Class_Terminate_Renamed. Click for more: 'ms-help://MS.VSCC.v90/dv_commoner/local/redirect.htm?keyword="A9E4979A-37FA-4718-9994-97DD76ED70A7"'
 	Private Sub Class_Terminate_Renamed()
 		On Error Resume Next
-		
+		' Only a held lock is released: file number 0 would close every open file.
+		If Not mLocked Then Exit Sub
 		FileClose(mLockFN)
 		
 		Kill(gLockDir & "\" & mLockFileName)
@@ -96,9 +97,9 @@ Err_Renamed:
 			End If
 		Else
 			On Error Resume Next
-			FileClose(mLockFN)
+			If mLocked Then FileClose(mLockFN)
 			
-			Kill(gLockDir & "\" & mLockFileName)
+			If mLocked Then Kill(gLockDir & "\" & mLockFileName)
 			On Error GoTo Err_Renamed
 		End If
 		

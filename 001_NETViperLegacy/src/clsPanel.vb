@@ -163,7 +163,7 @@ Friend Class clsPanel
                 ElseIf bAccountOverride = True Then
                     'Account was already locked: check who locked it
                     On Error Resume Next
-                    FileOpen(mLockFN, gLockDir & "\" & mLockFileName, OpenMode.Binary, OpenAccess.Read, OpenShare.Default)
+                    FileOpen(mLockFN, gLockDir & "\" & mLockFileName, OpenMode.Binary, OpenAccess.Read, OpenShare.Shared)
                     lErrNum = Err.Number
                     On Error GoTo ErrorHandler
 
@@ -285,7 +285,7 @@ Friend Class clsPanel
                                     On Error Resume Next
                                     ' Reads the GUID of the operator who is already waiting, so
                                     ' the message names them rather than the lock holder.
-                                    FileOpen(mUnlockFN, gLockDir & "\" & mUnlockFileName, OpenMode.Binary, OpenAccess.Read, OpenShare.Default)
+                                    FileOpen(mUnlockFN, gLockDir & "\" & mUnlockFileName, OpenMode.Binary, OpenAccess.Read, OpenShare.Shared)
                                     lErrNum = Err.Number
 
                                     On Error GoTo ErrorHandler
@@ -343,9 +343,9 @@ Friend Class clsPanel
                 ' returns 0.
                 On Error Resume Next
 
-                'Delete lock file and lock variable
-                FileClose(mLockFN)
-                Kill(gLockDir & "\" & mLockFileName)
+                'Delete lock file and lock variable (only a held one: file number 0 closes every file)
+                If mLocked Then FileClose(mLockFN)
+                If mLocked Then Kill(gLockDir & "\" & mLockFileName)
                 On Error GoTo ErrorHandler
 
                 Exit Do
@@ -374,7 +374,7 @@ ExitProc:
         ProgBar = Nothing
 
         LockOp = Nothing
-        FileClose(mUnlockFN)
+        If mUnlockFN Then FileClose(mUnlockFN)
         ' The unlock file is closed and deleted on every exit, so the waiting signal lasts only
         ' while this call runs.
         Kill(gLockDir & "\" & mUnlockFileName)
@@ -507,8 +507,8 @@ ErrorHandler:
             PIFDataFileName = gPIFDataDir & "\" & temp
 
             'copy source pifdef to a PIFDataFileName if needed
-            If Dir(PIFDEFSourceFile) = "" Then Err.Raise(-2147218188)
             PIFDEFSourceFile = gPIFDataDir & "\" & PIFDEFSourceFile
+            If Dir(PIFDEFSourceFile) = "" Then Err.Raise(-2147218188)
 
             FileCopy(PIFDEFSourceFile, PIFDataFileName)
 

@@ -70,10 +70,10 @@ Dim lRes        As Integer
          ArtifactValue = objArtifact
 
       Case eArtifactType.atSystemVersion
-         ArtifactValue = objArtifact.SystemVersion
+         ArtifactValue.FullVersion = objArtifact.SystemVersion
 
       Case eArtifactType.atToolkitVersion
-         ArtifactValue = objArtifact.ToolkitVersion
+         ArtifactValue.FullVersion = objArtifact.ToolkitVersion
       Case Else
          ' IsValidArtifact raises this same code for an unsupported type.
          Err.Raise(-2147218298)

@@ -36,14 +36,6 @@ Module modDongle
     Private mcDONGLE2_ADDRESS As Short
     Private mcDONGLE2_EXPECTED_RESULT As String
 
-    Private Declare Function OPEN_SENT Lib "SP32W.DLL" () As Short
-    Private Declare Function CLOSE_SENT Lib "SP32W.DLL" () As Short
-    Private Declare Function SSQUERY Lib "SP32W.DLL" (ByVal querystr As String, ByVal querylen As Short) As Short
-    Private Declare Function RNBOsproFormatPacket Lib "sx32w.dll" (ByVal packet() As Byte, ByRef apiPacketSize As Integer) As Short
-    Private Declare Function RNBOsproInitialize Lib "sx32w.dll" (ByVal packet() As Byte) As Short
-    Private Declare Function RNBOsproFindFirstUnit Lib "sx32w.dll" (ByVal packet() As Byte, ByVal developerID As Integer) As Short
-    Private Declare Function RNBOsproQuery Lib "sx32w.dll" (ByVal packet() As Byte, ByVal address As Short, ByVal queryString() As Byte, ByVal response() As Byte, ByRef response32 As Long, ByVal length As Short) As Short
-    Private Declare Function RNBOsproReleaseLicense Lib "SX32W.DLL" (ByRef ApiPack() As Byte, ByVal cellAdd As Short, ByRef numSubLic As Integer) As Short
 
     ''' <summary>
     ''' The RPSType registry value picks the codes for both key families. "1" selects the first set;

@@ -56,6 +56,7 @@ Module modPanelTypes
         pnl7240_uk_v2 ' United Kingdom
         pnl7220_exp_v2 ' Export
         pnl7220_uk_v2 ' United Kingdom
+        pnl7240_teltavio = 48
         pnl9412GV2 = 49     'Mercury 6
         pnl7412GV2 = 50     'SuperCell II 7
         pnl7212GV2 = 51     ' SuperCell II 6
@@ -72,6 +73,17 @@ Module modPanelTypes
     ''' Must equal the highest enum value; a new panel type beyond 59 fails the check until this is
     ''' raised.
     ''' </summary>
+    ''' <summary>
+    ''' Panel types of other product lines; none of them is an ePanelType (1 to 59).
+    ''' </summary>
+    Public Enum PanelTypeEnum
+        CMC1 = 60
+        ACR100E
+        ACR100IP
+        ACR50Plus
+        ACR50Total
+        SLT3_USC211
+    End Enum
     Public LAST_VALID_PANEL_TYPE_ID As Integer = 59
     Public Function IsExistingPanelTypeID(lID As Integer) As Boolean
         ' A range test only, inclusive of both ends: 0, negatives and anything above the limit

@@ -18,17 +18,12 @@ Module modRemoteMan
 	Public Const DRIVE_RAMDISK As Short = 6
 
 	'API declarations
-	Public Declare Function SetWindowPos Lib "user32" (ByVal hWnd As Int32, ByVal hWndInsertAfter As Int32, ByVal X As Int32, ByVal Y As Int32, ByVal cx As Int32, ByVal cy As Int32, ByVal wFlags As Int32) As Int32
 
 	''' <summary>
 	''' These ANSI entry points write into the string passed in, so callers pre-fill it with
 	''' Space(n) and pass n as nSize.
 	''' </summary>
-	Public Declare Function GetPrivateProfileString Lib "kernel32" Alias "GetPrivateProfileStringA" (ByVal lpApplicationName As String, ByVal lpKeyName As String, ByVal lpDefault As String, ByVal lpReturnedString As String, ByVal nSize As Int32, ByVal lpFileName As String) As Int32
-	Public Declare Function WritePrivateProfileString Lib "kernel32" Alias "WritePrivateProfileStringA" (ByVal lpApplicationName As String, ByVal lpKeyName As Object, ByVal lpString As Object, ByVal lpFileName As String) As Int32
-	Public Declare Function GetPrivateProfileSection Lib "kernel32" Alias "GetPrivateProfileSectionA" (ByVal lpAppName As String, ByVal lpReturnedString As String, ByVal nSize As Integer, ByVal lpFileName As String) As Integer
 
-	Public Declare Function GetComputerName Lib "kernel32" Alias "GetComputerNameA" (ByVal lpBuffer As String, ByRef nSize As Int32) As Int32
 	Public Declare Function GetDriveType Lib "kernel32" Alias "GetDriveTypeA" (ByVal nDrive As String) As Int32
 	Public Declare Function BitSet1 Lib "Qpro32.dll" (ByRef Flags As Object, ByVal bit As Int32, ByVal Bool As Int32) As Int32
 	Public Declare Function BitGet1 Lib "Qpro32.dll" (ByRef Flags As Object, ByVal bit As Int32) As Int32
@@ -51,7 +46,6 @@ Module modRemoteMan
 	Private Declare Function StringFromGUID2 Lib "OLE32.DLL" (ByRef pguid As GUID, ByVal lpsz As Int32, ByVal cbMax As Int32) As Int32
 
 	'API declarations
-	Public Declare Sub Sleep Lib "kernel32" (ByVal dwMilliseconds As Int32)
 	Public Declare Function lstrlen Lib "kernel32" Alias "lstrlenA" (ByVal lpString As Int32) As Int32
 	Public Declare Sub CopyMemory Lib "kernel32" Alias "RtlMoveMemory" (ByRef Dest As Object, ByRef Src As Object, ByVal cb As Int32)
 
@@ -86,7 +80,6 @@ Module modRemoteMan
 
 	Public Delegate Function WindowProcDelegate(ByVal hWnd As Integer, ByVal uMsg As Integer, ByVal wParam As Integer, ByVal lParam As Integer) As Integer
 
-	Public Declare Function HTMLHelp Lib "hhctrl.ocx" Alias "HtmlHelpA" (ByVal hWnd As Int32, ByVal lpHelpFile As String, ByVal wCommand As Int32, ByVal dwData As Int32) As Int32
 	Public Declare Function DefWindowProc Lib "user32" Alias "DefWindowProcA" (ByVal hWnd As Int32, ByVal uMsg As Int32, ByVal wParam As Int32, ByVal lParam As Int32) As Int32
 	Public Declare Function CallWindowProc Lib "user32" Alias "CallWindowProcA" (ByVal lpPrevWndFunc As Int32, ByVal hWnd As Int32, ByVal uMsg As Int32, ByVal wParam As Int32, ByVal lParam As Int32) As Int32
 	Public Declare Function GetWindowLong Lib "user32" Alias "GetWindowLongA" (ByVal hWnd As Long, ByVal nIndex As Long) As Long
@@ -327,6 +320,14 @@ Module modRemoteMan
 		usNotApplicable = 0
 		usEnabled = 1
 		usDisabled = 2
+	End Enum
+
+	''' <summary>
+	''' The UnattendedStatus an imported panel gets from its panel type (see modImport).
+	''' </summary>
+	Public Enum eUnattendedStatusSpecial As Integer
+		USS_AUTOMATIC = eUnattendedStatus.usEnabled
+		USS_DISABLED = eUnattendedStatus.usDisabled
 	End Enum
 #End Region
 
@@ -1842,11 +1843,23 @@ ReplaceDirWithDots_Error:
 	Public Sub CleanLockDirectory()
 		On Error Resume Next
 		If Dir(gLockDir, FileAttribute.Directory) <> "" Then
-			Kill(gLockDir & "\*.*")
+			' Only files that no one holds open are deleted: a held file is a live lock.
+			For Each szLockFile As String In System.IO.Directory.GetFiles(gLockDir)
+				If IsFileFree(szLockFile) Then Kill(szLockFile)
+			Next
 		Else
 			MkDir(gLockDir)
 		End If
 	End Sub
+
+	Private Function IsFileFree(ByVal szFileName As String) As Boolean
+		Try
+			System.IO.File.Open(szFileName, IO.FileMode.Open, IO.FileAccess.ReadWrite, IO.FileShare.None).Close()
+			Return True
+		Catch
+			Return False
+		End Try
+	End Function
 
 	Public Function ComputerName() As String
 		Dim sTemp As String
@@ -1858,7 +1871,7 @@ ReplaceDirWithDots_Error:
 		sTemp = Space(256)
 		' dwSize is counted in characters and includes room for the terminating null.
 		dwSize = 256
-		nPos = modRemoteMan.GetComputerName(sTemp, dwSize)
+		nPos = GetComputerName(sTemp, dwSize)
 		If nPos = 1 Then ' a successful return, then trim
 			nPos = InStr(sTemp, Chr(0))
 			If nPos > 0 Then
