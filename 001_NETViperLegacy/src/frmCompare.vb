@@ -233,7 +233,7 @@ ErrHand:
 				Return "02/29"
 			ElseIf iDOY > 59 Then
 				' adjust date - day of year position for non-leap year
-				varDOY = DateAdd(Microsoft.VisualBasic.DateInterval.Day, -1, varDOY)
+				varDOY = DateAdd(Microsoft.VisualBasic.DateInterval.Day, -1, CDate(varDOY))
 			End If
 		End If
 

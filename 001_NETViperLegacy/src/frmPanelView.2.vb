@@ -71,7 +71,7 @@ ERROR_HANDLER:
 		Dim cFont As RPSFont.clsFont
 		
 		cFont = New RPSFont.clsFont
-		cFont.SetFont(m_vb6FormDefInstance.Controls)
+		cFont.SetFont(Me.Controls)
 		
 		bOkToClose = False
 		

@@ -136,10 +136,8 @@ Partial Friend Class frmPanelView
     Private m_objPanelView As clsPanelView
     Private m_hWndPrev As Long
     Private Const NwPort As String = "7700"
-    Private Const DEFAULT_ENCRYPTION_KEY As String = "YOUR_ENCRYPTION_KEY_HERE"
     Private m_objAccountNotes As Object
     Private m_bColWidthDirty As Boolean
     Private TreeNodeList As System.Collections.ArrayList
 
-    Private Declare Function ReleaseMutex Lib "kernel32.dll" (ByVal hMutex As IntPtr) As Boolean
 End Class

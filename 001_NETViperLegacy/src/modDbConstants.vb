@@ -135,6 +135,23 @@ Public Enum eActivityTypesID
     ''' Its strings, 1898 and 1899, lie outside the two blocks used by the other activity IDs.
     ''' </summary>
     atidENCRYPTIONKEY_CHANGED = 102
+    ''' <summary>
+    ''' A message the window showed the operator, logged as a system activity.
+    ''' </summary>
+    atGUIMessage = atidSYSTEM
+End Enum
+''' <summary>
+''' The activities logged when received data is saved: the panel's row, and its data file.
+''' </summary>
+Public Const eePANELACT As eActivityTypesID = eActivityTypesID.atidACCT_CHANGE
+Public Const eePIFACT As eActivityTypesID = eActivityTypesID.atidPANEL_SYNC
+''' <summary>
+''' Example panel types whose pages open in expert mode; they are not ePanelType members (1 to 59).
+''' </summary>
+Public Enum eePanelTypes
+    eXX02_BCA = 102
+    eXX03_BCA = 103
+    eXX04_BCA = 104
 End Enum
 '**********************************************************************************
 'History Group IDs. Moved from basSystem 05/06/04

@@ -57,6 +57,8 @@ Module modPanelTypes
         pnl7220_exp_v2 ' Export
         pnl7220_uk_v2 ' United Kingdom
         pnl7240_teltavio = 48
+        VDC_60_Ft = 8 ' the tank alarm panels of the L1 licence
+        VDC_60_Ft_Two_Speed = 26
         pnl9412GV2 = 49     'Mercury 6
         pnl7412GV2 = 50     'SuperCell II 7
         pnl7212GV2 = 51     ' SuperCell II 6

@@ -89,7 +89,6 @@ Module modRemoteMan
 	''' is installed, or the garbage collector may reclaim it.
 	''' </summary>
 	Public Declare Function SetWindowLong Lib "user32" Alias "SetWindowLongA" (ByVal hWnd As Long, ByVal nIndex As Long, ByVal dwNewLong As WindowProcDelegate) As Long
-	Public Declare Function MessageBox Lib "user32" Alias "MessageBoxA" (ByVal hWnd As Int32, ByVal lpText As String, ByVal lpCaption As String, ByVal wType As Int32) As Int32
 	Public Const MB_TOPMOST As Int32 = &H40000
 	Public Const SUCCESS As Short = 0
 	Public Const FAILURE As Short = 1
@@ -325,6 +324,11 @@ Module modRemoteMan
 	''' <summary>
 	''' The UnattendedStatus an imported panel gets from its panel type (see modImport).
 	''' </summary>
+	''' <summary>
+	''' The communication event that the application itself caused (frmPanelView.DSCommEvent).
+	''' </summary>
+	Public Const eApplicationProbableCause As Integer = 1
+
 	Public Enum eUnattendedStatusSpecial As Integer
 		USS_AUTOMATIC = eUnattendedStatus.usEnabled
 		USS_DISABLED = eUnattendedStatus.usDisabled
