@@ -35,6 +35,8 @@ Public Class clsPanelView
 			Main()
 			lErr = InitApplicationVariables()
 			If lErr Then Return lErr
+			lErr = LoadFeatures()
+			If lErr Then Return lErr
 			bStarted = True
 		End If
 

@@ -35,6 +35,7 @@ Partial Friend Class frmPanelView
         If lErr Then Err.Raise(lErr)
         VBLM_SetProperties()
         Me.Text = m_Panel.sName
+        lblPanel.Text = ReplaceVariable(lblPanel.Text, "PANEL", m_Panel.sName)
         lblLastReceive.Text = m_Panel.dLastReceive
         lblLastSend.Text = m_Panel.dLastSend
         SetCommState(eCommStates.csDISCONNECTED)

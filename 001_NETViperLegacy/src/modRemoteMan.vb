@@ -765,6 +765,37 @@ FieldCount_Error:
 	End Function
 
 	''' <summary>
+	''' Loads gFeatures, the authority level each security feature (eSecurityFeatureID) needs, from
+	''' the security list table; a feature without a row needs none. Returns 0 or the error number.
+	''' </summary>
+	Public Function LoadFeatures() As Int32
+		Dim db As DAO.Database
+		Dim rs As DAO.Recordset
+		Dim lReturn As Int32
+		Dim i As Short
+
+		On Error GoTo LoadFeatures_Error
+		ReDim gFeatures(eSecurityFeatureID.secDiagnostics)
+		lReturn = OpenSecureDB(TBL_SECURITYLIST, db, True)
+		If lReturn Then Err.Raise(lReturn)
+		lReturn = modDbObj.gDbObj.CreateDynaWise(db, rs, TBL_SECURITYLIST, 2, TBL_SECURITYLIST, 4)
+		If lReturn Then Err.Raise(-2147218902)
+		For i = 1 To UBound(gFeatures)
+			rs.FindFirst("[FeatureID] = " & i)
+			gFeatures(i) = IIf(rs.NoMatch, 0, rs.Fields("AuthorityLevel").Value)
+		Next i
+		rs.Close()
+		db.Close()
+		Exit Function
+
+LoadFeatures_Error:
+		LoadFeatures = Err.Number
+		gErrObj.Add(CStr(Err.Number), , , , Today, TimeOfDay, , mcMODULE_NAME, "LoadFeatures()", , , , , gWarningLevel)
+		gErrObj.LogError()
+		gErrObj.Clear()
+	End Function
+
+	''' <summary>
 	''' Loads the view and edit level pair for each area from the security table into the gVL and
 	''' gEL globals. An area whose ID row is missing gets 0 for both levels.
 	''' </summary>

@@ -112,6 +112,44 @@ public class ServicePackTests : IDisposable
         form.Close();
     }
 
+    static byte[] Resource(string name)
+    {
+        using (var stream = typeof(ServicePack).Assembly.GetManifestResourceStream("RPS_6_10_ServicePack." + name))
+        using (var copy = new MemoryStream())
+        {
+            stream.CopyTo(copy);
+            return copy.ToArray();
+        }
+    }
+
+    [Fact]
+    public void InstallKeepsTheOriginalsAsBackupsWritesTheEmbeddedFilesAndLogs()
+    {
+        SetKey("6.10.001", "");
+        Write("RAMVMain.exe", "old exe"); Write("NET_ViperLegacy.dll", "old dll");
+        var form = Open();
+        Click(form, "btnservicepack");
+        Assert.Equal("old exe", Read("RAMVMain610.exe"));
+        Assert.Equal("old dll", Read("NET_ViperLegacy610.dll"));
+        Assert.Equal(Resource("RAMVMain.exe"), File.ReadAllBytes(Path.Combine(bin, "RAMVMain.exe")));
+        Assert.Equal(Resource("NET_ViperLegacy.dll"), File.ReadAllBytes(Path.Combine(bin, "NET_ViperLegacy.dll")));
+        Assert.Contains("RPS 6.10SP1 Installed Successfully.", File.ReadAllText(Path.Combine(root, "Logs", "RPSInstallation.Log")));
+        Assert.Equal(new[] { "RPS 6.10 Service Pack 1 installed successfully." }, messages);
+        Assert.False(form.Visible);
+    }
+
+    [Fact]
+    public void InstallWithoutTheDllPutsTheExeBack()
+    {
+        SetKey("6.10.001", "");
+        Write("RAMVMain.exe", "old exe");
+        var form = Open();
+        Click(form, "btnservicepack");
+        Assert.Equal("old exe", Read("RAMVMain.exe"));
+        Assert.Equal(new[] { "RAMVMain.exe" }, Array.ConvertAll(Directory.GetFiles(bin), Path.GetFileName));
+        Assert.StartsWith("A problem occurred and the install process will be cancelled.", Assert.Single(messages));
+    }
+
     [Fact]
     public void UninstallRestoresTheOriginalsAndLogs()
     {

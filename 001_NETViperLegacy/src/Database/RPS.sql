@@ -62,6 +62,9 @@ INSERT INTO ActivityTypes VALUES (1,1,1),(2,2,1),(3,3,1),(4,4,1),(5,5,1),(6,6,1)
   (81,2,1),(82,2,1),(83,2,1),(84,4,1),(85,4,1),(86,4,1),(87,4,1),(88,4,1),
   (89,4,1),(90,4,1),(91,4,1),(92,4,1),(93,4,1),(94,4,1),(95,4,1),(96,4,1),
   (97,4,1),(98,4,1),(99,4,1),(100,4,1),(101,4,1),(102,4,1);
+-- The authority level each toolbar feature needs (eSecurityFeatureID).
+CREATE TABLE tSecurity (FeatureID INTEGER, Name TEXT(50), AuthorityLevel SMALLINT);
+INSERT INTO tSecurity VALUES (1, 'History', 1), (2, 'Compare', 1), (3, 'Diagnostics', 10);
 CREATE TABLE tblActivityLogSize (MaxEntries INTEGER);
 INSERT INTO tblActivityLogSize VALUES (5000);
 
