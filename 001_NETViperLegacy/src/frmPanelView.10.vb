@@ -41,7 +41,7 @@ Partial Friend Class frmPanelView
         SetCommState(eCommStates.csDISCONNECTED)
 
         m_bAllowPPSet = True
-        SetPropertyPage(PEG.PropertyPages.Item(1).ID)
+        TreeView1.SelectedNode = TreeView1.Nodes(0)
         Exit Function
 
 ErrorHandler:

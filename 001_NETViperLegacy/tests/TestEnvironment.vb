@@ -11,6 +11,7 @@ Imports NET_ViperLegacy
 Module TestEnvironment
     Public ReadOnly Root As String = Path.Combine(Path.GetTempPath(), "rpsvl" & System.Guid.NewGuid().ToString("N"))
     Public ReadOnly Messages As New List(Of String)
+    Public ReadOnly SampleData As String = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "..", "..", "..", "..", "..", "stubs", "SampleData")
     Private bStarted As Boolean
 
     Public Sub Start()
@@ -23,6 +24,9 @@ Module TestEnvironment
         oKey.SetValue("RPSPath", Root)
         oKey.SetValue("PIFDataDir", Path.Combine(Root, "Database"))
         oKey.SetValue("UserLocks", "2")
+        oKey.SetValue("Icon", Path.Combine(SampleData, "RPS.ico"))
+        Directory.CreateDirectory(Path.Combine(Root, "PegDefs"))
+        File.Copy(Path.Combine(SampleData, "9412.peg"), Path.Combine(Root, "PegDefs", "9412.peg"))
         oKey.Close()
         Main()
         If InitApplicationVariables() <> 0 Then Throw New InvalidOperationException("start-up failed")
@@ -75,5 +79,4 @@ Module TestEnvironment
         Return pnl
     End Function
 
-    Public ReadOnly SampleData As String = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "..", "..", "..", "..", "..", "stubs", "SampleData")
 End Module
