@@ -52,8 +52,14 @@ ErrHandler:
 
 		FindAcctNumberDatabase = OpenSecureDB(TBL_PANELACCOUNTS, db, True)
 		If FindAcctNumberDatabase Then Err.Raise(FindAcctNumberDatabase)
-		If gDbObj.CreateDynaWise(db, rs, "SELECT AccountID FROM tPnlActs WHERE PanelGUID = '" & Replace(szGUID, "'", "''") & "' ORDER BY AreaNumber", 2, TBL_PANELACCOUNTS, 4) Then Err.Raise(-2147218902)
-		If Not rs.EOF Then sAcct = "" & rs.Fields("AccountID").Value
+		If gDbObj.CreateDynaWise(db, rs, "SELECT * FROM tPnlActs ORDER BY AreaNumber", 2, TBL_PANELACCOUNTS, 4) Then Err.Raise(-2147218902)
+		Do Until rs.EOF
+			If rs.Fields("PanelGUID").Value = szGUID Then
+				sAcct = "" & rs.Fields("AccountID").Value
+				Exit Do
+			End If
+			rs.MoveNext()
+		Loop
 		FindAcctNumberDatabase = 0
 
 ErrExit:
@@ -78,8 +84,6 @@ ErrHandler:
 	' sIndexCol. Errors are raised to the caller.
 	Private Sub WriteList(ByVal db As DAO.Database, ByVal sTable As String, ByVal sIndexCol As String, ByVal sValueCol As String, ByVal szGUID As String, ByVal vList As Object)
 		Dim rs As DAO.Recordset
-		Dim sWhere As String = " WHERE PanelGUID = '" & Replace(szGUID, "'", "''") & "'"
-		Dim lCount As Integer
 		Dim i As Integer
 
 		If vList Is Nothing Then
@@ -87,8 +91,13 @@ ErrHandler:
 		ElseIf Not IsArray(vList) Then
 			vList = New Object() {vList}
 		End If
-		If gDbObj.ExecuteDbWise(db, 2, "", "DELETE * FROM " & sTable & sWhere, lCount, 0) Then Err.Raise(-2147218903)
-		If gDbObj.CreateDynaWise(db, rs, "SELECT * FROM " & sTable & sWhere, 2, sTable, 0) Then Err.Raise(-2147218902)
+		If gDbObj.CreateDynaWise(db, rs, sTable, 2, sTable, 0) Then Err.Raise(-2147218902)
+		Do Until rs.EOF
+			If rs.Fields("PanelGUID").Value = szGUID Then
+				If gDbObj.DeleteDsWise(rs, 0, "") Then Err.Raise(-2147218903)
+			End If
+			rs.MoveNext()
+		Loop
 		For i = 0 To UBound(vList) - LBound(vList)
 			If gDbObj.AddNewDsWise(rs, 2, "") Then Err.Raise(-2147218901)
 			rs.Fields("PanelGUID").Value = szGUID

@@ -193,8 +193,12 @@ ErrorHandler:
         CloseWindow()
     End Sub
 
-    ''' <summary>Releases the panel's lock and lets the window close.</summary>
+    ''' <summary>
+    ''' Keeps the column widths the operator dragged in the PEG, releases the panel's lock and lets
+    ''' the window close.
+    ''' </summary>
     Private Sub CloseWindow()
+        If m_bColWidthDirty Then SaveColWidthChange()
         m_Panel.LockRecord(False)
         bOkToClose = True
         Me.Close()

@@ -35,6 +35,8 @@ Public Class PanelViewTests
             Application.DoEvents()
             Assert.Equal("ZONES", gPPCurrent.Text)
             Assert.Equal("Front door", frm.vsfGrid.TextMatrix(1, 1))
+            frm.vsfGrid.ColWidth(1) = 2100
+            GetType(frmPanelView).GetMethod("vsfGrid_AfterUserResize", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(frm, {frm.vsfGrid, New AxVSFlex8U._IVSFlexGridEvents_AfterUserResizeEvent With {.col = 1}})
 
             ClickTool(frm, "BtnBack")
             Assert.Equal(firstPage, gPPCurrent.Text)
@@ -51,6 +53,7 @@ Public Class PanelViewTests
             gOperator.LockRecord(False)
         End Try
         Assert.True(frm.IsDisposed)
+        Assert.Contains("PAGE|4|root|ZONES|Zone names, types and options|1004|0|2400,2100,", File.ReadAllText(Path.Combine(Root, "PegDefs", "9412.peg")))
         Dim other As New clsPanel With {.szGUID = pnl.szGUID}
         other.Load()
         Assert.Equal(0, other.LockRecord(True, op))
