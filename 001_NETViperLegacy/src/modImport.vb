@@ -1492,7 +1492,7 @@ ProcError:
 
 ProcExit:
         On Error Resume Next
-        FileClose(iFileNum)
+        If iFileNum Then FileClose(iFileNum)
 
         Exit Function
 
@@ -2102,7 +2102,7 @@ ProcExit:
         '
         ' Clean up code
         '
-        FileClose(iFileNum)
+        If iFileNum Then FileClose(iFileNum)
         clsTOC = Nothing
 
         Exit Function
@@ -2185,8 +2185,10 @@ ProcError:
 
         Dim pbar As System.Windows.Forms.ProgressBar
 
+        On Error GoTo ProcError
         ' Open DSF
         lErr = OpenDataFile(szDSFFile, eFileAccessTypes.eFileRead)
+        If lErr <> 0 Then Err.Raise(lErr)
 
         ' Create the PIF object
         PIF = CreateObject(szPifDefinition)
@@ -2194,7 +2196,8 @@ ProcError:
         ' below unchanged.
         ImportPIFRAM3(szPifDatFile)
 
-        PIF.LoadPIF(gPIFDataDir & "\" & szPifDatFile)
+        lErr = PIF.LoadPIF(gPIFDataDir & "\" & szPifDatFile)
+        If lErr <> 0 Then Err.Raise(lErr)
 
         Select Case lPanelTypeID
             ' Import Part 1 - Basic Definition.
@@ -2273,7 +2276,9 @@ ProcError:
 
 ProcExit:
         On Error Resume Next
-
+        CloseDataFile()
+        rs.Close()
+        db.Close()
 
         Exit Function
 

@@ -160,7 +160,7 @@ Module modRemoteMan
 	Public Const TBL_PHONENUMBERS As String = "PhoneNumbers"
 
 	'The Field Delimitor used to parse a Line ( new line) of Import Data
-	Public IMPORT_FIELD_DELIMITER As String
+	Public IMPORT_FIELD_DELIMITER As String = DELIMITER
 
 	'Global Variables
 	Public gWarningLevel As Short

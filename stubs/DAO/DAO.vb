@@ -190,7 +190,8 @@ Public Class Recordset
     End Sub
 
     Public Sub MoveNext()
-        MoveTo(If(EOF, Rows.Count + 1, Pos + 1))
+        ' Past the last row is EOF, also after the only row was deleted.
+        If EOF Then MoveTo(Rows.Count + 1) Else Pos += 1 : Buf = Nothing
     End Sub
 
     ''' <summary>Criteria is a Jet WHERE clause over the field names, tested on each loaded row.</summary>
