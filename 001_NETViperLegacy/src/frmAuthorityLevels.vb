@@ -162,8 +162,8 @@ LocalErr:
             ' save data
             m_iStatus = 1
 
-            ' hide the form
-            Me.Hide()
+            ' end the dialog (under Mono, Hide would leave the owner window disabled)
+            Me.DialogResult = System.Windows.Forms.DialogResult.OK
 
         End If
 

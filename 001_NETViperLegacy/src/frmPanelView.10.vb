@@ -119,6 +119,10 @@ ErrorHandler:
                 Call New frmUnitHistory().Display(m_Panel.szGUID, m_Panel.sName)
             Case eToolbarButtons.tbSecurity
                 SetAuthorityLevel()
+            Case eToolbarButtons.tbSoftware
+                If PEG.SaveLevels(IIf(m_Panel.lPanelTypeID = 59 And Not chkExpert.Checked, gAppPath & "\PegDefs\EZ300PRS_basic.peg", m_Panel.PEGFileName)) Then Err.Raise(-2147218149)
+                btnAL = eToolbarButtons.tbSecurity
+                VisibleToolbarButton(btnAL) = True
         End Select
         Exit Sub
 
@@ -132,10 +136,43 @@ ErrorHandler:
         End With
     End Sub
 
-    ''' <summary>F5 or the Security button: the operator's authority levels dialog.</summary>
+    ''' <summary>
+    ''' F5 or the Security button, at authority level 15: the view and edit levels of the parameter
+    ''' under the grid cursor. A change shows at once, and the button becomes Accept (tbSoftware),
+    ''' which writes the levels into the PEG file the page came from.
+    ''' </summary>
     Private Sub SetAuthorityLevel()
-        Dim frm As New frmAuthorityLevels
-        frm.ShowDialog(Me)
+        Dim frm As frmAuthorityLevels
+        Dim prm As PEGDLL.clsPEGParameter
+        Dim iRow, vl, el As Short
+
+        On Error GoTo ErrorHandler
+
+        If gOperator.iAuthorityLevel < 15 Or ppCurrent Is Nothing Then Exit Sub
+        iRow = IIf(chkPivot.CheckState = CheckState.Checked, vsfGrid.Col, vsfGrid.Row)
+        If iRow < 1 Or iRow > ppCurrent.ParameterCount Then Exit Sub
+        prm = ppCurrent.PEGParameters.Item(iRow)
+        vl = prm.ViewLevel
+        el = prm.EditLevel
+        frm = New frmAuthorityLevels
+        If frm.Display(vl, el, prm.Text) = 0 Then
+            prm.ViewLevel = vl
+            prm.EditLevel = el
+            ppCurrent.Refresh(gOperator.iAuthorityLevel)
+            btnAL = eToolbarButtons.tbSoftware
+            VisibleToolbarButton(btnAL) = True
+        End If
+        frm.Dispose()
+        Exit Sub
+
+ErrorHandler:
+        With gErrObj
+            .Add(Err.Number.ToString, , , , Today, TimeOfDay, , mcMODULE_NAME, "SetAuthorityLevel()", , , , , gWarningLevel)
+            .AddlText = ""
+            .MsgBox_Renamed()
+            .LogError()
+            .Clear()
+        End With
     End Sub
 
     ''' <summary>

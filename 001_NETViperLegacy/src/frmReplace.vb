@@ -203,7 +203,7 @@ ErrHandler:
 		
 		With PegTree
 			If .SelectedNode Is Nothing Then
-				mNode = .Nodes.Item(1)
+				mNode = .Nodes.Item(0)
 			Else
 				mNode = .SelectedNode
 			End If
@@ -220,7 +220,7 @@ ErrHandler:
 			iNodeIndex = iStartNode
 			Do
 				iNodeIndex = iNodeIndex + 1
-				If iNodeIndex > iNodeCount Then iNodeIndex = 1
+				If iNodeIndex >= iNodeCount Then iNodeIndex = 0
 				mNode = PegTree.Nodes(iNodeIndex)
 				'UPGRADE_WARNING: Couldn't resolve default property of object mNode.Tag. Click for more: 'ms-help://MS.VSCC.v90/dv_commoner/local/redirect.htm?keyword="6A50421D-15FE-4896-8A1B-2EC21E9037B2"'
 				sProp = fieldx(mNode.Tag, 2, ";")
@@ -314,10 +314,9 @@ ErrHandler:
 									End If
 								End If
 
-								' This case-insensitive substring test runs whatever Match
-								' Case says, so any value containing the text in any case is a
-								' match.
-								iStrPos = InStr(UCase(Trim(mDso.DisplayValue)), UCase(sLookFor))
+								' A value containing the text is a match too, in the same case
+								' when Match Case is set.
+								iStrPos = InStr(1, Trim(mDso.DisplayValue), sLookFor, IIf(Me.chkMatchCase.CheckState = System.Windows.Forms.CheckState.Checked, CompareMethod.Binary, CompareMethod.Text))
 								If iStrPos > 0 Then
 									bFound = True
 								End If
@@ -378,7 +377,7 @@ ErrHandler:
 			iFindNode = iFindNode + 1
 			
 			If iFindNode >= iNodeCount And Not mbWrapped Then
-				iFindNode = 1
+				iFindNode = 0
 				mbWrapped = True
 			End If
 		Loop 
@@ -451,7 +450,7 @@ ErrHandler:
 		
 		With PegTree
 			If .SelectedNode Is Nothing Then
-				mNode = .Nodes.Item(1)
+				mNode = .Nodes.Item(0)
 			Else
 				mNode = .SelectedNode
 			End If
@@ -469,7 +468,7 @@ ErrHandler:
 			iNodeIndex = iStartNode
 			Do
 				iNodeIndex = iNodeIndex + 1
-				If iNodeIndex > iNodeCount Then iNodeIndex = 1
+				If iNodeIndex >= iNodeCount Then iNodeIndex = 0
 				mNode = PegTree.Nodes(iNodeIndex)
 				'UPGRADE_WARNING: Couldn't resolve default property of object mNode.Tag. Click for more: 'ms-help://MS.VSCC.v90/dv_commoner/local/redirect.htm?keyword="6A50421D-15FE-4896-8A1B-2EC21E9037B2"'
 				sPropCode = fieldx(mNode.Tag, 2, ";")
@@ -501,7 +500,7 @@ ErrHandler:
 				' The whole display value is overwritten with the replacement text, not just
 				' the matched part.
 				mProp.PEGParameters.Item(iFindParam).DSObjects.Item(iFindDSO).DisplayValue = txtReplace.Text
-				mProp.RefreshItem(iFindParam, iFindDSO, 5)
+				mProp.RefreshItem(iFindParam, iFindDSO, gOperator.iAuthorityLevel)
 			End If
 		End If
 		

@@ -66,9 +66,9 @@ Friend Class frmUnitHistory
 		
 		On Error GoTo ERROR_HANDLER
 		
-		' Hiding ends ShowDialog in Display without disposing the form, so DefInstance can hand
-		' the same form back.
-		Me.Hide()
+		' Setting the result ends ShowDialog in Display without disposing the form, so DefInstance
+		' can hand the same form back; under Mono, Hide would leave the owner window disabled.
+		Me.DialogResult = System.Windows.Forms.DialogResult.OK
 		
 EXIT_HANDLER: 
 		On Error Resume Next
@@ -214,7 +214,7 @@ ERROR_HANDLER:
 		
 		Do While Not RS.EOF
 			szEventDate = ""
-			If RS.Fields("EventDate") IsNot Nothing Then
+			If Not IsDBNull(RS.Fields("EventDate").Value) Then
 				If Year(CDate(RS.Fields("EventDate").Value)) = 1899 Or Year(CDate(RS.Fields("EventDate").Value)) = 99 Then
 					szEventDate = CStr(RS.Fields("EventDate").Value)
 				Else

@@ -100,6 +100,27 @@ Public Class clsPEG
         End Try
     End Function
 
+    ''' <summary>Writes the view and edit levels of the loaded pages' parameters into the PARAM lines of a .peg file.</summary>
+    Public Function SaveLevels(FileName As String) As Integer
+        Try
+            Dim lines = File.ReadAllLines(FileName)
+            Dim page As clsPropertyPage = Nothing, n As Integer
+            For i = 0 To lines.Length - 1
+                Dim f = lines(i).Split("|"c)
+                If f(0) = "PAGE" Then page = PropertyPages(f(1)) : n = 0
+                If f(0) <> "PARAM" OrElse Not page.Loaded Then Continue For
+                n += 1
+                Dim prm As clsPEGParameter = page.PEGParameters(n)
+                f(6) = CStr(prm.ViewLevel) : f(7) = CStr(prm.EditLevel)
+                lines(i) = String.Join("|", f)
+            Next
+            File.WriteAllLines(FileName, lines)
+            Return 0
+        Catch
+            Return Err.Number
+        End Try
+    End Function
+
     Public Sub Destroy()
         Reset_Renamed()
         TREE = Nothing
@@ -258,7 +279,7 @@ Public Class clsPEGParameter
     Friend ReadOnly Choices() As String
     Public ReadOnly Text, Description As String
     Public ReadOnly ParamType As IDSObject.eDSObjTypes
-    Public ReadOnly ViewLevel, EditLevel As Short
+    Public ViewLevel, EditLevel As Short
     Public ReadOnly ReadOnly_Renamed As Boolean
     Public ReadOnly HelpContextID As Integer
     Public ReadOnly DSObjects As New Collection
