@@ -108,10 +108,13 @@ ErrorHandler:
         Select Case iButton
             Case eToolbarButtons.tbCheck
                 Call New frmPRSCheck().Display(PEG.PIF, m_Panel.sName, m_Panel.szGUID)
+                ' Mono leaves this window disabled after a dialog that ends by hiding itself.
+                Enabled = True
             Case eToolbarButtons.tbCompare
                 If New frmSelectPanel().GetPanelGUID(m_Panel.lPanelTypeID, szGUID, szName, szPifFile) = 0 And szGUID <> "" Then
                     Call New frmCompare().Display(PEG, m_Panel.PDName, m_Panel.PIFDataFileName, m_Panel.sName, m_Panel.szGUID, szPifFile, szName, szGUID)
                 End If
+                Enabled = True
             Case eToolbarButtons.tbFind
                 If FReplace Is Nothing OrElse FReplace.IsDisposed Then FReplace = New frmReplace
                 FReplace.Display(Me, bPanelEditable)

@@ -17,6 +17,9 @@ Module TestEnvironment
     Public Sub Start()
         If bStarted Then Return
         bStarted = True
+        ' A program's base folder ends with a separator, which the library relies on; xunit's has none.
+        Dim oSetup As Object = GetType(AppDomain).GetProperty("SetupInformationNoCopy", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(AppDomain.CurrentDomain)
+        oSetup.ApplicationBase &= Path.DirectorySeparatorChar
         Directory.CreateDirectory(Root)
         Environment.SetEnvironmentVariable("WINDIR", Root)
         File.WriteAllText(Path.Combine(Root, "RPS.sys"), "[Installation]" & vbCrLf & "Release=6.10" & vbCrLf & "Major=6" & vbCrLf & "Minor=10" & vbCrLf & "Build=1" & vbCrLf)

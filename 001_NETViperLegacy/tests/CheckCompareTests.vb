@@ -1,0 +1,147 @@
+Imports System.IO
+Imports Microsoft.Win32
+Imports NET_ViperLegacy
+Imports Xunit
+
+''' <summary>L5 Check and L6 Compare, started from the panel window's toolbar.</summary>
+Public Class CheckCompareTests
+    Public Sub New()
+        Start()
+    End Sub
+
+    ''' <summary>Runs the action, from a timer, on the first visible form of type T.</summary>
+    Private Shared Sub WhenShown(Of T As Form)(ByVal action As Action(Of T))
+        Dim tmr As New Timer With {.Interval = 100}
+        AddHandler tmr.Tick, Sub()
+                                 For Each f As Form In Application.OpenForms
+                                     If TypeOf f Is T AndAlso f.Visible Then
+                                         tmr.Stop()
+                                         action(DirectCast(f, T))
+                                         Exit For
+                                     End If
+                                 Next
+                             End Sub
+        tmr.Start()
+    End Sub
+
+    ''' <summary>Opens the panel, clicks the toolbar button, closes the panel; returns the messages shown.</summary>
+    Private Shared Function RunTool(ByVal pnl As clsPanel, ByVal sTag As String) As List(Of String)
+        Dim op As clsOperator = NewOperator("cc" & Now.Ticks, 15)
+        Dim frm As frmPanelView = Nothing
+        Assert.Equal(0, New clsPanelView().Open(op.szGUID, pnl.szGUID, frm))
+        frm.Show()
+        Application.DoEvents()
+        Try
+            Dim item As ToolStripItem = frm.ToolBarDOTNET.Items.Cast(Of ToolStripItem).First(Function(i) CStr(i.Tag) = sTag)
+            RunTool = Answering(Sub() GetType(frmPanelView).GetMethod("ToolBarDOTNET_ButtonClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(frm, {frm.ToolBarDOTNET, New ToolStripItemClickedEventArgs(item)}))
+            Assert.True(frm.Enabled)
+        Finally
+            frm.cmdCancel.PerformClick()
+            gOperator.LockRecord(False)
+        End Try
+    End Function
+
+    ''' <summary>Text of the report window that printing opened, which is then closed.</summary>
+    Private Shared Function TakeReport() As String
+        Dim cb As frmCallBack = Application.OpenForms.OfType(Of frmCallBack)().SingleOrDefault()
+        If cb Is Nothing Then Return Nothing
+        TakeReport = cb.txtReport.Text
+        cb.Close()
+    End Function
+
+    Private Shared Function Grid(ByVal g As AxVSFlex8U.AxVSFlexGrid) As List(Of String)
+        Grid = New List(Of String)
+        For r = 1 To g.Rows - 1
+            Grid.Add(String.Join("|", Enumerable.Range(0, g.Cols).Select(Function(c) g.TextMatrix(r, c))))
+        Next
+    End Function
+
+    <Fact>
+    Public Sub CheckListsTheBlankEntriesAndPrintsThem()
+        Dim pnl As clsPanel = NewPanel("Check " & Now.Ticks)
+        Dim rows As List(Of String) = Nothing
+        WhenShown(Of frmPRSCheck)(Sub(dlg)
+                                      dlg.cmdPRSCheck.PerformClick()
+                                      rows = Grid(dlg.vsfPRSCheck)
+                                      dlg.mnuFilePrint.PerformClick()
+                                      dlg.cmdOK.PerformClick()
+                                  End Sub)
+        Assert.Equal({"The check is complete."}, RunTool(pnl, "BtnCheck"))
+        Assert.Equal({"Parameter 2|Index 0|Item 27|1", "Parameter 2|Index 0|Item 28|2", "|||", "Parameter 10|Index 4|Item 1|1"}, rows)
+
+        Dim db As DAO.Database
+        Assert.Equal(0, OpenSecureDB("tblPRSCheck", db))
+        Dim rs As DAO.Recordset = db.OpenRecordset("SELECT * FROM tblPRSCheck ORDER BY ID")
+        Dim table As New List(Of String)
+        Do While Not rs.EOF
+            table.Add(rs.Fields("ID").Value & "|" & RTrim(rs.Fields("Page").Value) & "|" & RTrim(rs.Fields("Item").Value))
+            rs.MoveNext()
+        Loop
+        db.Close()
+        Assert.Equal({"1|Parameter 2|Item 27", "2||Item 28", "3||", "4||", "5|Parameter 10|Item 1"}, table)
+
+        Dim report As String = TakeReport()
+        Assert.Contains("PRS Check: " & pnl.sName, report)
+        Assert.Contains("Parameter 10  Index 4    Item 1", report)
+    End Sub
+
+    <Fact>
+    Public Sub CheckPrintFailsWhenTheReportCannotReadTheDatabase()
+        Dim pnl As clsPanel = NewPanel("Check " & Now.Ticks)
+        Dim oKey As RegistryKey = Registry.LocalMachine.CreateSubKey("SOFTWARE\Ixdalin\RPS\Setup")
+        Dim shown As List(Of String) = Nothing
+        WhenShown(Of frmPRSCheck)(Sub(dlg)
+                                      dlg.cmdPRSCheck.PerformClick()
+                                      oKey.SetValue("PIFDataDir", Path.Combine(Root, "gone"))
+                                      shown = Answering(Sub() dlg.mnuFilePrint.PerformClick())
+                                      oKey.SetValue("PIFDataDir", Path.Combine(Root, "Database"))
+                                      dlg.cmdOK.PerformClick()
+                                  End Sub)
+        RunTool(pnl, "BtnCheck")
+        Assert.Contains("-2147218002", Assert.Single(shown))
+        Assert.Null(TakeReport())
+    End Sub
+
+    <Fact>
+    Public Sub CompareWithAnotherPanelShowsTheDifferingValuesAndPrintsThem()
+        Dim pnl As clsPanel = NewPanel("Source " & Now.Ticks)
+        Dim other As clsPanel = NewPanel("Target " & Now.Ticks)
+        Dim sDat As String = Path.Combine(gPIFDataDir, other.szGUID & ".dat")
+        File.WriteAllText(sDat, File.ReadAllText(sDat).Replace("10,1,1=Front door", "10,1,1=Main door"))
+        Dim rows As List(Of String) = Nothing
+        WhenShown(Of frmSelectPanel)(Sub(dlg)
+                                         For r = 1 To dlg.vsfPanels.Rows - 1
+                                             If dlg.vsfPanels.TextMatrix(r, 2) = other.sName Then dlg.vsfPanels.RowSel = r
+                                         Next
+                                         dlg.cmdOpen.PerformClick()
+                                     End Sub)
+        WhenShown(Of frmCompare)(Sub(dlg)
+                                     dlg.cmdCompare.PerformClick()
+                                     rows = Grid(dlg.vsfCompare)
+                                     dlg.mnuFilePrint.PerformClick()
+                                     dlg.cmdOK.PerformClick()
+                                 End Sub)
+        Assert.Equal({"The compare is complete."}, RunTool(pnl, "BtnCompare"))
+        Assert.Equal({"ZONES|Name|Zone 1|Front door|Main door"}, rows)
+        Dim report As String = TakeReport()
+        Assert.Contains(pnl.sName, report)
+        Assert.Contains("Front door", report)
+        Assert.Contains("Main door", report)
+    End Sub
+
+    <Fact>
+    Public Sub CompareRefusesAPanelWhoseDataCannotBeRead()
+        Dim pnl As clsPanel = NewPanel("Source " & Now.Ticks)
+        Dim other As clsPanel = NewPanel("Broken " & Now.Ticks)
+        File.WriteAllText(Path.Combine(gPIFDataDir, other.szGUID & ".dat"), "not,a,value=1")
+        WhenShown(Of frmSelectPanel)(Sub(dlg)
+                                         For r = 1 To dlg.vsfPanels.Rows - 1
+                                             If dlg.vsfPanels.TextMatrix(r, 2) = other.sName Then dlg.vsfPanels.RowSel = r
+                                         Next
+                                         dlg.cmdOpen.PerformClick()
+                                     End Sub)
+        Dim shown As List(Of String) = RunTool(pnl, "BtnCompare")
+        Assert.Contains("-2147218150", Assert.Single(shown))
+        Assert.Empty(Application.OpenForms.OfType(Of frmCompare)())
+    End Sub
+End Class
