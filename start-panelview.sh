@@ -17,6 +17,12 @@ if [ ! -f "$rps/Database/RPS.db" ]; then
     cat 001_NETViperLegacy/src/Database/RPS.sql stubs/SampleData/Sample.sql | sqlite3 "$rps/Database/RPS.db"
     cp stubs/SampleData/Example.dat "$rps/Database/$panel.dat"
 fi
+# The panel at the other end of the line (the communication stand-in): its data and event log.
+if [ ! -d "$rps/Panels/5550100" ]; then
+    mkdir -p "$rps/Panels/5550100"
+    cp stubs/SampleData/Example.dat "$rps/Panels/5550100/panel.dat"
+    cp stubs/SampleData/PanelEvents.txt "$rps/Panels/5550100/events.txt"
+fi
 cat > "$rps/setup.reg.cs" <<EOF
 class P { static void Main() { var k = Microsoft.Win32.Registry.LocalMachine.CreateSubKey(@"SOFTWARE\Ixdalin\RPS\Setup");
   k.SetValue("RPSPath", "$rps"); k.SetValue("PIFDataDir", "$rps/Database"); k.SetValue("Icon", "$rps/RPS.ico"); } }

@@ -119,6 +119,18 @@ ErrorHandler:
                 Call New frmUnitHistory().Display(m_Panel.szGUID, m_Panel.sName)
             Case eToolbarButtons.tbSecurity
                 SetAuthorityLevel()
+            Case eToolbarButtons.tbConnect
+                Connect()
+            Case eToolbarButtons.tbSend
+                SendReceive()
+            Case eToolbarButtons.tbGetHistory
+                GetHistory()
+            Case eToolbarButtons.tbDiag
+                Diagnose()
+            Case eToolbarButtons.tbStop
+                Disconnect()
+            Case eToolbarButtons.tbAccountNotes
+                ShowAccountNotes()
         End Select
         Exit Sub
 
@@ -182,10 +194,12 @@ ErrorHandler:
 
     ''' <summary>
     ''' Communication events for this panel. eApplicationProbableCause means the application ended
-    ''' the session (the received-data window closed): the window is disconnected again.
+    ''' the session (the received-data window closed): the call ends. eIncrementalReceive: the
+    ''' panel's own changes are waiting to be taken in.
     ''' </summary>
     Public Sub DSCommEvent(ByVal lEvent As Integer, ByVal lCode As Integer, ByVal sSource As String, ByVal oData As Object)
-        If lEvent = eApplicationProbableCause Then SetCommState(eCommStates.csDISCONNECTED)
+        If lEvent = eApplicationProbableCause Then Hangup()
+        If lEvent = eIncrementalReceive Then DoIncrementalReceive()
     End Sub
 
     ''' <summary>Closes the window without saving.</summary>

@@ -126,6 +126,7 @@ Partial Friend Class frmPanelView
 		If ErrNum <> 0 Then
 			Err.Raise(-2147218903)
 		End If
+		m_lHistorySaved = m_lHistorySaved + 1
 		
 ExitRoutine: 
 		

@@ -169,6 +169,8 @@ ErrorHandler:
             Case eCommStates.csDISCONNECTED
 
                 btnMask = New Object() {2S, 3S, 4S, btnAL, 5S, 7S, 13S}
+                ' With no call up, the unattended listener (when the registry turns it on) has the modem.
+                If gUnattended Is Nothing Then InitUnattendedMode(Me, "UnattendedMode")
 
             Case eCommStates.csBUSY
 

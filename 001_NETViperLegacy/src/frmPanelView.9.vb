@@ -154,7 +154,7 @@ ExitHere:
         Exit Function
 AddError1:
         With gErrObj
-            .Add(Err.Number, , , , Today, TimeOfDay, , mcMODULE_NAME, "cmdSave_Click()", , , , , 0)
+            .Add(Err.Number, , , , Today, TimeOfDay, , mcMODULE_NAME, "AutoSyncComplete()", , , , , 0)
             .AddlText = ""
             .MsgBox_Renamed()
             .LogError()

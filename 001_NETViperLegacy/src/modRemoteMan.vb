@@ -328,6 +328,8 @@ Module modRemoteMan
 	''' The communication event that the application itself caused (frmPanelView.DSCommEvent).
 	''' </summary>
 	Public Const eApplicationProbableCause As Integer = 1
+	''' <summary>The communication event: changes made at the panel wait in Ramv\Temp_IncrRecv.Dat.</summary>
+	Public Const eIncrementalReceive As Integer = 2
 
 	Public Enum eUnattendedStatusSpecial As Integer
 		USS_AUTOMATIC = eUnattendedStatus.usEnabled
@@ -986,7 +988,7 @@ WriteToActivity_Error:
 
 		Dim dirInfo As String = System.AppDomain.CurrentDomain.BaseDirectory
 		Dim dlIndex As String = vInfo(4).Substring(0, vInfo(4).IndexOf("."))
-		Dim AssyPath As String = dirInfo + dlIndex + ".dll"
+		Dim AssyPath As String = System.IO.Path.Combine(dirInfo, dlIndex + ".dll")
 		Dim MyAssy As Reflection.Assembly = Reflection.Assembly.LoadFrom(AssyPath)
 
 		oObj = MyAssy.CreateInstance(vInfo(4), True)

@@ -189,8 +189,12 @@ Public Class Recordset
         MoveTo(Rows.Count - 1)
     End Sub
 
+    ' After Delete the position stands before the next record; with no record left, MoveNext
+    ' reaches EOF.
     Public Sub MoveNext()
-        MoveTo(If(EOF, Rows.Count + 1, Pos + 1))
+        If EOF Then Err.Raise(3021, "DAO", "No current record.")
+        Pos += 1
+        Buf = Nothing
     End Sub
 
     ''' <summary>Criteria is a Jet WHERE clause over the field names, tested on each loaded row.</summary>

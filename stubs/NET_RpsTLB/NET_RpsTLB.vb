@@ -52,10 +52,19 @@ Public Interface IReports
     Function StartPRSCheckReport(PanelName As String) As Integer
 End Interface
 
+''' <summary>
+''' The communication object: a call to the panel in Settings, or with no panel in Settings the
+''' unattended listener. It calls the callback object back (the panel window's DS* members).
+''' </summary>
 Public Interface IDSComm
     Property Settings As ICommSettings
     Sub SetCallBack(CallBackObj As Object)
     Function CommStartup() As Integer
+    Function CommShutdown() As Integer
+    Function Send() As Integer
+    Function Receive() As Integer
+    Function GetHistory(ByRef EventBuffer As Object) As Integer
+    Function Diagnostics(ByRef Status As String) As Integer
 End Interface
 
 ''' <summary>How to reach one panel: port, modem, phone numbers, keys and data locks.</summary>

@@ -1,6 +1,6 @@
 ' Stands in for the host-side parts of the main program (RAMVMain) that the library calls or makes
 ' by ProgId: settings, the panel data-file store, string encryption, the running-service proxy, date
-' formats and the unattended-mode modem listener.
+' formats; the communication object is in Unattended.vb.
 Imports System.IO
 Imports System.Globalization
 Imports NET_RpsTLB
@@ -111,32 +111,6 @@ Namespace DateConversions
 
         Public Function GetTimeFormatWithoutSec() As String
             Return F.ShortTimePattern
-        End Function
-    End Class
-End Namespace
-
-Namespace Unattended
-    ''' <summary>Waits on the modem port for panels that call in; no panel is reachable here.</summary>
-    Public Class clsCommunication
-        Implements IDSComm
-        Private mPort As Ports.SerialPort
-        Private mCallBack As Object
-
-        Public Property Settings As ICommSettings Implements IDSComm.Settings
-
-        Public Sub SetCallBack(CallBackObj As Object) Implements IDSComm.SetCallBack
-            mCallBack = CallBackObj
-        End Sub
-
-        ''' <summary>Opens COM&lt;CommPort&gt;; returns 0, or the error number when it cannot be opened.</summary>
-        Public Function CommStartup() As Integer Implements IDSComm.CommStartup
-            Try
-                mPort = New Ports.SerialPort("COM" & Settings.CommPort, Settings.BaudRate)
-                mPort.Open()
-                Return 0
-            Catch
-                Return Err.Number
-            End Try
         End Function
     End Class
 End Namespace
