@@ -126,6 +126,18 @@ ErrorHandler:
                 If PEG.SaveLevels(IIf(m_Panel.lPanelTypeID = 59 And Not chkExpert.Checked, gAppPath & "\PegDefs\EZ300PRS_basic.peg", m_Panel.PEGFileName)) Then Err.Raise(-2147218149)
                 btnAL = eToolbarButtons.tbSecurity
                 VisibleToolbarButton(btnAL) = True
+            Case eToolbarButtons.tbConnect
+                Connect()
+            Case eToolbarButtons.tbSend
+                SendReceive()
+            Case eToolbarButtons.tbGetHistory
+                GetHistory()
+            Case eToolbarButtons.tbDiag
+                Diagnose()
+            Case eToolbarButtons.tbStop
+                Disconnect()
+            Case eToolbarButtons.tbAccountNotes
+                ShowAccountNotes()
         End Select
         Exit Sub
 
@@ -222,10 +234,12 @@ ErrorHandler:
 
     ''' <summary>
     ''' Communication events for this panel. eApplicationProbableCause means the application ended
-    ''' the session (the received-data window closed): the window is disconnected again.
+    ''' the session (the received-data window closed): the call ends. eIncrementalReceive: the
+    ''' panel's own changes are waiting to be taken in.
     ''' </summary>
     Public Sub DSCommEvent(ByVal lEvent As Integer, ByVal lCode As Integer, ByVal sSource As String, ByVal oData As Object)
-        If lEvent = eApplicationProbableCause Then SetCommState(eCommStates.csDISCONNECTED)
+        If lEvent = eApplicationProbableCause Then Hangup()
+        If lEvent = eIncrementalReceive Then DoIncrementalReceive()
     End Sub
 
     ''' <summary>Closes the window without saving.</summary>

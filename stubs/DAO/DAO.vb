@@ -189,9 +189,12 @@ Public Class Recordset
         MoveTo(Rows.Count - 1)
     End Sub
 
+    ' After Delete the position stands before the next record; with no record left, MoveNext
+    ' reaches EOF.
     Public Sub MoveNext()
-        ' Past the last row is EOF, also after the only row was deleted.
-        If EOF Then MoveTo(Rows.Count + 1) Else Pos += 1 : Buf = Nothing
+        If EOF Then Err.Raise(3021, "DAO", "No current record.")
+        Pos += 1
+        Buf = Nothing
     End Sub
 
     ''' <summary>Criteria is a Jet WHERE clause over the field names, tested on each loaded row.</summary>
