@@ -9,21 +9,6 @@ Public Class CheckCompareTests
         Start()
     End Sub
 
-    ''' <summary>Runs the action, from a timer, on the first visible form of type T.</summary>
-    Private Shared Sub WhenShown(Of T As Form)(ByVal action As Action(Of T))
-        Dim tmr As New Timer With {.Interval = 100}
-        AddHandler tmr.Tick, Sub()
-                                 For Each f As Form In Application.OpenForms
-                                     If TypeOf f Is T AndAlso f.Visible Then
-                                         tmr.Stop()
-                                         action(DirectCast(f, T))
-                                         Exit For
-                                     End If
-                                 Next
-                             End Sub
-        tmr.Start()
-    End Sub
-
     ''' <summary>Opens the panel, clicks the toolbar button, closes the panel; returns the messages shown.</summary>
     Private Shared Function RunTool(ByVal pnl As clsPanel, ByVal sTag As String) As List(Of String)
         Dim op As clsOperator = NewOperator("cc" & Now.Ticks, 15)
@@ -32,8 +17,7 @@ Public Class CheckCompareTests
         frm.Show()
         Application.DoEvents()
         Try
-            Dim item As ToolStripItem = frm.ToolBarDOTNET.Items.Cast(Of ToolStripItem).First(Function(i) CStr(i.Tag) = sTag)
-            RunTool = Answering(Sub() GetType(frmPanelView).GetMethod("ToolBarDOTNET_ButtonClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(frm, {frm.ToolBarDOTNET, New ToolStripItemClickedEventArgs(item)}))
+            RunTool = Answering(Sub() ClickTool(frm, sTag))
             Assert.True(frm.Enabled)
         Finally
             frm.cmdCancel.PerformClick()

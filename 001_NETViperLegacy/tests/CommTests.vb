@@ -45,11 +45,7 @@ Public Class CommTests
     End Sub
 
     Private Function Click(ByVal sTag As String, Optional ByVal answer As DialogResult = DialogResult.OK) As List(Of String)
-        Dim item As ToolStripItem = frm.ToolBarDOTNET.Items.Cast(Of ToolStripItem).Single(Function(i) CStr(i.Tag) = sTag)
-        Return Answering(Sub()
-                             GetType(frmPanelView).GetMethod("ToolBarDOTNET_ButtonClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(frm, {frm.ToolBarDOTNET, New ToolStripItemClickedEventArgs(item)})
-                             Application.DoEvents()
-                         End Sub, answer)
+        Return Answering(Sub() ClickTool(frm, sTag), answer)
     End Function
 
     Private Function Tools() As String

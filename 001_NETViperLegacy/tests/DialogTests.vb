@@ -32,32 +32,18 @@ Public Class DialogTests
     ''' </summary>
     Private Shared Sub Driving(Of T As Form)(ByVal start As Action, ByVal work As Action(Of T))
         Dim failure As Exception = Nothing
-        Dim tmr As New Timer With {.Interval = 50}
-        AddHandler tmr.Tick, Sub()
-                                 For Each f As Form In Application.OpenForms
-                                     If TypeOf f Is T AndAlso f.Visible Then
-                                         tmr.Stop()
-                                         Try
-                                             work(CType(f, T))
-                                         Catch ex As Exception
-                                             failure = ex
-                                             f.Close()
-                                         End Try
-                                         Exit For
-                                     End If
-                                 Next
-                             End Sub
-        tmr.Start()
+        Dim tmr As Timer = WhenShown(Of T)(Sub(f)
+                                               Try
+                                                   work(f)
+                                               Catch ex As Exception
+                                                   failure = ex
+                                                   f.Close()
+                                               End Try
+                                           End Sub)
         start()
         tmr.Stop()
         Application.DoEvents()
         If failure IsNot Nothing Then Throw failure
-    End Sub
-
-    Private Shared Sub ClickTool(ByVal frm As frmPanelView, ByVal sTag As String)
-        For Each item As ToolStripItem In frm.ToolBarDOTNET.Items
-            If CStr(item.Tag) = sTag Then GetType(frmPanelView).GetMethod("ToolBarDOTNET_ButtonClick", PRIVATE_MEMBER).Invoke(frm, {frm.ToolBarDOTNET, New ToolStripItemClickedEventArgs(item)})
-        Next
     End Sub
 
     <Fact>

@@ -45,20 +45,11 @@ Public Class EditTests
     ''' <summary>Runs the action, answering each value editor it opens with sValue; returns the texts they opened with.</summary>
     Private Shared Function Editing(ByVal sValue As String, ByVal action As Action) As String()
         Dim opened As New List(Of String)
-        Dim tmr As New Timer With {.Interval = 50}
-        AddHandler tmr.Tick, Sub()
-                                 For Each f As Form In Application.OpenForms
-                                     If f.GetType().Name = "frmEdit" AndAlso f.DialogResult = DialogResult.None Then
-                                         opened.Add(f.Controls(0).Text)
-                                         f.Controls(0).Text = sValue
-                                         f.DialogResult = DialogResult.OK
-                                         Exit For
-                                     End If
-                                 Next
-                             End Sub
-        tmr.Start()
-        action()
-        tmr.Stop()
+        WhileShowing("frmEdit", Sub(f)
+                                    opened.Add(f.Controls(0).Text)
+                                    f.Controls(0).Text = sValue
+                                    f.DialogResult = DialogResult.OK
+                                End Sub, action)
         Return opened.ToArray()
     End Function
 

@@ -68,19 +68,14 @@ Public Class ImportTests
         Dim sName As String = "Shop"
         Dim action As eFileActions
         Dim label As String = ""
-        Dim tmr As New Timer With {.Interval = 100}
         Dim shown As List(Of String)
-        AddHandler tmr.Tick, Sub()
-                                 Dim f As frmCustInput = Application.OpenForms.OfType(Of frmCustInput)().FirstOrDefault()
-                                 If f Is Nothing OrElse Not f.Visible Then Return
-                                 tmr.Stop()
-                                 label = f.lblGetNewPanelName.Text
-                                 ' Cancel asks first; answered No, the dialog stays for a new name.
-                                 shown = Answering(Sub() f.cmdCancel.PerformClick(), DialogResult.No)
-                                 f.txtRevisedPnlName.Text = "Shop 2"
-                                 f.cmdOK.PerformClick()
-                             End Sub
-        tmr.Start()
+        WhenShown(Of frmCustInput)(Sub(f)
+                                       label = f.lblGetNewPanelName.Text
+                                       ' Cancel asks first; answered No, the dialog stays for a new name.
+                                       shown = Answering(Sub() f.cmdCancel.PerformClick(), DialogResult.No)
+                                       f.txtRevisedPnlName.Text = "Shop 2"
+                                       f.cmdOK.PerformClick()
+                                   End Sub)
         action = New frmCustInput().GetFileName(sName, "U")
         Assert.Equal("A panel named Shop already exists. What would you like to do?", label)
         Assert.Equal({"Cancel the import?" & vbCrLf & vbCrLf & "Panels not yet imported will be skipped."}, shown.ToArray())

@@ -7,15 +7,6 @@ Public Class PanelViewTests
         Start()
     End Sub
 
-    Private Shared Sub ClickTool(ByVal frm As frmPanelView, ByVal sTag As String)
-        For Each item As ToolStripItem In frm.ToolBarDOTNET.Items
-            If CStr(item.Tag) = sTag Then
-                GetType(frmPanelView).GetMethod("ToolBarDOTNET_ButtonClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(frm, {frm.ToolBarDOTNET, New ToolStripItemClickedEventArgs(item)})
-            End If
-        Next
-        Application.DoEvents()
-    End Sub
-
     <Fact>
     Public Sub OpenShowsThePanelAndBrowsesItsPages()
         Dim op As clsOperator = NewOperator("viewer" & Now.Ticks, 15)

@@ -38,12 +38,43 @@ Module TestEnvironment
     ''' <summary>Runs the action, closing each message box it shows; returns their texts.</summary>
     Public Function Answering(ByVal action As Action, Optional ByVal answer As DialogResult = DialogResult.OK) As List(Of String)
         Messages.Clear()
+        WhileShowing("MessageBoxForm", Sub(f)
+                                           Messages.Add(CStr(f.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(f)))
+                                           f.DialogResult = answer
+                                       End Sub, action)
+        Return New List(Of String)(Messages)
+    End Function
+
+    ''' <summary>Clicks the panel window's toolbar button whose Tag is sTag, through the window's own handler.</summary>
+    Public Sub ClickTool(ByVal frm As frmPanelView, ByVal sTag As String)
+        Dim item As ToolStripItem = frm.ToolBarDOTNET.Items.Cast(Of ToolStripItem).First(Function(i) CStr(i.Tag) = sTag)
+        GetType(frmPanelView).GetMethod("ToolBarDOTNET_ButtonClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(frm, {frm.ToolBarDOTNET, New ToolStripItemClickedEventArgs(item)})
+        Application.DoEvents()
+    End Sub
+
+    ''' <summary>Runs the action, from a timer, on the first visible form of type T; returns the timer.</summary>
+    Public Function WhenShown(Of T As Form)(ByVal action As Action(Of T)) As Timer
         Dim tmr As New Timer With {.Interval = 50}
         AddHandler tmr.Tick, Sub()
                                  For Each f As Form In Application.OpenForms
-                                     If f.GetType().Name = "MessageBoxForm" Then
-                                         Messages.Add(CStr(f.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(f)))
-                                         f.DialogResult = answer
+                                     If TypeOf f Is T AndAlso f.Visible Then
+                                         tmr.Stop()
+                                         action(DirectCast(f, T))
+                                         Exit For
+                                     End If
+                                 Next
+                             End Sub
+        tmr.Start()
+        Return tmr
+    End Function
+
+    ''' <summary>Runs the action, handing each modal window of type sForm it opens to answer.</summary>
+    Public Sub WhileShowing(ByVal sForm As String, ByVal answer As Action(Of Form), ByVal action As Action)
+        Dim tmr As New Timer With {.Interval = 50}
+        AddHandler tmr.Tick, Sub()
+                                 For Each f As Form In Application.OpenForms
+                                     If f.GetType().Name = sForm AndAlso f.DialogResult = DialogResult.None Then
+                                         answer(f)
                                          Exit For
                                      End If
                                  Next
@@ -51,8 +82,7 @@ Module TestEnvironment
         tmr.Start()
         action()
         tmr.Stop()
-        Return New List(Of String)(Messages)
-    End Function
+    End Sub
 
     Public Function NewOperator(ByVal sName As String, ByVal iLevel As Short) As clsOperator
         Dim op As New clsOperator
