@@ -10,7 +10,7 @@ dotnet build -nologo -v q 001_NETViperLegacy/host/RAMVMain.vbproj
 rps=/var/tmp/rps-example
 panel='{5A3E0C1D-8F21-4B6A-9C3E-7D2F1A6B0001}'
 mkdir -p "$rps/Database" "$rps/PegDefs" "$rps/Logs"
-cp stubs/SampleData/9412.peg "$rps/PegDefs/"
+[ -f "$rps/PegDefs/9412.peg" ] || cp stubs/SampleData/9412.peg "$rps/PegDefs/"
 cp stubs/SampleData/RPS.ico "$rps/"
 printf '[Installation]\nRelease=6.10\nMajor=6\nMinor=10\nBuild=1\n' > "$rps/RPS.sys"
 if [ ! -f "$rps/Database/RPS.db" ]; then

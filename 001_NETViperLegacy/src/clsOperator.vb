@@ -51,7 +51,7 @@ Err_Renamed:
 		On Error Resume Next
 		' Only a held lock is released: file number 0 would close every open file.
 		If Not mLocked Then Exit Sub
-		FileClose(mLockFN)
+		CloseLockFile(mLockFN)
 		
 		Kill(gLockDir & "\" & mLockFileName)
 	End Sub
@@ -86,7 +86,7 @@ Err_Renamed:
 				' create new lock file
 				mLockFN = FreeFile
 				On Error Resume Next
-				FileOpen(mLockFN, gLockDir & "\" & mLockFileName, OpenMode.Binary, OpenAccess.Write, OpenShare.LockWrite)
+				OpenLockFile(mLockFN, gLockDir & "\" & mLockFileName)
 				
 				iTmp = Err.Number
 				On Error GoTo Err_Renamed
@@ -97,7 +97,7 @@ Err_Renamed:
 			End If
 		Else
 			On Error Resume Next
-			If mLocked Then FileClose(mLockFN)
+			If mLocked Then CloseLockFile(mLockFN)
 			
 			If mLocked Then Kill(gLockDir & "\" & mLockFileName)
 			On Error GoTo Err_Renamed

@@ -142,10 +142,10 @@ Friend Class clsPanel
                 'Try to create a lock file
                 mLockFN = FreeFile()
                 On Error Resume Next
-                ' The open handle is the lock itself. LockWrite makes any other write-open of this
+                ' The open handle is the lock itself. OpenLockFile makes any other lock-open of this
                 ' file fail while mLockFN stays open, so the handle is left open on purpose. It is
                 ' released only by LockRecord(False) or by the terminate cleanup.
-                FileOpen(mLockFN, gLockDir & "\" & mLockFileName, OpenMode.Binary, OpenAccess.Write, OpenShare.LockWrite)
+                OpenLockFile(mLockFN, gLockDir & "\" & mLockFileName)
 
                 ' Err.Number is captured before On Error GoTo clears it. Zero means this instance
                 ' now holds the lock; anything else means another handle already has the file
@@ -205,7 +205,7 @@ Friend Class clsPanel
                                 '1. Create an unlock file.  This tells the other guy that this operator is waiting
                                 mUnlockFN = FreeFile()
                                 On Error Resume Next
-                                FileOpen(mUnlockFN, gLockDir & "\" & mUnlockFileName, OpenMode.Binary, OpenAccess.Write, OpenShare.LockWrite)
+                                OpenLockFile(mUnlockFN, gLockDir & "\" & mUnlockFileName)
 
                                 lErrNum = Err.Number
 
@@ -257,7 +257,7 @@ Friend Class clsPanel
                                                 MsgBox(GetMultiString(794) & vbCrLf & GetMultiString(790) & vbCrLf & GetMultiString(791) & vbCrLf & GetMultiString(792), 64, GetMultiString(793))
                                             End If
 
-                                            FileClose(mUnlockFN)
+                                            CloseLockFile(mUnlockFN)
 
                                             'Try this again
                                             GoTo TryAgain
@@ -265,7 +265,7 @@ Friend Class clsPanel
                                         End If
 
                                         On Error Resume Next
-                                        FileOpen(mLockFN, gLockDir & "\" & mLockFileName, OpenMode.Binary, OpenAccess.Write, OpenShare.LockWrite)
+                                        OpenLockFile(mLockFN, gLockDir & "\" & mLockFileName)
 
                                         lErrNum = Err.Number
                                         On Error GoTo ErrorHandler
@@ -278,7 +278,7 @@ Friend Class clsPanel
                                         End If
                                     Loop
 
-                                    FileClose(mUnlockFN)
+                                    CloseLockFile(mUnlockFN)
 
                                 Else
                                     'Get user name of other operator (I don't have access to unlock the file
@@ -344,7 +344,7 @@ Friend Class clsPanel
                 On Error Resume Next
 
                 'Delete lock file and lock variable (only a held one: file number 0 closes every file)
-                If mLocked Then FileClose(mLockFN)
+                If mLocked Then CloseLockFile(mLockFN)
                 If mLocked Then Kill(gLockDir & "\" & mLockFileName)
                 On Error GoTo ErrorHandler
 
@@ -374,7 +374,7 @@ ExitProc:
         ProgBar = Nothing
 
         LockOp = Nothing
-        If mUnlockFN Then FileClose(mUnlockFN)
+        If mUnlockFN Then CloseLockFile(mUnlockFN)
         ' The unlock file is closed and deleted on every exit, so the waiting signal lasts only
         ' while this call runs.
         Kill(gLockDir & "\" & mUnlockFileName)

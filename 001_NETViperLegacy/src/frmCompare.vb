@@ -405,9 +405,9 @@ ErrHand:
 		' The temp file is deleted here and again in FormClosed.
 		m_DatIntegration.DeleteTempDatFile("temp_cmpr.dat")
 
-		' Hiding the form ends ShowDialog in Display.
+		' Setting the result ends ShowDialog in Display; under Mono, Hide would leave the owner window disabled.
 		m_bInterrupted = True
-		Me.Hide()
+		Me.DialogResult = System.Windows.Forms.DialogResult.OK
 
 ErrExit:
 		On Error Resume Next

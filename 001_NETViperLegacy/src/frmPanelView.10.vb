@@ -38,6 +38,7 @@ Partial Friend Class frmPanelView
         lblPanel.Text = ReplaceVariable(lblPanel.Text, "PANEL", m_Panel.sName)
         lblLastReceive.Text = m_Panel.dLastReceive
         lblLastSend.Text = m_Panel.dLastSend
+        lblLastModified.Text = m_Panel.dLastModified
         SetCommState(eCommStates.csDISCONNECTED)
 
         m_bAllowPPSet = True
@@ -203,6 +204,7 @@ ErrorHandler:
         If lErr Then Err.Raise(lErr)
         Call New RAMV.DatFileIntegration.DatFileOperations().UpdateDATFileInDatabase(m_Panel.szGUID, "temp_vl.dat")
         m_Panel.dLastModified = Now
+        lblLastModified.Text = m_Panel.dLastModified
         lErr = m_Panel.Save(Nothing)
         If lErr Then Err.Raise(lErr)
         WriteToActivity(eActivityTypesID.atidACCT_CHANGE, "RPS", m_Panel.sName, m_Panel.szGUID, m_Panel.sName)

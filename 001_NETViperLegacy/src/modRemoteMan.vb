@@ -322,15 +322,15 @@ Module modRemoteMan
 	End Enum
 
 	''' <summary>
-	''' The UnattendedStatus an imported panel gets from its panel type (see modImport).
-	''' </summary>
-	''' <summary>
 	''' The communication event that the application itself caused (frmPanelView.DSCommEvent).
 	''' </summary>
 	Public Const eApplicationProbableCause As Integer = 1
 	''' <summary>The communication event: changes made at the panel wait in Ramv\Temp_IncrRecv.Dat.</summary>
 	Public Const eIncrementalReceive As Integer = 2
 
+	''' <summary>
+	''' The UnattendedStatus an imported panel gets from its panel type (see modImport).
+	''' </summary>
 	Public Enum eUnattendedStatusSpecial As Integer
 		USS_AUTOMATIC = eUnattendedStatus.usEnabled
 		USS_DISABLED = eUnattendedStatus.usDisabled
@@ -1882,6 +1882,7 @@ ReplaceDirWithDots_Error:
 		If Dir(gLockDir, FileAttribute.Directory) <> "" Then
 			' Only files that no one holds open are deleted: a held file is a live lock.
 			For Each szLockFile As String In System.IO.Directory.GetFiles(gLockDir)
+				szLockFile = gLockDir & "\" & System.IO.Path.GetFileName(szLockFile)
 				If IsFileFree(szLockFile) Then Kill(szLockFile)
 			Next
 		Else
@@ -1890,13 +1891,51 @@ ReplaceDirWithDots_Error:
 	End Sub
 
 	Private Function IsFileFree(ByVal szFileName As String) As Boolean
+		Dim iFileNumber As Integer = FreeFile()
 		Try
-			System.IO.File.Open(szFileName, IO.FileMode.Open, IO.FileAccess.ReadWrite, IO.FileShare.None).Close()
+			OpenLockFile(iFileNumber, szFileName)
+			CloseLockFile(iFileNumber)
 			Return True
 		Catch
 			Return False
 		End Try
 	End Function
+
+	''' <summary>
+	''' The lock files this program holds open, by file number. Under Mono a file's share mode
+	''' keeps out only other handles of this program; other programs are kept out by a byte-range
+	''' lock, which is dropped when this program closes any handle on the file. So a held file is
+	''' never opened again here.
+	''' </summary>
+	Private ReadOnly m_LockFiles As New Dictionary(Of Integer, String)
+
+	''' <summary>
+	''' Opens szFileName as a lock file: for writing, with no other writer allowed, and locked.
+	''' Raises an error when this program or another one holds it.
+	''' </summary>
+	Public Sub OpenLockFile(ByVal iFileNumber As Integer, ByVal szFileName As String)
+		SyncLock m_LockFiles
+			If m_LockFiles.ContainsValue(szFileName) Then Err.Raise(75)
+		End SyncLock
+		FileOpen(iFileNumber, szFileName, OpenMode.Binary, OpenAccess.Write, OpenShare.LockWrite)
+		Try
+			Lock(iFileNumber)
+		Catch
+			FileClose(iFileNumber)
+			Throw
+		End Try
+		SyncLock m_LockFiles
+			m_LockFiles(iFileNumber) = szFileName
+		End SyncLock
+	End Sub
+
+	''' <summary>Closes a file, which releases it when OpenLockFile opened it.</summary>
+	Public Sub CloseLockFile(ByVal iFileNumber As Integer)
+		SyncLock m_LockFiles
+			m_LockFiles.Remove(iFileNumber)
+		End SyncLock
+		FileClose(iFileNumber)
+	End Sub
 
 	Public Function ComputerName() As String
 		Dim sTemp As String

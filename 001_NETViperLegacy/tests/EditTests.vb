@@ -60,6 +60,7 @@ Public Class EditTests
     <Fact>
     Public Sub SaveWritesTheDataFilePanelRowAndActivityAndTheCloseBoxSavesToo()
         WithPanel(10, Sub(frm, pnl)
+                          Assert.Equal(CStr(pnl.dLastModified), frm.lblLastModified.Text)
                           Assert.Equal({"30"}, Editing("45", Sub() OnCell(frm, 2, "OnDoubleClick", EventArgs.Empty)))
                           Assert.Equal("45", frm.vsfGrid.TextMatrix(2, 1))
                           Assert.True(frm.cmdSave.Enabled)
@@ -69,6 +70,7 @@ Public Class EditTests
                           Dim saved As New clsPanel With {.szGUID = pnl.szGUID}
                           saved.Load()
                           Assert.InRange(Now - saved.dLastModified, TimeSpan.Zero, TimeSpan.FromMinutes(1))
+                          Assert.Equal(CStr(saved.dLastModified), frm.lblLastModified.Text)
                           Dim db As DAO.Database
                           Dim rs As DAO.Recordset
                           Assert.Equal(0, OpenSecureDB("Activity", db))
