@@ -33,6 +33,16 @@ Public Class CheckCompareTests
         cb.Close()
     End Function
 
+    ''' <summary>Picks the panel in the panel chooser once it opens.</summary>
+    Private Shared Sub ChooseWhenShown(ByVal other As clsPanel)
+        WhenShown(Of frmSelectPanel)(Sub(dlg)
+                                         For r = 1 To dlg.vsfPanels.Rows - 1
+                                             If dlg.vsfPanels.TextMatrix(r, 2) = other.sName Then dlg.vsfPanels.RowSel = r
+                                         Next
+                                         dlg.cmdOpen.PerformClick()
+                                     End Sub)
+    End Sub
+
     Private Shared Function Grid(ByVal g As AxVSFlex8U.AxVSFlexGrid) As List(Of String)
         Grid = New List(Of String)
         For r = 1 To g.Rows - 1
@@ -93,12 +103,7 @@ Public Class CheckCompareTests
         Dim sDat As String = Path.Combine(gPIFDataDir, other.szGUID & ".dat")
         File.WriteAllText(sDat, File.ReadAllText(sDat).Replace("10,1,1=Front door", "10,1,1=Main door"))
         Dim rows As List(Of String) = Nothing
-        WhenShown(Of frmSelectPanel)(Sub(dlg)
-                                         For r = 1 To dlg.vsfPanels.Rows - 1
-                                             If dlg.vsfPanels.TextMatrix(r, 2) = other.sName Then dlg.vsfPanels.RowSel = r
-                                         Next
-                                         dlg.cmdOpen.PerformClick()
-                                     End Sub)
+        ChooseWhenShown(other)
         WhenShown(Of frmCompare)(Sub(dlg)
                                      dlg.cmdCompare.PerformClick()
                                      rows = Grid(dlg.vsfCompare)
@@ -118,12 +123,7 @@ Public Class CheckCompareTests
         Dim pnl As clsPanel = NewPanel("Source " & Now.Ticks)
         Dim other As clsPanel = NewPanel("Broken " & Now.Ticks)
         File.WriteAllText(Path.Combine(gPIFDataDir, other.szGUID & ".dat"), "not,a,value=1")
-        WhenShown(Of frmSelectPanel)(Sub(dlg)
-                                         For r = 1 To dlg.vsfPanels.Rows - 1
-                                             If dlg.vsfPanels.TextMatrix(r, 2) = other.sName Then dlg.vsfPanels.RowSel = r
-                                         Next
-                                         dlg.cmdOpen.PerformClick()
-                                     End Sub)
+        ChooseWhenShown(other)
         Dim shown As List(Of String) = RunTool(pnl, "BtnCompare")
         Assert.Contains("-2147218150", Assert.Single(shown))
         Assert.Empty(Application.OpenForms.OfType(Of frmCompare)())
