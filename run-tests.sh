@@ -1,11 +1,11 @@
 #!/usr/bin/env bash
 # Builds every project and runs all tests under Mono on a virtual display.
-# Installs what it needs on a clean Debian machine (mono-devel, xvfb).
+# Installs what it needs on a clean Debian machine (mono-devel, xvfb, fonts-liberation for Arial).
 set -eu
 cd "$(dirname "$0")"
-if ! command -v mono >/dev/null || ! command -v xvfb-run >/dev/null; then
+if ! command -v mono >/dev/null || ! command -v xvfb-run >/dev/null || ! dpkg -s fonts-liberation >/dev/null 2>&1; then
     apt-get update -qq
-    DEBIAN_FRONTEND=noninteractive apt-get install -y -qq mono-devel xvfb >/dev/null
+    DEBIAN_FRONTEND=noninteractive apt-get install -y -qq mono-devel xvfb fonts-liberation >/dev/null
 fi
 export MONO_IOMAP=all
 TESTS="001_NETViperLegacy/tests/NETViperLegacy.Tests.vbproj 002_RPSServicePack/tests/RPSServicePack.Tests.csproj"

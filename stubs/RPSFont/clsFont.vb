@@ -1,6 +1,6 @@
 ' Stands in for RPSFont.dll, RPSFont.clsFont: gives a form's controls the application font.
 Public Class clsFont
-    Private Const FONT_NAME As String = "Microsoft Sans Serif"
+    Private Const FONT_NAME As String = "Arial"
 
     ' Every control, and the controls inside it, gets the application font in its own size and style.
     Public Sub SetFont(ByVal Controls As Control.ControlCollection)
