@@ -340,6 +340,8 @@ LocalErr:
         MaxEntries = rsLclDbRecordset.Fields(0).Value
 LocalExit:
         On Error Resume Next
+        rsLclDbRecordset.Close()
+        dbLocal.Close()
         Exit Function
 
 MaxEntriesErr:

@@ -59,7 +59,7 @@ Friend Class clsLottery
                     Err.Raise(lErrNum)
                 End If
             End If
-        Loop While Err.Number = 3197
+        Loop While lErrNum = 3167
 
         ds.Fields(sFldName).Value = lNewFpId
 

@@ -170,7 +170,7 @@ Err_Renamed:
 Cleanup: 
 		On Error Resume Next
 		
-		rsOp.Close()
+		If rs Is Nothing Then rsOp.Close()
 		db.Close()
 		rsOp = Nothing
 		db = Nothing
@@ -263,7 +263,7 @@ Err_Renamed:
 		
 Cleanup: 
 		On Error Resume Next
-		rsOp.Close()
+		If rs Is Nothing Then rsOp.Close()
 		db.Close()
 		rsOp = Nothing
 		db = Nothing
@@ -339,7 +339,7 @@ Err_Renamed:
 		
 Cleanup: 
 		On Error Resume Next
-		rsOp.Close()
+		If rs Is Nothing Then rsOp.Close()
 		db.Close()
 		rsOp = Nothing
 		db = Nothing

@@ -523,6 +523,7 @@ ErrorHandler:
             End If
             'To avoid picking up acct. numbers on cloned records
             i = AcctNums.UpdateAcctNumberDatabase(szGUID, saPhone, Nothing)
+            If i Then Err.Raise(i)
 
             i = gDbObj.AddNewDsWise(rsRef, 2, "")
             If i Then Err.Raise(i)

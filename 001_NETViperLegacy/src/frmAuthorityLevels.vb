@@ -90,8 +90,8 @@ LocalExit:
 
         On Error Resume Next
 
-        ' return status
-        Display = m_iStatus
+        ' return status, or the error number that LocalErr set
+        If Display = 0 Then Display = m_iStatus
 
         Exit Function
 

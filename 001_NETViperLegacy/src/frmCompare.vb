@@ -429,7 +429,8 @@ ErrHand:
 
 		On Error GoTo ErrHand
 
-		cmdCancel.Enabled = False
+		' While a compare runs (Compare is disabled then) Cancel stays available.
+		If cmdCompare.Enabled Then cmdCancel.Enabled = False
 
 ErrExit:
 		On Error Resume Next

@@ -292,7 +292,8 @@ cmdOK_Click_Error:
     Private Sub frmPRSCheck_Activated(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles MyBase.Activated
         On Error GoTo Form_Activate_Error
 
-        cmdCancel.Enabled = False
+        ' While a check runs (Check is disabled then) Cancel stays available.
+        If cmdPRSCheck.Enabled Then cmdCancel.Enabled = False
 
 Form_Activate_Exit:
         On Error Resume Next

@@ -183,6 +183,7 @@ PROC_ERR:
         On Error GoTo PROC_ERR
 
         Dim objFileCompare As New frmCompare
+        Dim bWasExpert As Boolean = frmPanelView.DefInstance.ExpertMode
 
         tmrBeep.Enabled = False
 
@@ -199,8 +200,8 @@ PROC_ERR:
         lRetVal = objFileCompare.Display(mPeg, mPanel.PDName, mPanel.PIFDataFileName, mPanel.sName, mPanel.szGUID, mTargetFile,
                                          GetMultiString(534), "0")
 
-        'reset the expert mode to off
-        If frmPanelView.DefInstance.ExpertMode = True Then
+        'reset the expert mode to off, unless it was on before
+        If frmPanelView.DefInstance.ExpertMode = True And Not bWasExpert Then
             frmPanelView.DefInstance.ExpertMode = False
             If frmPanelView.DefInstance.chkExpert.Checked = True Then
                 frmPanelView.DefInstance.chkExpert.Checked = False
@@ -225,6 +226,8 @@ PROC_ERR:
 Exit_Prozedure:
 
         On Error Resume Next
+        ' A failed compare also brings the choice back.
+        Me.Show()
 
         Exit Sub
 
@@ -287,10 +290,10 @@ PROC_ERR:
         ' by the received one. For those three types the stored file is loaded and saved as it is.
         If Not mPanel.lPanelTypeID = modDbConstants.eePanelTypes.eXX02_BCA And Not mPanel.lPanelTypeID = modDbConstants.eePanelTypes.eXX03_BCA And Not mPanel.lPanelTypeID = modDbConstants.eePanelTypes.eXX04_BCA Then
             On Error Resume Next
-            ' Errors here are ignored, so a missing stored file does not stop the copy. If the
-            ' copy fails, the old file stays or is gone, and the next lines load whatever is
-            ' there.
-            Kill(mPanel.PIFDataFileName)
+            ' A missing stored file does not stop the copy. The stored file is deleted only when
+            ' the received file is there to take its place, and a failed copy goes to PROC_ERR.
+            If Dir(mTargetFile) <> "" Then Kill(mPanel.PIFDataFileName)
+            On Error GoTo PROC_ERR
             FileCopy(mTargetFile, mPanel.PIFDataFileName)
         End If
         On Error GoTo PROC_ERR

@@ -53,14 +53,14 @@ Partial Friend Class frmPanelView
         End If
 
         ' The account comes from the row for this area. Without one it comes from the current row,
-        ' and with no rows for the panel it is "0000".
+        ' and with no account there or no rows for the panel it is "0000".
         If lastRS.RecordCount > 0 Then
             lastRS.FindFirst("[AreaNumber] = " & obj.AreaNo)
             If Not lastRS.NoMatch Then
                 obj.AcctNo = lastRS.Fields("AccountID").Value
             Else
                 obj.AcctNo = "" & lastRS.Fields("AccountID").Value
-                If obj.AcctNo Is System.DBNull.Value Then obj.AcctNo = "0000"
+                If obj.AcctNo = "" Then obj.AcctNo = "0000"
             End If
         Else
             obj.AcctNo = "0000"

@@ -209,6 +209,7 @@ ErrorHandler:
 	
 	Private Sub vsfGrid_KeyPressEvent(ByVal sender As Object, ByVal e As AxVSFlex8U._IVSFlexGridEvents_KeyPressEvent) Handles vsfGrid.KeyPressEvent
 		On Error GoTo ErrorHandler
+		If ppCurrent Is Nothing Then Exit Sub
 		
 		Dim w As Integer
 		Dim x As Integer

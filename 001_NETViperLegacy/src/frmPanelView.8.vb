@@ -382,7 +382,9 @@ PROC_ERR:
     Private Sub StatusBar1_DrawItem(ByVal sender As System.Object, ByVal sbdevent As System.Windows.Forms.StatusBarDrawItemEventArgs) Handles StatusBar1.DrawItem
 
         If sbdevent.Panel Is StatusBarPanel1 Then
-            sbdevent.Graphics.DrawString(StatusBarPanel1.Text, Font, New System.Drawing.SolidBrush(Me.ForeColor), sbdevent.Bounds.X, sbdevent.Bounds.Y)
+            Using brush As New System.Drawing.SolidBrush(Me.ForeColor)
+                sbdevent.Graphics.DrawString(StatusBarPanel1.Text, Font, brush, sbdevent.Bounds.X, sbdevent.Bounds.Y)
+            End Using
         End If
 
     End Sub

@@ -66,12 +66,13 @@ Partial Friend Class frmPanelView
         Dim sFileName As String = gRPSInstalledPath & "\tempdat.000"
 
         ' Errors are ignored here so that a missing target file does not stop the copy from the
-        ' temp file.
-        Kill(m_Panel.PIFDataFileName)
-        FileCopy(sFileName, m_Panel.PIFDataFileName)
+        ' temp file. The target is deleted only when the temp file is there to take its place,
+        ' and a failed copy goes to the handler.
+        If Dir(sFileName) <> "" Then Kill(m_Panel.PIFDataFileName)
 
         'this is causing RPD error to be thrown 11/15/05
         On Error GoTo AddError1
+        FileCopy(sFileName, m_Panel.PIFDataFileName)
 
         ' Its return value is not checked, unlike the reload further down.
         PEG.PIF.LoadPIF(m_Panel.PIFDataFileName)
@@ -260,13 +261,14 @@ AddError1:
 
         sFileName = gRPSInstalledPath & "\Ramv\Temp_IncrRecv.Dat"
 
-        ' Errors are ignored only around the delete and the copy.
+        ' Errors are ignored only around the delete, which runs only when the temp file is there
+        ' to take the data file's place. A failed copy goes to the handler.
         On Error Resume Next
 
-        Kill(m_Panel.PIFDataFileName)
-        FileCopy(sFileName, m_Panel.PIFDataFileName)
+        If Dir(sFileName) <> "" Then Kill(m_Panel.PIFDataFileName)
 
         On Error GoTo AddError1
+        FileCopy(sFileName, m_Panel.PIFDataFileName)
 
         Dim objDATHelper As New RAMV.DatFileIntegration.DatFileOperations
 

@@ -112,7 +112,7 @@ ErrHandler:
                 lErr = 1
             Else
                 'Check to see if companies match
-                If VB.Left(strAcctID, InStr(strAcctID, ",") - 1) <> VB.Left(strPanelSerialNum, InStr(strPanelSerialNum, ",") - 1) Then
+                If VB.Left(strAcctID, InStr(strAcctID & ",", ",") - 1) <> VB.Left(strPanelSerialNum, InStr(strPanelSerialNum & ",", ",") - 1) Then
                     lErr = 2
 
                 Else

@@ -67,7 +67,8 @@ Friend Class frmSelectPanel
         If nStatus <> 0 Then Err.Raise(vbObjectError + 2602)
 
         'Fill the inkwell grid with the requested panel information
-        rs.MoveFirst()
+        ' No panel of this type leaves the grid empty.
+        If Not rs.EOF Then rs.MoveFirst()
         Do While rs.EOF = False
             'IF GOT PANEL CAT IS U, U IS FOR USER. IF SCC PANEL CAT IS T, T IS FOR TRAINING. ELSE NONE
             If rs.Fields("Category").Value = "U" Then

@@ -51,6 +51,8 @@ Friend Class frmUnitHistory
 			szSelTblHistory = "SELECT * FROM History INNER JOIN tblHistoryGroupEvents ON History.EventID = tblHistoryGroupEvents.EventID WHERE History.PanelGUID = '" & Replace(szPanelGUID, "'", "''") & "'" & "ORDER BY CreateDate,EventDate,EventTime"
 			
 			cmdHistory.Visible = RetrieveButton
+			' The form may be shown again, so earlier rows are cleared first.
+			faUnitHistory.Rows = 1
 			' The query takes only this panel's rows, with quotes in the GUID doubled so it stays
 			' one SQL literal. Rows are ordered by CreateDate, then EventDate, then EventTime.
 			FillHistoryData(faUnitHistory, szSelTblHistory)
@@ -216,9 +218,9 @@ ERROR_HANDLER:
 			szEventDate = ""
 			If Not IsDBNull(RS.Fields("EventDate").Value) Then
 				If Year(CDate(RS.Fields("EventDate").Value)) = 1899 Or Year(CDate(RS.Fields("EventDate").Value)) = 99 Then
-					szEventDate = CStr(RS.Fields("EventDate").Value)
+					szEventDate = Format(CDate(RS.Fields("EventDate").Value), szLongFormatTime)
 				Else
-					szEventDate = RS.Fields("EventDate").Value
+					szEventDate = Format(CDate(RS.Fields("EventDate").Value), szLongFormatDateTime)
 				End If
 			End If
 			

@@ -72,10 +72,6 @@ Module modPanelTypes
         pnlEz300 = 59       'Eaisy Series 300 Panel Hub 
     End Enum
     ''' <summary>
-    ''' Must equal the highest enum value; a new panel type beyond 59 fails the check until this is
-    ''' raised.
-    ''' </summary>
-    ''' <summary>
     ''' Panel types of other product lines; none of them is an ePanelType (1 to 59).
     ''' </summary>
     Public Enum PanelTypeEnum
@@ -86,6 +82,10 @@ Module modPanelTypes
         ACR50Total
         SLT3_USC211
     End Enum
+    ''' <summary>
+    ''' Must equal the highest enum value; a new panel type beyond 59 fails the check until this is
+    ''' raised.
+    ''' </summary>
     Public LAST_VALID_PANEL_TYPE_ID As Integer = 59
     Public Function IsExistingPanelTypeID(lID As Integer) As Boolean
         ' A range test only, inclusive of both ends: 0, negatives and anything above the limit

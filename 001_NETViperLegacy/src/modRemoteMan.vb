@@ -546,11 +546,11 @@ FileExists_Error:
 		On Error GoTo Set_top_most_Error
 
 		' hWndInsertAfter -1 is HWND_TOPMOST and -2 is HWND_NOTOPMOST, so State -1 keeps the form
-		' above other windows.
+		' above other windows. Flags 3 (SWP_NOSIZE Or SWP_NOMOVE) keep its size and place.
 		If State = -1 Then
-			value = SetWindowPos(frm.Handle.ToInt32, -1, 0, 0, 0, 0, -1)
+			value = SetWindowPos(frm.Handle.ToInt32, -1, 0, 0, 0, 0, 3)
 		Else
-			value = SetWindowPos(frm.Handle.ToInt32, -2, 0, 0, 0, 0, -1)
+			value = SetWindowPos(frm.Handle.ToInt32, -2, 0, 0, 0, 0, 3)
 		End If
 
 
@@ -1053,7 +1053,6 @@ WriteToHistory_Error:
 		'Get the Language ID from the Multistring Object and save it as a Global Variable
 		gLanguageID = gString.GetLanguageID
 		gAppHelp = gString.GetAppHelp
-		gHelpFile = gAppPath & "\" & gAppHelp
 
 		message = "Read Registry Entries"
 
@@ -1108,6 +1107,7 @@ WriteToHistory_Error:
 			WriteToRegistry(APP_NAME, "Setup", "RPSPath", "c:\RPS")
 			gAppPath = "c:\RPS"
 		End If
+		gHelpFile = gAppPath & "\" & gAppHelp
 
 		lPropertyPageColors = CInt(ReadFromRegistry(APP_NAME, "Setup", "PropertyPageColors", "-1"))
 		If lPropertyPageColors = -1 Then
@@ -1783,11 +1783,13 @@ IsValid_Error:
 				Else
 
 					' Only the first part of a name is examined. The loop exits at once, and
-					' byCount is forced to 3 to pass the final check.
+					' byCount is forced to 3 to pass the final check. A name is refused where
+					' names are not allowed.
 					If bAllowName Then
 						byCount = 3
 						Exit Do
-
+					Else
+						Err.Raise(-2147218196)
 					End If
 
 				End If

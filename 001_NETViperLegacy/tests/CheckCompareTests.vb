@@ -1,4 +1,5 @@
 Imports System.IO
+Imports System.Reflection
 Imports Microsoft.Win32
 Imports NET_ViperLegacy
 Imports Xunit
@@ -43,6 +44,20 @@ Public Class CheckCompareTests
                                      End Sub)
     End Sub
 
+    ''' <summary>
+    ''' Clicks cmdStart; while its work runs, the dialog is activated again (as after the cancel
+    ''' question). Returns whether Cancel could still be clicked then.
+    ''' </summary>
+    Private Shared Function CancelableWhileRunning(ByVal dlg As Form, ByVal cmdStart As Button, ByVal cmdCancel As Button) As Boolean
+        Dim bCancelable As Boolean
+        dlg.BeginInvoke(Sub()
+                            GetType(Form).GetMethod("OnActivated", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(dlg, {EventArgs.Empty})
+                            bCancelable = cmdCancel.Enabled
+                        End Sub)
+        cmdStart.PerformClick()
+        Return bCancelable
+    End Function
+
     Private Shared Function Grid(ByVal g As AxVSFlex8U.AxVSFlexGrid) As List(Of String)
         Grid = New List(Of String)
         For r = 1 To g.Rows - 1
@@ -54,13 +69,15 @@ Public Class CheckCompareTests
     Public Sub CheckListsTheBlankEntriesAndPrintsThem()
         Dim pnl As clsPanel = NewPanel("Check " & Now.Ticks)
         Dim rows As List(Of String) = Nothing
+        Dim bCancelable As Boolean
         WhenShown(Of frmPRSCheck)(Sub(dlg)
-                                      dlg.cmdPRSCheck.PerformClick()
+                                      bCancelable = CancelableWhileRunning(dlg, dlg.cmdPRSCheck, dlg.cmdCancel)
                                       rows = Grid(dlg.vsfPRSCheck)
                                       dlg.mnuFilePrint.PerformClick()
                                       dlg.cmdOK.PerformClick()
                                   End Sub)
         Assert.Equal({"The check is complete."}, RunTool(pnl, "BtnCheck"))
+        Assert.True(bCancelable)
         Assert.Equal({"Parameter 2|Index 0|Item 27|1", "Parameter 2|Index 0|Item 28|2", "|||", "Parameter 10|Index 4|Item 1|1"}, rows)
 
         Dim db As DAO.Database
@@ -103,15 +120,17 @@ Public Class CheckCompareTests
         Dim sDat As String = Path.Combine(gPIFDataDir, other.szGUID & ".dat")
         File.WriteAllText(sDat, File.ReadAllText(sDat).Replace("10,1,1=Front door", "10,1,1=Main door"))
         Dim rows As List(Of String) = Nothing
+        Dim bCancelable As Boolean
         ChooseWhenShown(other)
         WhenShown(Of frmCompare)(Sub(dlg)
-                                     dlg.cmdCompare.PerformClick()
+                                     bCancelable = CancelableWhileRunning(dlg, dlg.cmdCompare, dlg.cmdCancel)
                                      rows = Grid(dlg.vsfCompare)
                                      dlg.mnuFilePrint.PerformClick()
                                      dlg.cmdOK.PerformClick()
                                  End Sub)
         Assert.Equal({"The compare is complete."}, RunTool(pnl, "BtnCompare"))
         Assert.Equal({"ZONES|Name|Zone 1|Front door|Main door"}, rows)
+        Assert.True(bCancelable)
         Dim report As String = TakeReport()
         Assert.Contains(pnl.sName, report)
         Assert.Contains("Front door", report)
@@ -127,5 +146,19 @@ Public Class CheckCompareTests
         Dim shown As List(Of String) = RunTool(pnl, "BtnCompare")
         Assert.Contains("-2147218150", Assert.Single(shown))
         Assert.Empty(Application.OpenForms.OfType(Of frmCompare)())
+    End Sub
+
+    <Fact>
+    Public Sub PanelChooserOpensEmptyWhenNoPanelHasTheType()
+        Dim iRows As Integer = -1
+        Dim tmr As Timer = WhenShown(Of frmSelectPanel)(Sub(dlg)
+                                                            iRows = dlg.vsfPanels.Rows
+                                                            dlg.cmdCancel.PerformClick()
+                                                        End Sub)
+        Dim rc As Integer
+        Assert.Empty(Answering(Sub() rc = New frmSelectPanel().GetPanelGUID(999, "", "", "")))
+        tmr.Stop()
+        Assert.Equal(2, rc)
+        Assert.Equal(1, iRows)
     End Sub
 End Class

@@ -162,6 +162,40 @@ Public Class CommTests
     End Sub
 
     <Fact>
+    Public Sub ReceivedDataThatIsMissingOrUnreadableLeavesThePanelsDataAlone()
+        Dim sWork As String = Path.Combine(Path.GetTempPath(), "temp_vl.dat")
+        Dim sStored As String = Path.Combine(gPIFDataDir, pnl.szGUID & ".dat")
+        OpenWindow()
+        Try
+            Assert.Empty(Click("BtnConnect"))
+            Assert.Single(Click("BtnSend", DialogResult.No))
+            Dim upd As frmPanelUpdate = Application.OpenForms.OfType(Of frmPanelUpdate).Single()
+            File.WriteAllText(Path.Combine(Root, "tempdat.000"), "not,a,value=1")
+            Assert.NotEmpty(Answering(Sub() upd.cmdCompare.PerformClick()))
+            Assert.True(upd.Visible)
+
+            ' Save and AutoSync without the received file: an error, and the stored data stays.
+            File.Delete(Path.Combine(Root, "tempdat.000"))
+            frm.PEG.PIF.SetParam(1, 0, 2, "99")
+            Assert.NotEmpty(Answering(Sub() upd.cmdSave.PerformClick()))
+            Assert.NotEmpty(Answering(Sub() frm.AutoSyncComplete()))
+            Assert.DoesNotContain("1,0,2=99", File.ReadAllText(sStored))
+            ' The panel's own changes gone missing leave the window's data file in place.
+            Assert.NotEmpty(Answering(Sub() frm.DSCommEvent(eIncrementalReceive, 0, "Unattended", Nothing)))
+            Assert.True(File.Exists(sWork))
+        Finally
+            CloseWindow()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub HostNamesAreRefusedWhereOnlyAnAddressMayBeGiven()
+        Assert.Equal(0, IsValidHost("panel.example.com"))
+        Assert.Equal(0, IsValidHost("10.1.2.3", False))
+        Assert.NotEqual(0, IsValidHost("panel.site.example.com", False))
+    End Sub
+
+    <Fact>
     Public Sub TheUnattendedListenerGivesTheModemUpForACall()
         Try
             Microsoft.Win32.Registry.SetValue("HKEY_LOCAL_MACHINE\SOFTWARE\Ixdalin\RPS\Setup", "UnattendedMode", "1")

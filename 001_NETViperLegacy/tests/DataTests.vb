@@ -20,6 +20,14 @@ Public Class DataTests
         Dim c As clsOperator = NewOperator("carol", 5)
         Assert.Equal("alice", a.szUserName)
         Assert.Equal(5S, a.iAuthorityLevel)
+        ' A recordset the caller hands in stays open for the caller.
+        Dim db As DAO.Database
+        Assert.Equal(0, OpenSecureDB("Operator", db))
+        Dim rs As DAO.Recordset = db.OpenRecordset("Operator")
+        Assert.Equal(0, New clsOperator With {.szGUID = a.szGUID}.Load(rs))
+        Assert.Equal(0, a.Save(rs))
+        rs.MoveFirst()
+        db.Close()
         Try
             Assert.Equal(0, a.LockRecord(True))
             Assert.Equal(0, b.LockRecord(True))

@@ -124,7 +124,17 @@ Public Class DialogTests
                 Next
                 d.cmdDone.PerformClick()
             End Sub))
-            Assert.Equal({"ALARM" & CDate("2024-03-01 10:00:00"), "RESTORE" & CDate("2024-03-01 10:10:00"), "TEST"}, events)
+            Dim sFormat As String = New DateConversions.CDate().GetDateTimeFormatWithoutSec()
+            Assert.Equal({"ALARM" & Format(CDate("2024-03-01 10:00:00"), sFormat), "RESTORE" & Format(CDate("2024-03-01 10:10:00"), sFormat), "TEST"}, events)
+            ' Shown again, the form lists the rows once.
+            Dim iRows As Integer
+            For Each i In {1, 2}
+                Driving(Of frmUnitHistory)(Sub() frmUnitHistory.DefInstance.Display(pnl.szGUID, "P"), Sub(d)
+                    iRows = d.faUnitHistory.Rows
+                    d.cmdDone.PerformClick()
+                End Sub)
+            Next
+            Assert.Equal(4, iRows)
         Finally
             ClosePanel(frm)
         End Try

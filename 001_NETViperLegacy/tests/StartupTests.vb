@@ -11,6 +11,7 @@ Public Class StartupTests
     Public Sub StartUpReadsRegistryAndRpsSysAndOpensTheDatabase()
         Assert.Equal(Path.Combine(Root, "Database"), gPIFDataDir)
         Assert.Equal(Root, gAppPath)
+        Assert.Equal(Root & "\" & gAppHelp, gHelpFile)
         Assert.Equal("6", gMajor)
         Assert.Equal(2, gUserLocks)
         Assert.NotNull(gErrObj)
