@@ -151,6 +151,17 @@ public class ServicePackTests : IDisposable
     }
 
     [Fact]
+    public void InstallAfterAPartialRunKeepsTheOnlyOriginalExe()
+    {
+        SetKey("6.10.001", "");
+        Write("RAMVMain610.exe", "old exe"); Write("NET_ViperLegacy.dll", "old dll");
+        var form = Open();
+        Click(form, "btnservicepack");
+        Assert.Equal("old exe", Read("RAMVMain610.exe"));
+        Assert.Equal(new[] { "RPS 6.10 Service Pack 1 installed successfully." }, messages);
+    }
+
+    [Fact]
     public void UninstallRestoresTheOriginalsAndLogs()
     {
         SetKey("6.10.001", "");
@@ -178,6 +189,19 @@ public class ServicePackTests : IDisposable
         Assert.Equal("old dll", Read("NET_ViperLegacy610.dll"));
         Assert.False(File.Exists(Path.Combine(root, "Logs", "RPSInstallation.Log")));
         Assert.StartsWith("A problem occurred and the uninstall process will be cancelled.", Assert.Single(messages));
+    }
+
+    [Fact]
+    public void UninstallWithALeftoverDllCopyPutsTheServicePackExeBack()
+    {
+        SetKey("6.10.001", "");
+        InstalledSP1();
+        Write("NET_ViperLegacyBackup.dll", "left over");
+        var form = Open();
+        Click(form, "btnrevertservicepack");
+        Assert.Equal("new exe", Read("RAMVMain.exe"));
+        Assert.Equal("old exe", Read("RAMVMain610.exe"));
+        Assert.False(File.Exists(Path.Combine(bin, "RAMVMainBackup.exe")));
     }
 
     [Fact]

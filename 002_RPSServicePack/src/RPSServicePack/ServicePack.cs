@@ -245,11 +245,20 @@ namespace RPSServicePack
                       
 
                         // File.Move throws when the destination exists, so backups left by an
-                        // earlier partial run are removed before renaming. This runs only when not
-                        // all four files exist.
+                        // earlier partial run are removed before renaming; a backup whose plain
+                        // name is missing is the only copy of the original and is moved back
+                        // instead. This runs only when not all four files exist.
+                        if (File.Exists(mainexebackup) && !File.Exists(mainexe))
+                        {
+                            File.Move(mainexebackup, mainexe);
+                        }
                         if (File.Exists(mainexebackup))
                         {
                             File.Delete(mainexebackup);
+                        }
+                        if (File.Exists(dllbackup) && !File.Exists(dll))
+                        {
+                            File.Move(dllbackup, dll);
                         }
                         if (File.Exists(dllbackup))
                         {
@@ -259,8 +268,8 @@ namespace RPSServicePack
 
                         try
                         {
-                            // The executable is moved first; if this fails, the only change made
-                            // so far is the removal of stale backups.
+                            // The executable is moved first; if this fails, the only changes made
+                            // so far are to the earlier backups above.
                             File.Move(mainexe, mainexebackup);
                         }
                         catch
@@ -368,8 +377,10 @@ namespace RPSServicePack
 
                         // Appends to Logs\RPSInstallation.Log under the install path: a blank
                         // line, then "<timestamp> : RPS 6.10SP1 Installed Successfully.".
-                        // AppendAllText creates the file when missing, but not the Logs folder.
+                        // AppendAllText creates the file when missing; the Logs folder is
+                        // created first.
                         string rpslogPath = this.RPSInstalledPath + @"\Logs";
+                        Directory.CreateDirectory(rpslogPath);
                         String logMsg = System.Environment.NewLine;
                         logMsg += System.DateTime.Now.ToString() + " : RPS 6.10SP1 Installed Successfully.";
                         logMsg += System.Environment.NewLine;
@@ -398,7 +409,7 @@ namespace RPSServicePack
         }
         /// <summary>
         /// Moves the *610 originals back under the plain names, one file at a time. A temporary
-        /// copy of each current file is kept so it can be put back if that swap fails.
+        /// copy of each current file is kept so it can be put back if either swap fails.
         /// </summary>
         private void btnrevertservicepack_Click(object sender, EventArgs e)
         {
@@ -469,8 +480,8 @@ namespace RPSServicePack
                         {
                             string mainexe = this.RPSBinPath + @"\RAMVMain.exe";
                             string mainexebackup = this.RPSBinPath + @"\RAMVMain610.exe";
-                            // Temporary copy of the current replacement, deleted once the original
-                            // is back in place.
+                            // Temporary copy of the current replacement, deleted once both originals
+                            // are back in place.
                             string mainexeRestorefile = this.RPSBinPath + @"\RAMVMainBackup.exe";
 
                             string dll = this.RPSBinPath + @"\NET_ViperLegacy.dll";
@@ -514,14 +525,10 @@ namespace RPSServicePack
 
                             try
                             {
-                                // The backup is moved onto the plain name, then the temporary copy
-                                // is dropped. If the move fails, the temporary copy goes back to
-                                // the plain name.
+                                // The backup is moved onto the plain name; the temporary copy is
+                                // kept until the DLL is reverted too. If the move fails, the
+                                // temporary copy goes back to the plain name.
                                 File.Move(mainexebackup, mainexe);
-                                if (File.Exists(mainexeRestorefile))
-                                {
-                                    File.Delete(mainexeRestorefile);
-                                }
 
                             }
                             catch (Exception)
@@ -535,7 +542,8 @@ namespace RPSServicePack
                             }
 
                             // The executable is reverted by this point. A failure in the DLL steps
-                            // below leaves it reverted while the DLL is still the replacement.
+                            // below puts the original back as the backup and the replacement back
+                            // from its temporary copy, so both stay the replacements.
                             try
                             {
                                 // Throws if NET_ViperLegacyBackup.dll already exists, as with the
@@ -544,6 +552,8 @@ namespace RPSServicePack
                             }
                             catch (Exception)
                             {
+                                File.Move(mainexe, mainexebackup);
+                                File.Move(mainexeRestorefile, mainexe);
                                 MessageBox.Show(new Form {TopMost = true}, "A problem occurred and the uninstall process will be cancelled. Please retry the uninstallation and contact technical support if the problem persists.", "RPS 6.10 Service Pack 1", MessageBoxButtons.OK, MessageBoxIcon.Error);
                                 this.Close();
                                 return;
@@ -559,11 +569,13 @@ namespace RPSServicePack
                             }
                             catch (Exception)
                             {
-                                //No need to restore here
+                                //Only the exe needs restoring here
                                 if (File.Exists(dllRestorefile))
                                 {
                                     File.Delete(dllRestorefile);
                                 }
+                                File.Move(mainexe, mainexebackup);
+                                File.Move(mainexeRestorefile, mainexe);
 
                                 MessageBox.Show(new Form {TopMost = true}, "A problem occurred and the uninstall process will be cancelled. Please retry the uninstallation and contact technical support if the problem persists.", "RPS 6.10 Service Pack 1", MessageBoxButtons.OK, MessageBoxIcon.Error);
                                 this.Close();
@@ -582,16 +594,23 @@ namespace RPSServicePack
                             catch (Exception)
                             {
                                 File.Move(dllRestorefile, dll);
+                                File.Move(mainexe, mainexebackup);
+                                File.Move(mainexeRestorefile, mainexe);
                                 MessageBox.Show(new Form {TopMost = true}, "A problem occurred and the uninstall process will be cancelled. Please retry the uninstallation and contact technical support if the problem persists.", "RPS 6.10 Service Pack 1", MessageBoxButtons.OK, MessageBoxIcon.Error);
                                 this.Close();
 
                                 return;
+                            }
+                            if (File.Exists(mainexeRestorefile))
+                            {
+                                File.Delete(mainexeRestorefile);
                             }
 
                             MessageBox.Show(new Form {TopMost = true}, "RPS 6.10 Service Pack 1 Uninstalled successfully.", "RPS 6.10 Service Pack 1", MessageBoxButtons.OK, MessageBoxIcon.Asterisk);
 
                             // Same log file as the install handler, with a "removed" entry.
                             string rpslogPath = this.RPSInstalledPath + @"\Logs";
+                            Directory.CreateDirectory(rpslogPath);
                             String logMsg = System.Environment.NewLine;
                             logMsg += System.DateTime.Now.ToString() + " : RPS 6.10SP1 removed Successfully.";
                             logMsg += System.Environment.NewLine;
