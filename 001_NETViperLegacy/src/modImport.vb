@@ -327,16 +327,17 @@ ProcError:
                 sLastNoteData = szString
                 iPos1 = 1
                 iPos2 = InStr(iPos1, sLastNoteData, vbLf)
-                ' Each bare LF becomes CRLF. The search resumes two characters past the old LF,
-                ' just after the inserted CRLF, so the new LF is not found again. Example: "a" LF
-                ' "b" becomes "a" CR LF "b", and the next search starts at 4.
+                ' Each bare LF becomes CRLF; an LF after a CR is left as it is. The search resumes
+                ' one character past the old LF, where an inserted CRLF puts its LF, which then
+                ' follows a CR. Example: "a" LF "b" becomes "a" CR LF "b", and the next search
+                ' starts at 3.
                 Do While iPos2
                     If iPos2 > 1 Then
-                        sLastNoteData = Left(sLastNoteData, iPos2 - 1) & vbCrLf & Right(sLastNoteData, Len(sLastNoteData) - iPos2)
+                        If Mid(sLastNoteData, iPos2 - 1, 1) <> vbCr Then sLastNoteData = Left(sLastNoteData, iPos2 - 1) & vbCrLf & Right(sLastNoteData, Len(sLastNoteData) - iPos2)
                     Else
                         sLastNoteData = vbCrLf & Right(sLastNoteData, Len(sLastNoteData) - iPos2)
                     End If
-                    iPos1 = iPos2 + Len(vbCrLf)
+                    iPos1 = iPos2 + 1
                     iPos2 = InStr(iPos1, sLastNoteData, vbLf)
                 Loop
 
@@ -433,8 +434,8 @@ ProcError:
         lErr = gDbObj.CreateDynaWise(db, rsPT, "SELECT * FROM [PanelTypes] WHERE [ProductID] = " & CStr(Val(ProductID)) & " ORDER BY Name", 2, "PanelTypes", 4)
         If lErr Then Err.Raise(-2147218902)
         ' DAO counts dynaset rows only as far as they have been visited, so the cursor moves to
-        ' the end before RecordCount is read.
-        rsPT.MoveLast()
+        ' the end before RecordCount is read. An empty result has no last row to move to.
+        If Not rsPT.EOF Then rsPT.MoveLast()
         If rsPT.RecordCount = 0 Then
             iImports += 1
             Err.Raise(-2147220293)
@@ -472,8 +473,9 @@ ProcError:
         lErr = ReadItemString(TOCIndex.Item("PanelType").ItemNo, szLastPanelData)
         If lErr Then Err.Raise(lErr)
         ' Single quotes are doubled so that text from the file cannot end the criteria string. The
-        ' first panel type whose Name contains that text is taken.
+        ' first panel type whose Name contains that text is taken; with none, the type is invalid.
         rsPT.FindFirst("InStr([Name], '" & Replace(szLastPanelData, "'", "''") & "') > 0")
+        If rsPT.NoMatch Then Err.Raise(-2147220293)
         rsPanel.Fields("PanelType").Value = rsPT.Fields("PanelTypeID").Value
         rsPanel.Fields("Name").Value = sPanelDesignation
         '--------------------------------------------------------GetMasterRx#
@@ -568,6 +570,8 @@ ProcError:
         ' PIF stuff.
         '--------------------------------------------------------------------------INFO
         pbar.Value = 9
+        lErr = ObtainUniqueFileName(gPIFDataDir, mcDATA_FILE_EXT, szPIFFileName)
+        If lErr Then Err.Raise(lErr)
         lErr = ImportPIFRAM3(szPIFFileName)
         If lErr Then Err.Raise(-2147220304)
         rsPanel.Fields("PifDataFile").Value = szPIFFileName
@@ -843,9 +847,8 @@ ProcError:
         lErr = ReadItemString(TOCIndex.Item("PrinterNames").ItemNo, sItem)
         If lErr Then Err.Raise(lErr)
         lWmax = FieldCount(sItem, ";")
-        ' Printer indexes begin at 8, so field 1 goes to index 8 and field 2 to index 9. An item
-        ' with lWmax fields copies only lWmax - 8 of them.
-        For wCount = 8 To lWmax - 1
+        ' Printer indexes begin at 8, so field 1 goes to index 8 and field 2 to index 9.
+        For wCount = 8 To lWmax + 7
             szString = fieldx(sItem, wCount - 7, ";")
             PIF.SetParam(31, wCount, 1, szString)
         Next wCount
@@ -1598,11 +1601,11 @@ ProcError:
         iPos2 = InStr(iPos1, szMemo, vbLf)
         Do While iPos2
             If iPos2 > 1 Then
-                szMemo = Left(szMemo, iPos2 - 1) & vbCrLf & Right(szMemo, Len(szMemo) - iPos2)
+                If Mid(szMemo, iPos2 - 1, 1) <> vbCr Then szMemo = Left(szMemo, iPos2 - 1) & vbCrLf & Right(szMemo, Len(szMemo) - iPos2)
             Else
                 szMemo = vbCrLf & Right(szMemo, Len(szMemo) - iPos2)
             End If
-            iPos1 = iPos2 + Len(vbCrLf)
+            iPos1 = iPos2 + 1
             iPos2 = InStr(iPos1, szMemo, vbLf)
         Loop
 
@@ -1829,7 +1832,7 @@ ProcError:
                         ' Element 8 of the array from RequestInfo for this panel type chooses
                         ' automatic or disabled. If the lookup fails, the status is disabled.
                         lErr = RequestInfo(iPnlTypeID, tNot)
-                        If (lErr <> 0) Or Not tNot(8) Then
+                        If (lErr <> 0) OrElse Not tNot(8) Then
                             szNewField = CStr(eUnattendedStatusSpecial.USS_DISABLED)
                         Else
                             szNewField = CStr(eUnattendedStatusSpecial.USS_AUTOMATIC)
@@ -2023,7 +2026,7 @@ ProcError:
         If mbDataFileOpened Then
             lLen = lDataLength(ItemNumber)
             If lLen < 0 Or lLen > LOF(miFileNum) Then Err.Raise(321)
-            ReDim ba(lLen)
+            ReDim ba(lLen - 1)
             Seek(miFileNum, CLng(TOCIndex.Item(ItemNumber).Offset))
             FileGet(miFileNum, ba)
         End If
@@ -2199,6 +2202,12 @@ ProcError:
         lErr = PIF.LoadPIF(gPIFDataDir & "\" & szPifDatFile)
         If lErr <> 0 Then Err.Raise(lErr)
 
+        ' The master receiver number, where the file holds one, names the panel in a new
+        ' description.
+        On Error Resume Next
+        lErr = ReadItemString(TOCIndex.Item("MasterRx#").ItemNo, sPanelDesignator)
+        On Error GoTo ProcError
+
         Select Case lPanelTypeID
             ' Import Part 1 - Basic Definition.
             Case 1, 2, 3, 4, 5, 6         ' MRX Series (incl. RP-1200)
@@ -2223,7 +2232,7 @@ ProcError:
                 ' ADVANCED Series (8112, GCM, X-20, X-50, FSC, ACM)
                 If szNewDescrip = "" Then
                     sName = GetMultiString(396)
-                    sName = ReplaceVariable(sName, "MRX", szNewDescrip)
+                    sName = ReplaceVariable(sName, "MRX", sPanelDesignator)
                     szNewDescrip = sName
                 End If
 
@@ -2233,7 +2242,7 @@ ProcError:
                 ' Mk IV  (Part; Point, ADP)
                 If szNewDescrip = "" Then
                     sName = GetMultiString(396)
-                    sName = ReplaceVariable(sName, "MRX", szNewDescrip)
+                    sName = ReplaceVariable(sName, "MRX", sPanelDesignator)
                     szNewDescrip = sName
                 End If
 
@@ -2256,6 +2265,7 @@ ProcError:
             Else
                 ' Store the account numbers in the table.
                 lErr = clsAN.UpdateAcctNumberDatabase(szGUID, vData)
+                If lErr <> 0 Then Err.Raise(lErr)
 
                 ' Notes go through a separate database opened by OpenSecureDB for the PanelNotes
                 ' table.

@@ -82,4 +82,19 @@ Public Class ImportTests
         Assert.Equal(eFileActions.FILE_RENAME, action)
         Assert.Equal("Shop 2", sName)
     End Sub
+
+    <Fact>
+    Public Sub PanelWithoutADataFileGetsThePIFItemAsItIs()
+        Dim pnl As clsPanel = NewPanel("Import " & Now.Ticks)
+        Dim sDat As String = Path.Combine(gPIFDataDir, pnl.szGUID & ".dat")
+        File.Delete(sDat)
+        ' The PIF item's closing line break (its last two bytes) becomes "00", so a byte read past
+        ' the item would join the account number.
+        Dim b As Byte() = File.ReadAllBytes(Path.Combine(SampleData, "Import.dsf"))
+        b(56) = AscW("0") : b(57) = AscW("0")
+        Dim sFile As String = Path.Combine(Root, "nobreak.dsf")
+        File.WriteAllBytes(sFile, b)
+        Assert.Equal(0, Import(pnl, sFile, ""))
+        Assert.Contains("100,1,1=432100", File.ReadAllLines(sDat))
+    End Sub
 End Class
