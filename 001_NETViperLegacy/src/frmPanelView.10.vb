@@ -17,6 +17,7 @@ Partial Friend Class frmPanelView
         On Error GoTo ErrorHandler
 
         m_Panel = Panel
+        giPanelType = m_Panel.lPanelTypeID
         bPanelEditable = m_Panel.Locked
         btnAL = eToolbarButtons.tbSecurity
         m_szPIFDataFile = m_Panel.PIFDataFileName

@@ -124,7 +124,7 @@ Public Class DialogTests
                 Next
                 d.cmdDone.PerformClick()
             End Sub))
-            Dim sFormat As String = New DateConversions.CDate().GetDateTimeFormatWithoutSec()
+            Dim sFormat As String = New DateConversions.CDate().GetDateTimeFormatWithoutYearAndSec()
             Assert.Equal({"ALARM" & Format(CDate("2024-03-01 10:00:00"), sFormat), "RESTORE" & Format(CDate("2024-03-01 10:10:00"), sFormat), "TEST"}, events)
             ' Shown again, the form lists the rows once.
             Dim iRows As Integer
