@@ -1,11 +1,9 @@
 using System;
-using System.Data;
 using System.Diagnostics;
 using System.IO;
 using System.Reflection;
 using System.Windows.Forms;
 using Microsoft.Win32;
-using RPS_6_10_ServicePack.Properties;
 
 
 namespace RPSServicePack
@@ -326,8 +324,7 @@ namespace RPSServicePack
 
                             long lFileLengthFinalExe = new FileInfo(this.RPSBinPath + @"\RAMVMain.exe").Length;
                            
-                            long lFileLengthFinalViper = 0;
-                            lFileLengthFinalViper = new FileInfo(this.RPSBinPath + @"\NET_ViperLegacy.dll").Length;
+                            long lFileLengthFinalViper = new FileInfo(this.RPSBinPath + @"\NET_ViperLegacy.dll").Length;
                             
                             // A size different from the embedded resource counts as a failed write
                             // and takes the restore path.

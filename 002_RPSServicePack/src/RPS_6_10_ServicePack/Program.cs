@@ -16,7 +16,7 @@ namespace RPS_6_10_ServicePack
             Application.SetCompatibleTextRenderingDefault(false);
             // Runs the single installer form; its Load handler reads the registry and chooses
             // which buttons are shown.
-            Application.Run(new RPSServicePack.ServicePack());
+            Application.Run(new ServicePack());
         }
     }
 }
