@@ -4,7 +4,7 @@ Imports Microsoft.Win32
 Imports NET_ViperLegacy
 Imports Xunit
 
-''' <summary>L5 Check and L6 Compare, started from the panel window's toolbar.</summary>
+''' <summary>Check and Compare, started from the panel window's toolbar.</summary>
 Public Class CheckCompareTests
     Public Sub New()
         Start()
