@@ -11,7 +11,7 @@ Module modDatalock
         Dim lRow As Integer
 
         On Error GoTo PROC_ERR
-        lRow = gDbObj.CreateDynaWise(db, rs, "tblDataLock", 2, "tblDataLock", 4)
+        lRow = gDbObj.CreateDynaWise(db, rs, "tblDataLock", DAO.RecordsetTypeEnum.dbOpenDynaset, "tblDataLock", DAO.RecordsetOptionEnum.dbReadOnly)
         ' A nonzero result is raised as error vbObjectError + 2602, which the handler returns.
         If lRow Then
             Err.Raise(vbObjectError + 2602, , )

@@ -82,7 +82,7 @@ ErrHandler:
 		CreateDynaWise = LogError("CreateDynaWise()", sSource)
 	End Function
 
-	Public Function AddNewDsWise(ByRef rs As DAO.Recordset, Optional ByVal iType As Integer = 2, Optional ByVal sText As String = "") As Integer
+	Public Function AddNewDsWise(ByRef rs As DAO.Recordset, Optional ByVal iType As Integer = DAO.RecordsetTypeEnum.dbOpenDynaset, Optional ByVal sText As String = "") As Integer
 		On Error GoTo ErrHandler
 		rs.AddNew()
 		Exit Function
@@ -90,7 +90,7 @@ ErrHandler:
 		AddNewDsWise = LogError("AddNewDsWise()", sText)
 	End Function
 
-	Public Function EditDsWise(ByRef rs As DAO.Recordset, Optional ByVal iType As Integer = 2, Optional ByVal sText As String = "") As Integer
+	Public Function EditDsWise(ByRef rs As DAO.Recordset, Optional ByVal iType As Integer = DAO.RecordsetTypeEnum.dbOpenDynaset, Optional ByVal sText As String = "") As Integer
 		On Error GoTo ErrHandler
 		rs.Edit()
 		Exit Function
@@ -98,7 +98,7 @@ ErrHandler:
 		EditDsWise = LogError("EditDsWise()", sText)
 	End Function
 
-	Public Function UpdateDsWise(ByRef rs As DAO.Recordset, Optional ByVal iType As Integer = 2, Optional ByVal sText As String = "") As Integer
+	Public Function UpdateDsWise(ByRef rs As DAO.Recordset, Optional ByVal iType As Integer = DAO.RecordsetTypeEnum.dbOpenDynaset, Optional ByVal sText As String = "") As Integer
 		On Error GoTo ErrHandler
 		rs.Update()
 		Exit Function

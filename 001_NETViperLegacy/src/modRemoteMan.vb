@@ -780,7 +780,7 @@ FieldCount_Error:
 		ReDim gFeatures(eSecurityFeatureID.secDiagnostics)
 		lReturn = OpenSecureDB(TBL_SECURITYLIST, db, True)
 		If lReturn Then Err.Raise(lReturn)
-		lReturn = modDbObj.gDbObj.CreateDynaWise(db, rs, TBL_SECURITYLIST, 2, TBL_SECURITYLIST, 4)
+		lReturn = modDbObj.gDbObj.CreateDynaWise(db, rs, TBL_SECURITYLIST, DAO.RecordsetTypeEnum.dbOpenDynaset, TBL_SECURITYLIST, DAO.RecordsetOptionEnum.dbReadOnly)
 		If lReturn Then Err.Raise(-2147218902)
 		For i = 1 To UBound(gFeatures)
 			rs.FindFirst("[FeatureID] = " & i)
@@ -813,7 +813,7 @@ LoadFeatures_Error:
 			Err.Raise(lReturn)
 		End If
 
-		lReturn = modDbObj.gDbObj.CreateDynaWise(objUser, rstuser, TBL_SECURITY, 2, TBL_SECURITY, 4)
+		lReturn = modDbObj.gDbObj.CreateDynaWise(objUser, rstuser, TBL_SECURITY, DAO.RecordsetTypeEnum.dbOpenDynaset, TBL_SECURITY, DAO.RecordsetOptionEnum.dbReadOnly)
 		If lReturn Then
 			Err.Raise(-2147218902)
 		End If
@@ -1237,7 +1237,7 @@ CenterForm_Error:
 		' into an equality test.
 		If InStr(1, szPanelName, "|") Then
 			SQL = "SELECT Name FROM Panel WHERE Category = 'U'"
-			lReturn = modDbObj.gDbObj.CreateDynaWise(objpnl, rstpnl, SQL, 2, TBL_PANEL, 4)
+			lReturn = modDbObj.gDbObj.CreateDynaWise(objpnl, rstpnl, SQL, DAO.RecordsetTypeEnum.dbOpenDynaset, TBL_PANEL, DAO.RecordsetOptionEnum.dbReadOnly)
 			If lReturn Then
 				Err.Raise(-2147218902)
 			End If
@@ -1254,7 +1254,7 @@ CenterForm_Error:
 			End If
 		Else
 			SQL = "SELECT Name FROM Panel WHERE Category = 'U' and Name = '" & SQL_String(szPanelName) & "'"
-			lReturn = modDbObj.gDbObj.CreateDynaWise(objpnl, rstpnl, SQL, 2, TBL_PANEL, 4)
+			lReturn = modDbObj.gDbObj.CreateDynaWise(objpnl, rstpnl, SQL, DAO.RecordsetTypeEnum.dbOpenDynaset, TBL_PANEL, DAO.RecordsetOptionEnum.dbReadOnly)
 			If lReturn Then
 				Err.Raise(-2147218902)
 			End If
@@ -1308,7 +1308,7 @@ ChkForDuplicatePnlNames_Error:
 		' code.
 		If InStr(1, szTemplateName, "|") Then
 			SQL = "SELECT Name FROM Panel WHERE Category = 'T'"
-			lReturn = modDbObj.gDbObj.CreateDynaWise(objpnl, rstpnl, SQL, 2, TBL_PANEL, 4)
+			lReturn = modDbObj.gDbObj.CreateDynaWise(objpnl, rstpnl, SQL, DAO.RecordsetTypeEnum.dbOpenDynaset, TBL_PANEL, DAO.RecordsetOptionEnum.dbReadOnly)
 			If lReturn Then
 				Err.Raise(-2147218902)
 			End If
@@ -1323,7 +1323,7 @@ ChkForDuplicatePnlNames_Error:
 			End If
 		Else
 			SQL = "SELECT Name FROM Panel WHERE Category = 'T' and Name = '" & SQL_String(szTemplateName) & "'"
-			lReturn = modDbObj.gDbObj.CreateDynaWise(objpnl, rstpnl, SQL, 2, TBL_PANEL, 4)
+			lReturn = modDbObj.gDbObj.CreateDynaWise(objpnl, rstpnl, SQL, DAO.RecordsetTypeEnum.dbOpenDynaset, TBL_PANEL, DAO.RecordsetOptionEnum.dbReadOnly)
 			If lReturn Then
 				Err.Raise(-2147218902)
 			End If
@@ -1377,7 +1377,7 @@ ChkForDuplicateTempNames_Error:
 		' Same split again, over TimeWindows, which is not filtered by category.
 		If InStr(1, szWindowName, "|") Then
 			SQL = "SELECT Name FROM TimeWindows"
-			lReturn = modDbObj.gDbObj.CreateDynaWise(objWin, rstWin, SQL, 2, TBL_TIMEWINDOWS, 4)
+			lReturn = modDbObj.gDbObj.CreateDynaWise(objWin, rstWin, SQL, DAO.RecordsetTypeEnum.dbOpenDynaset, TBL_TIMEWINDOWS, DAO.RecordsetOptionEnum.dbReadOnly)
 			If lReturn Then
 				Err.Raise(-2147218902)
 			End If
@@ -1392,7 +1392,7 @@ ChkForDuplicateTempNames_Error:
 			End If
 		Else
 			SQL = "SELECT Name FROM TimeWindows WHERE Name = '" & SQL_String(szWindowName) & "'"
-			lReturn = modDbObj.gDbObj.CreateDynaWise(objWin, rstWin, SQL, 2, TBL_TIMEWINDOWS, 4)
+			lReturn = modDbObj.gDbObj.CreateDynaWise(objWin, rstWin, SQL, DAO.RecordsetTypeEnum.dbOpenDynaset, TBL_TIMEWINDOWS, DAO.RecordsetOptionEnum.dbReadOnly)
 			If lReturn Then
 				Err.Raise(-2147218902)
 			End If
@@ -1445,7 +1445,7 @@ ChkForDuplicateWindowNames_Error:
 
 		' Operator names are always compared in code, case-insensitively, against every row.
 		SQL = "SELECT UserName FROM Operator"
-		lReturn = modDbObj.gDbObj.CreateDynaWise(objOp, rstOp, SQL, 2, TBL_OPERATOR, 4)
+		lReturn = modDbObj.gDbObj.CreateDynaWise(objOp, rstOp, SQL, DAO.RecordsetTypeEnum.dbOpenDynaset, TBL_OPERATOR, DAO.RecordsetOptionEnum.dbReadOnly)
 		If lReturn Then
 			Err.Raise(-2147218902)
 		End If
