@@ -11,7 +11,7 @@ Module modDatalock
         Dim lRow As Integer
 
         On Error GoTo PROC_ERR
-        lRow = gDbObj.CreateDynaWise(db, rs, "tblDataLock", DAO.RecordsetTypeEnum.dbOpenDynaset, "tblDataLock", DAO.RecordsetOptionEnum.dbReadOnly)
+        lRow = gDbObj.CreateDynaWise(db, rs, TBL_DATALOCK, DAO.RecordsetTypeEnum.dbOpenDynaset, TBL_DATALOCK, DAO.RecordsetOptionEnum.dbReadOnly)
         ' A nonzero result is raised as error vbObjectError + 2602, which the handler returns.
         If lRow Then
             Err.Raise(vbObjectError + 2602, , )
