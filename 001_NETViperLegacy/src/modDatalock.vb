@@ -8,25 +8,25 @@ Module modDatalock
 	Public Function AddDatalocks(ByRef db As DAO.Database, ByRef CSettings As NET_RpsTLB.ICommSettings, ByVal CPanel As clsPanel) As Integer
 		
 		Dim rs As DAO.Recordset
-        Dim lRow As Integer
+        Dim lReturn As Integer
 
         On Error GoTo PROC_ERR
-        lRow = gDbObj.CreateDynaWise(db, rs, TBL_DATALOCK, DAO.RecordsetTypeEnum.dbOpenDynaset, TBL_DATALOCK, DAO.RecordsetOptionEnum.dbReadOnly)
+        lReturn = gDbObj.CreateDynaWise(db, rs, TBL_DATALOCK, DAO.RecordsetTypeEnum.dbOpenDynaset, TBL_DATALOCK, DAO.RecordsetOptionEnum.dbReadOnly)
         ' A nonzero result is raised as error vbObjectError + 2602, which the handler returns.
-        If lRow Then
+        If lReturn Then
             Err.Raise(vbObjectError + 2602, , )
         End If
 
         ' With no records, nothing is added, not even the panel's own lock.
         If rs.RecordCount > 0 Then
-            Dim obj As Object
-            obj = CreateObject("BRATEZA.Encryption.CCrypt")
+            Dim objCrypt As Object
+            objCrypt = CreateObject("BRATEZA.Encryption.CCrypt")
             'add control datalock if it exists in this panel
             rs.FindFirst("ID=" & CPanel.iDatalockID)
             If rs.NoMatch Then
                 CSettings.AddDataLock(CPanel.iDatalockID, "", 2, -1)
             Else
-                CSettings.AddDataLock(CPanel.iDatalockID, "" & rs.Fields("Name").Value, rs.Fields("Type").Value, obj.DecryptString(rs.Fields("Value").Value))
+                CSettings.AddDataLock(CPanel.iDatalockID, "" & rs.Fields("Name").Value, rs.Fields("Type").Value, objCrypt.DecryptString(rs.Fields("Value").Value))
             End If
 
             'add all other datalocks
@@ -35,7 +35,7 @@ Module modDatalock
 
                 ' Skip the panel's own lock, already added above.
                 If rs.Fields("ID").Value <> CPanel.iDatalockID Then
-                    CSettings.AddDataLock(rs.Fields("ID").Value, "" & rs.Fields("Name").Value, rs.Fields("Type").Value, obj.DecryptString(rs.Fields("Value").Value))
+                    CSettings.AddDataLock(rs.Fields("ID").Value, "" & rs.Fields("Name").Value, rs.Fields("Type").Value, objCrypt.DecryptString(rs.Fields("Value").Value))
                 End If
 
                 rs.MoveNext()
