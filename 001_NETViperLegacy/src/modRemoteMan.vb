@@ -403,7 +403,7 @@ CleanPath_Error:
 		Dim bytPathBuffer() As Byte
 		Dim szFile, szPath, szExt, szDrive As String
 		Dim i, x As Short
-		Dim lFirstBuffer, lFirstDot, lFirstBackSlash, lFirstColon As Short
+		Dim lFirstColon, lLastDot, lLastBackSlash, lFirstBackSlash As Short
 		Dim lEndBuffer As Short
 
 		On Error GoTo ParsePath_Error
@@ -413,46 +413,46 @@ CleanPath_Error:
 
 		For i = lEndBuffer To 0 Step -1
 			If bytData(i) = 92 Then 'Backslash
-				lFirstBackSlash = i
+				lLastBackSlash = i
 				Exit For
 			End If
 		Next i
-		'get position of 1st dot in filename
+		'get position of last dot in filename
 		'   this is the offset of the extension & length of the name
-		For i = lEndBuffer To lFirstBackSlash + 1 Step -1
+		For i = lEndBuffer To lLastBackSlash + 1 Step -1
 			If bytData(i) = 46 Then 'period
-				lFirstDot = i
+				lLastDot = i
 				Exit For
 			End If
 		Next i
 		' If there is no dot after the last backslash, the end of the string is treated as the
 		' dot, so the whole tail becomes the name and the extension comes out empty.
-		If lFirstDot = 0 Then
-			lFirstDot = lEndBuffer + 1
+		If lLastDot = 0 Then
+			lLastDot = lEndBuffer + 1
 		End If
 
 		'get position of 1st backslash
 		For i = 0 To lEndBuffer
 			If bytData(i) = 92 Then
-				lFirstColon = i
+				lFirstBackSlash = i
 				Exit For
 			End If
 		Next i
 
 		'get position of the colon (drive)
-		For i = 0 To lFirstColon
+		For i = 0 To lFirstBackSlash
 			If bytData(i) = 58 Then
-				lFirstBuffer = i
+				lFirstColon = i
 				Exit For
 			End If
 		Next i
 
-		ReDim bytPathBuffer(lFirstBackSlash)
+		ReDim bytPathBuffer(lLastBackSlash)
 		i = 0
 
 		' With no backslash at all, the path buffer stays all zeros and PathName comes back empty.
-		If lFirstBackSlash > 0 Then
-			Do While i <= lFirstBackSlash
+		If lLastBackSlash > 0 Then
+			Do While i <= lLastBackSlash
 				bytPathBuffer(i) = bytData(i)
 				i = i + 1
 			Loop
@@ -460,16 +460,16 @@ CleanPath_Error:
 
 		' The name buffer is one byte longer than the name. The unused bytes stay zero and are cut
 		' off at the first Chr(0) below.
-		ReDim bytName(lFirstDot - lFirstBackSlash)
+		ReDim bytName(lLastDot - lLastBackSlash)
 
-		If lFirstBackSlash > 0 Then
-			i = lFirstBackSlash + 1
+		If lLastBackSlash > 0 Then
+			i = lLastBackSlash + 1
 		Else
 			i = 0
 		End If
 
 		x = 0
-		Do While i < lFirstDot
+		Do While i < lLastDot
 			bytName(x) = bytData(i)
 			i = i + 1
 			x = x + 1
@@ -487,15 +487,15 @@ CleanPath_Error:
 			szFile = Mid(szFile, 1, i - 1)
 		End If
 
-		If lFirstDot > 0 Then
-			' lFirstDot is a zero-based byte index. Adding 1 makes it one-based for Mid, and
+		If lLastDot > 0 Then
+			' lLastDot is a zero-based byte index. Adding 1 makes it one-based for Mid, and
 			' another 1 skips the dot itself.
-			szExt = Mid(szWorking, lFirstDot + 2)
+			szExt = Mid(szWorking, lLastDot + 2)
 		End If
 
 		' A drive letter is reported only when a colon sits before the first backslash at an index
 		' above zero, as in "c:\".
-		If lFirstBuffer > 0 Then
+		If lFirstColon > 0 Then
 			szDrive = Mid(szWorking, 1, 1)
 		End If
 
