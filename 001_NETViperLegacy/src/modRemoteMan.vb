@@ -986,9 +986,9 @@ WriteToActivity_Error:
 		' Any RequestInfo failure leaves history unwritten, with no message.
 		If RequestInfo(CPanel.lPanelTypeID, vInfo) <> 0 Then Exit Sub
 
-		Dim dirInfo As String = System.AppDomain.CurrentDomain.BaseDirectory
-		Dim dlIndex As String = vInfo(4).Substring(0, vInfo(4).IndexOf("."))
-		Dim AssyPath As String = System.IO.Path.Combine(dirInfo, dlIndex + ".dll")
+		Dim sBaseDir As String = System.AppDomain.CurrentDomain.BaseDirectory
+		Dim sAssemblyName As String = vInfo(4).Substring(0, vInfo(4).IndexOf("."))
+		Dim AssyPath As String = System.IO.Path.Combine(sBaseDir, sAssemblyName + ".dll")
 		Dim MyAssy As Reflection.Assembly = Reflection.Assembly.LoadFrom(AssyPath)
 
 		oObj = MyAssy.CreateInstance(vInfo(4), True)
