@@ -1532,18 +1532,18 @@ RequestInfo_Error:
 	Public Sub InitUnattendedMode(ByRef CallbackObj As Object, ByRef LogUnattended As String)
 		Dim Settings As NET_RpsTLB.ICommSettings
 		Dim lReturn As Int32
-		Dim szUnattendedMode As Short
+		Dim iUnattendedMode As Short
 		Dim bError As Boolean
 
 		On Error GoTo InitUnattendedMode_Error
 
-		szUnattendedMode = CShort(ReadFromRegistry(APP_NAME, "Setup", LogUnattended, "-1"))
-		If szUnattendedMode = -1 Then
+		iUnattendedMode = CShort(ReadFromRegistry(APP_NAME, "Setup", LogUnattended, "-1"))
+		If iUnattendedMode = -1 Then
 			WriteToRegistry(APP_NAME, "Setup", LogUnattended, "0")
-			szUnattendedMode = 0
+			iUnattendedMode = 0
 		End If
 
-		If szUnattendedMode <> 1 Then
+		If iUnattendedMode <> 1 Then
 			Exit Sub
 		End If
 
@@ -2048,7 +2048,7 @@ GetSortSetting_Error:
 
 	Public Sub SaveSortSetting(ByVal lKey As Int32, ByVal szPath As String, ByVal szValue As String, ByVal sd As IScreenData, ByVal Col As Short, ByVal Sort As Short)
 		Dim Setting As Object
-		Dim szToSave() As Short
+		Dim iToSave() As Short
 		Dim c As Short
 
 		On Error GoTo SaveSortSetting_Error
@@ -2061,11 +2061,11 @@ GetSortSetting_Error:
 
 			Setting(Col) = Sort
 
-			ReDim szToSave(UBound(Setting))
-			For c = LBound(szToSave) To UBound(szToSave)
-				szToSave(c) = Setting(c)
+			ReDim iToSave(UBound(Setting))
+			For c = LBound(iToSave) To UBound(iToSave)
+				iToSave(c) = Setting(c)
 			Next c
-			Call SaveSettingBufferI(lKey, szPath, szValue, szToSave)
+			Call SaveSettingBufferI(lKey, szPath, szValue, iToSave)
 		End If
 
 
@@ -2107,7 +2107,7 @@ GetWidthSetting_Error:
 
 	Public Sub SaveWidthSetting(ByVal lKey As Int32, ByVal szPath As String, ByVal szValue As String, ByVal sd As IScreenData, ByVal Col As Short, ByVal Width As Int32)
 		Dim Setting As Object
-		Dim szToSave() As Int32
+		Dim lToSave() As Int32
 		Dim c As Short
 
 		On Error GoTo SaveWidthSetting_Error
@@ -2118,12 +2118,12 @@ GetWidthSetting_Error:
 		Setting = GetWidthSetting(lKey, szPath, szValue, sd, -1)
 		If (Col >= LBound(Setting)) And (Col <= UBound(Setting)) Then
 			Setting(Col) = Width
-			ReDim szToSave(UBound(Setting))
-			For c = LBound(szToSave) To UBound(szToSave)
+			ReDim lToSave(UBound(Setting))
+			For c = LBound(lToSave) To UBound(lToSave)
 				'  save just the range of columns
-				szToSave(c) = Setting(c)
+				lToSave(c) = Setting(c)
 			Next c
-			Call SaveSettingBufferL(lKey, szPath, szValue, szToSave)
+			Call SaveSettingBufferL(lKey, szPath, szValue, lToSave)
 		End If
 
 
