@@ -1826,11 +1826,11 @@ IsValidHost_Error:
 	Public Function ReplaceDirWithDots(ByVal Source As String, ByRef Target As String) As Int32
 		Dim szDrive, szPath, szFile As String
 		Dim lPos As Short
-		Dim szTempSource As String
+		Dim szFiller As String
 
 		On Error GoTo ReplaceDirWithDots_Error
 
-		szTempSource = New String(Chr(10), 4)
+		szFiller = New String(Chr(10), 4)
 
 		Target = ""
 
@@ -1839,7 +1839,7 @@ IsValidHost_Error:
 		Do
 			lPos = InStr(Source, "...\")
 			If lPos > 0 Then
-				Mid(Source, lPos, 4) = szTempSource
+				Mid(Source, lPos, 4) = szFiller
 			End If
 		Loop While lPos > 0
 
@@ -2199,16 +2199,16 @@ CreateGUID_Error:
 	End Function
 
 	Public Function GuidString(ByRef pguid As GUID, ByRef szGUID As String) As Int32
-		Dim x As String
+		Dim szBuffer As String
 		Dim hglobal As System.Runtime.InteropServices.GCHandle
 		Dim pstr As System.IntPtr
 
 		On Error GoTo GuidString_Error
 
-		x = New String(Chr(0), 38)
+		szBuffer = New String(Chr(0), 38)
 
 		' Get the string.
-		hglobal = System.Runtime.InteropServices.GCHandle.Alloc(x, System.Runtime.InteropServices.GCHandleType.Pinned)
+		hglobal = System.Runtime.InteropServices.GCHandle.Alloc(szBuffer, System.Runtime.InteropServices.GCHandleType.Pinned)
 
 		' Get the address of the data array.
 		pstr = hglobal.AddrOfPinnedObject()
@@ -2216,7 +2216,7 @@ CreateGUID_Error:
 
 		hglobal.Free()
 
-		szGUID = x
+		szGUID = szBuffer
 
 		GuidString = SUCCESS
 
