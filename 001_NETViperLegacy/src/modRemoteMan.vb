@@ -1099,7 +1099,7 @@ WriteToHistory_Error:
 		gDBVerify = CShort(ReadFromRegistry(APP_NAME, "Setup", "DBVerify", "-1"))
 		If gDBVerify = -1 Then
 			WriteToRegistry(APP_NAME, "Setup", "DBVerify", "1") 'Defaults to YES
-			gDBVerify = CShort("1")
+			gDBVerify = 1
 		End If
 
 		gAppPath = ReadFromRegistry(APP_NAME, "Setup", "RPSPath", "")
@@ -1984,7 +1984,6 @@ ComputerName_Error:
 	''' becomes "it''s".
 	''' </summary>
 	Public Function SQL_String(ByVal szVal As String) As String
-		Dim szTmp As String
 		Dim i As Short
 
 		On Error GoTo SQL_String_Error
@@ -1992,8 +1991,7 @@ ComputerName_Error:
 		SQL_String = szVal
 		i = InStr(szVal, "'")
 		Do While i > 0
-			szTmp = Mid(szVal, 1, i) & Mid(szVal, i)
-			szVal = szTmp
+			szVal = Mid(szVal, 1, i) & Mid(szVal, i)
 			' The search resumes two places on, past both quotes of the pair just made, so the
 			' inserted quote is never doubled again.
 			i = InStr(i + 2, szVal, "'")
@@ -2173,9 +2171,6 @@ ColumnWidth_Error:
 	''' message box.
 	''' </summary>
 	Public Function GetGUID(ByRef szNewGUID As String) As Int32
-		Dim pGuid As GUID
-
-		pGuid.Initialize()
 
 
 		On Error GoTo CreateGUID_Error
