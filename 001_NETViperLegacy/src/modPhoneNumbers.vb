@@ -18,7 +18,7 @@ Module modPhoneNumbers
     Dim retc As Short
     Dim index As Short
     Dim x As Short
-    Dim str As Short
+    Dim iItem As Short
     Dim J As Short
     ' Returns 0 unless an error is raised; the status in retc never changes the result. A panel
     ' type not listed below leaves vPhone as it was and still returns 0.
@@ -35,8 +35,8 @@ Module modPhoneNumbers
         '- 4 phone numbers
         ReDim vPhone(3)
         ' ReDim vPhone(3) gives four slots, one for each of parameters 25 to 28.
-        For str = 25 To 28
-          retc = objPif.GetParam(2, 0, str, dbstrPhone)
+        For iItem = 25 To 28
+          retc = objPif.GetParam(2, 0, iItem, dbstrPhone)
           dbstrPhone = Replace(dbstrPhone, "A", "#")
           dbstrPhone = Replace(dbstrPhone, "B", "*")
           dbstrPhone = Replace(dbstrPhone, "C", "c")
@@ -46,10 +46,10 @@ Module modPhoneNumbers
         Next
       Case modPanelTypes.ePanelType.pnl7024, modPanelTypes.ePanelType.pnl9400
         ReDim vPhone(1)
-        For str = 3 To 4
+        For iItem = 3 To 4
           ' The same letter codes mean different dial characters in each panel family, so the
           ' mappings cannot be shared. Here "A" becomes "?", not "#".
-          retc = objPif.GetParam(17, 0, str, dbstrPhone)
+          retc = objPif.GetParam(17, 0, iItem, dbstrPhone)
           dbstrPhone = Replace(dbstrPhone, "A", "?")
           dbstrPhone = Replace(dbstrPhone, "B", "*")
           dbstrPhone = Replace(dbstrPhone, "C", "#")
@@ -71,8 +71,8 @@ Module modPhoneNumbers
         '-
         ReDim vPhone(3)
         For x = 0 To 1
-          For str = 1 To 2
-            retc = objPif.GetParam(0, x, str, dbstrPhone)
+          For iItem = 1 To 2
+            retc = objPif.GetParam(0, x, iItem, dbstrPhone)
             dbstrPhone = Replace(dbstrPhone, "B", "*")
             dbstrPhone = Replace(dbstrPhone, "C", "#")
             dbstrPhone = Replace(dbstrPhone, "D", "P")
@@ -113,8 +113,8 @@ Module modPhoneNumbers
         ReDim vPhone(3)
         ' These panels use the same letter mapping as the 9412 group, but read parameters 23 to
         ' 26.
-        For str = 23 To 26
-          retc = objPif.GetParam(2, 0, str, dbstrPhone)
+        For iItem = 23 To 26
+          retc = objPif.GetParam(2, 0, iItem, dbstrPhone)
           dbstrPhone = Replace(dbstrPhone, "A", "#")
           dbstrPhone = Replace(dbstrPhone, "B", "*")
           dbstrPhone = Replace(dbstrPhone, "C", "c")
@@ -124,8 +124,8 @@ Module modPhoneNumbers
         Next
       Case modPanelTypes.ePanelType.pnl7400
         ReDim vPhone(1)
-        For str = 29 To 30
-          retc = objPif.GetParam(14, 0, str, dbstrPhone)
+        For iItem = 29 To 30
+          retc = objPif.GetParam(14, 0, iItem, dbstrPhone)
           dbstrPhone = Replace(dbstrPhone, "B", "*")
           dbstrPhone = Replace(dbstrPhone, "C", "#")
           dbstrPhone = Replace(dbstrPhone, "D", "d")
@@ -135,8 +135,8 @@ Module modPhoneNumbers
         Next
       Case modPanelTypes.ePanelType.pnl2212, modPanelTypes.ePanelType.pnl2012
         ReDim vPhone(1)
-        For str = 1 To 2
-          retc = objPif.GetParam(1, 0, str, dbstrPhone)
+        For iItem = 1 To 2
+          retc = objPif.GetParam(1, 0, iItem, dbstrPhone)
           dbstrPhone = Replace(dbstrPhone, "A", "#")
           dbstrPhone = Replace(dbstrPhone, "B", "*")
           dbstrPhone = Replace(dbstrPhone, "C", "c")
@@ -158,8 +158,8 @@ Module modPhoneNumbers
         Next
       Case modPanelTypes.ePanelType.pnlFPD_7024
         ReDim vPhone(1)
-        For str = 3 To 4
-          retc = objPif.GetParam(16, 0, str, dbstrPhone)
+        For iItem = 3 To 4
+          retc = objPif.GetParam(16, 0, iItem, dbstrPhone)
           dbstrPhone = Replace(dbstrPhone, "B", "*")
           dbstrPhone = Replace(dbstrPhone, "C", "#")
           dbstrPhone = Replace(dbstrPhone, "D", "/")
@@ -169,8 +169,8 @@ Module modPhoneNumbers
         Next
       Case modPanelTypes.ePanelType.pnlEz200, modPanelTypes.ePanelType.pnlEz300
         ReDim vPhone(3)
-        For str = 6 To 9
-          retc = objPif.GetParam(2, 0, str, dbstrPhone)
+        For iItem = 6 To 9
+          retc = objPif.GetParam(2, 0, iItem, dbstrPhone)
           dbstrPhone = Replace(dbstrPhone, "B", "*")
           dbstrPhone = Replace(dbstrPhone, "C", "#")
           dbstrPhone = Replace(dbstrPhone, "D", "/")
