@@ -403,7 +403,7 @@ CleanPath_Error:
 		Dim bytPathBuffer() As Byte
 		Dim szFile, szPath, szExt, szDrive As String
 		Dim i, x As Short
-		Dim lFirstBuffer, lFirstDot, lFirstBackSlash, lFirstColon As Short
+		Dim lFirstColon, lLastDot, lLastBackSlash, lFirstBackSlash As Short
 		Dim lEndBuffer As Short
 
 		On Error GoTo ParsePath_Error
@@ -413,46 +413,46 @@ CleanPath_Error:
 
 		For i = lEndBuffer To 0 Step -1
 			If bytData(i) = 92 Then 'Backslash
-				lFirstBackSlash = i
+				lLastBackSlash = i
 				Exit For
 			End If
 		Next i
-		'get position of 1st dot in filename
+		'get position of last dot in filename
 		'   this is the offset of the extension & length of the name
-		For i = lEndBuffer To lFirstBackSlash + 1 Step -1
+		For i = lEndBuffer To lLastBackSlash + 1 Step -1
 			If bytData(i) = 46 Then 'period
-				lFirstDot = i
+				lLastDot = i
 				Exit For
 			End If
 		Next i
 		' If there is no dot after the last backslash, the end of the string is treated as the
 		' dot, so the whole tail becomes the name and the extension comes out empty.
-		If lFirstDot = 0 Then
-			lFirstDot = lEndBuffer + 1
+		If lLastDot = 0 Then
+			lLastDot = lEndBuffer + 1
 		End If
 
 		'get position of 1st backslash
 		For i = 0 To lEndBuffer
 			If bytData(i) = 92 Then
-				lFirstColon = i
+				lFirstBackSlash = i
 				Exit For
 			End If
 		Next i
 
 		'get position of the colon (drive)
-		For i = 0 To lFirstColon
+		For i = 0 To lFirstBackSlash
 			If bytData(i) = 58 Then
-				lFirstBuffer = i
+				lFirstColon = i
 				Exit For
 			End If
 		Next i
 
-		ReDim bytPathBuffer(lFirstBackSlash)
+		ReDim bytPathBuffer(lLastBackSlash)
 		i = 0
 
 		' With no backslash at all, the path buffer stays all zeros and PathName comes back empty.
-		If lFirstBackSlash > 0 Then
-			Do While i <= lFirstBackSlash
+		If lLastBackSlash > 0 Then
+			Do While i <= lLastBackSlash
 				bytPathBuffer(i) = bytData(i)
 				i = i + 1
 			Loop
@@ -460,16 +460,16 @@ CleanPath_Error:
 
 		' The name buffer is one byte longer than the name. The unused bytes stay zero and are cut
 		' off at the first Chr(0) below.
-		ReDim bytName(lFirstDot - lFirstBackSlash)
+		ReDim bytName(lLastDot - lLastBackSlash)
 
-		If lFirstBackSlash > 0 Then
-			i = lFirstBackSlash + 1
+		If lLastBackSlash > 0 Then
+			i = lLastBackSlash + 1
 		Else
 			i = 0
 		End If
 
 		x = 0
-		Do While i < lFirstDot
+		Do While i < lLastDot
 			bytName(x) = bytData(i)
 			i = i + 1
 			x = x + 1
@@ -487,15 +487,15 @@ CleanPath_Error:
 			szFile = Mid(szFile, 1, i - 1)
 		End If
 
-		If lFirstDot > 0 Then
-			' lFirstDot is a zero-based byte index. Adding 1 makes it one-based for Mid, and
+		If lLastDot > 0 Then
+			' lLastDot is a zero-based byte index. Adding 1 makes it one-based for Mid, and
 			' another 1 skips the dot itself.
-			szExt = Mid(szWorking, lFirstDot + 2)
+			szExt = Mid(szWorking, lLastDot + 2)
 		End If
 
 		' A drive letter is reported only when a colon sits before the first backslash at an index
 		' above zero, as in "c:\".
-		If lFirstBuffer > 0 Then
+		If lFirstColon > 0 Then
 			szDrive = Mid(szWorking, 1, 1)
 		End If
 
@@ -780,7 +780,7 @@ FieldCount_Error:
 		ReDim gFeatures(eSecurityFeatureID.secDiagnostics)
 		lReturn = OpenSecureDB(TBL_SECURITYLIST, db, True)
 		If lReturn Then Err.Raise(lReturn)
-		lReturn = modDbObj.gDbObj.CreateDynaWise(db, rs, TBL_SECURITYLIST, 2, TBL_SECURITYLIST, 4)
+		lReturn = modDbObj.gDbObj.CreateDynaWise(db, rs, TBL_SECURITYLIST, DAO.RecordsetTypeEnum.dbOpenDynaset, TBL_SECURITYLIST, DAO.RecordsetOptionEnum.dbReadOnly)
 		If lReturn Then Err.Raise(-2147218902)
 		For i = 1 To UBound(gFeatures)
 			rs.FindFirst("[FeatureID] = " & i)
@@ -813,7 +813,7 @@ LoadFeatures_Error:
 			Err.Raise(lReturn)
 		End If
 
-		lReturn = modDbObj.gDbObj.CreateDynaWise(objUser, rstuser, TBL_SECURITY, 2, TBL_SECURITY, 4)
+		lReturn = modDbObj.gDbObj.CreateDynaWise(objUser, rstuser, TBL_SECURITY, DAO.RecordsetTypeEnum.dbOpenDynaset, TBL_SECURITY, DAO.RecordsetOptionEnum.dbReadOnly)
 		If lReturn Then
 			Err.Raise(-2147218902)
 		End If
@@ -986,9 +986,9 @@ WriteToActivity_Error:
 		' Any RequestInfo failure leaves history unwritten, with no message.
 		If RequestInfo(CPanel.lPanelTypeID, vInfo) <> 0 Then Exit Sub
 
-		Dim dirInfo As String = System.AppDomain.CurrentDomain.BaseDirectory
-		Dim dlIndex As String = vInfo(4).Substring(0, vInfo(4).IndexOf("."))
-		Dim AssyPath As String = System.IO.Path.Combine(dirInfo, dlIndex + ".dll")
+		Dim sBaseDir As String = System.AppDomain.CurrentDomain.BaseDirectory
+		Dim sAssemblyName As String = vInfo(4).Substring(0, vInfo(4).IndexOf("."))
+		Dim AssyPath As String = System.IO.Path.Combine(sBaseDir, sAssemblyName + ".dll")
 		Dim MyAssy As Reflection.Assembly = Reflection.Assembly.LoadFrom(AssyPath)
 
 		oObj = MyAssy.CreateInstance(vInfo(4), True)
@@ -1099,7 +1099,7 @@ WriteToHistory_Error:
 		gDBVerify = CShort(ReadFromRegistry(APP_NAME, "Setup", "DBVerify", "-1"))
 		If gDBVerify = -1 Then
 			WriteToRegistry(APP_NAME, "Setup", "DBVerify", "1") 'Defaults to YES
-			gDBVerify = CShort("1")
+			gDBVerify = 1
 		End If
 
 		gAppPath = ReadFromRegistry(APP_NAME, "Setup", "RPSPath", "")
@@ -1237,7 +1237,7 @@ CenterForm_Error:
 		' into an equality test.
 		If InStr(1, szPanelName, "|") Then
 			SQL = "SELECT Name FROM Panel WHERE Category = 'U'"
-			lReturn = modDbObj.gDbObj.CreateDynaWise(objpnl, rstpnl, SQL, 2, TBL_PANEL, 4)
+			lReturn = modDbObj.gDbObj.CreateDynaWise(objpnl, rstpnl, SQL, DAO.RecordsetTypeEnum.dbOpenDynaset, TBL_PANEL, DAO.RecordsetOptionEnum.dbReadOnly)
 			If lReturn Then
 				Err.Raise(-2147218902)
 			End If
@@ -1254,7 +1254,7 @@ CenterForm_Error:
 			End If
 		Else
 			SQL = "SELECT Name FROM Panel WHERE Category = 'U' and Name = '" & SQL_String(szPanelName) & "'"
-			lReturn = modDbObj.gDbObj.CreateDynaWise(objpnl, rstpnl, SQL, 2, TBL_PANEL, 4)
+			lReturn = modDbObj.gDbObj.CreateDynaWise(objpnl, rstpnl, SQL, DAO.RecordsetTypeEnum.dbOpenDynaset, TBL_PANEL, DAO.RecordsetOptionEnum.dbReadOnly)
 			If lReturn Then
 				Err.Raise(-2147218902)
 			End If
@@ -1308,7 +1308,7 @@ ChkForDuplicatePnlNames_Error:
 		' code.
 		If InStr(1, szTemplateName, "|") Then
 			SQL = "SELECT Name FROM Panel WHERE Category = 'T'"
-			lReturn = modDbObj.gDbObj.CreateDynaWise(objpnl, rstpnl, SQL, 2, TBL_PANEL, 4)
+			lReturn = modDbObj.gDbObj.CreateDynaWise(objpnl, rstpnl, SQL, DAO.RecordsetTypeEnum.dbOpenDynaset, TBL_PANEL, DAO.RecordsetOptionEnum.dbReadOnly)
 			If lReturn Then
 				Err.Raise(-2147218902)
 			End If
@@ -1323,7 +1323,7 @@ ChkForDuplicatePnlNames_Error:
 			End If
 		Else
 			SQL = "SELECT Name FROM Panel WHERE Category = 'T' and Name = '" & SQL_String(szTemplateName) & "'"
-			lReturn = modDbObj.gDbObj.CreateDynaWise(objpnl, rstpnl, SQL, 2, TBL_PANEL, 4)
+			lReturn = modDbObj.gDbObj.CreateDynaWise(objpnl, rstpnl, SQL, DAO.RecordsetTypeEnum.dbOpenDynaset, TBL_PANEL, DAO.RecordsetOptionEnum.dbReadOnly)
 			If lReturn Then
 				Err.Raise(-2147218902)
 			End If
@@ -1377,7 +1377,7 @@ ChkForDuplicateTempNames_Error:
 		' Same split again, over TimeWindows, which is not filtered by category.
 		If InStr(1, szWindowName, "|") Then
 			SQL = "SELECT Name FROM TimeWindows"
-			lReturn = modDbObj.gDbObj.CreateDynaWise(objWin, rstWin, SQL, 2, TBL_TIMEWINDOWS, 4)
+			lReturn = modDbObj.gDbObj.CreateDynaWise(objWin, rstWin, SQL, DAO.RecordsetTypeEnum.dbOpenDynaset, TBL_TIMEWINDOWS, DAO.RecordsetOptionEnum.dbReadOnly)
 			If lReturn Then
 				Err.Raise(-2147218902)
 			End If
@@ -1392,7 +1392,7 @@ ChkForDuplicateTempNames_Error:
 			End If
 		Else
 			SQL = "SELECT Name FROM TimeWindows WHERE Name = '" & SQL_String(szWindowName) & "'"
-			lReturn = modDbObj.gDbObj.CreateDynaWise(objWin, rstWin, SQL, 2, TBL_TIMEWINDOWS, 4)
+			lReturn = modDbObj.gDbObj.CreateDynaWise(objWin, rstWin, SQL, DAO.RecordsetTypeEnum.dbOpenDynaset, TBL_TIMEWINDOWS, DAO.RecordsetOptionEnum.dbReadOnly)
 			If lReturn Then
 				Err.Raise(-2147218902)
 			End If
@@ -1445,7 +1445,7 @@ ChkForDuplicateWindowNames_Error:
 
 		' Operator names are always compared in code, case-insensitively, against every row.
 		SQL = "SELECT UserName FROM Operator"
-		lReturn = modDbObj.gDbObj.CreateDynaWise(objOp, rstOp, SQL, 2, TBL_OPERATOR, 4)
+		lReturn = modDbObj.gDbObj.CreateDynaWise(objOp, rstOp, SQL, DAO.RecordsetTypeEnum.dbOpenDynaset, TBL_OPERATOR, DAO.RecordsetOptionEnum.dbReadOnly)
 		If lReturn Then
 			Err.Raise(-2147218902)
 		End If
@@ -1532,18 +1532,18 @@ RequestInfo_Error:
 	Public Sub InitUnattendedMode(ByRef CallbackObj As Object, ByRef LogUnattended As String)
 		Dim Settings As NET_RpsTLB.ICommSettings
 		Dim lReturn As Int32
-		Dim szUnattendedMode As Short
+		Dim iUnattendedMode As Short
 		Dim bError As Boolean
 
 		On Error GoTo InitUnattendedMode_Error
 
-		szUnattendedMode = CShort(ReadFromRegistry(APP_NAME, "Setup", LogUnattended, "-1"))
-		If szUnattendedMode = -1 Then
+		iUnattendedMode = CShort(ReadFromRegistry(APP_NAME, "Setup", LogUnattended, "-1"))
+		If iUnattendedMode = -1 Then
 			WriteToRegistry(APP_NAME, "Setup", LogUnattended, "0")
-			szUnattendedMode = 0
+			iUnattendedMode = 0
 		End If
 
-		If szUnattendedMode <> 1 Then
+		If iUnattendedMode <> 1 Then
 			Exit Sub
 		End If
 
@@ -1826,11 +1826,11 @@ IsValidHost_Error:
 	Public Function ReplaceDirWithDots(ByVal Source As String, ByRef Target As String) As Int32
 		Dim szDrive, szPath, szFile As String
 		Dim lPos As Short
-		Dim szTempSource As String
+		Dim szFiller As String
 
 		On Error GoTo ReplaceDirWithDots_Error
 
-		szTempSource = New String(Chr(10), 4)
+		szFiller = New String(Chr(10), 4)
 
 		Target = ""
 
@@ -1839,7 +1839,7 @@ IsValidHost_Error:
 		Do
 			lPos = InStr(Source, "...\")
 			If lPos > 0 Then
-				Mid(Source, lPos, 4) = szTempSource
+				Mid(Source, lPos, 4) = szFiller
 			End If
 		Loop While lPos > 0
 
@@ -1984,7 +1984,6 @@ ComputerName_Error:
 	''' becomes "it''s".
 	''' </summary>
 	Public Function SQL_String(ByVal szVal As String) As String
-		Dim szTmp As String
 		Dim i As Short
 
 		On Error GoTo SQL_String_Error
@@ -1992,8 +1991,7 @@ ComputerName_Error:
 		SQL_String = szVal
 		i = InStr(szVal, "'")
 		Do While i > 0
-			szTmp = Mid(szVal, 1, i) & Mid(szVal, i)
-			szVal = szTmp
+			szVal = Mid(szVal, 1, i) & Mid(szVal, i)
 			' The search resumes two places on, past both quotes of the pair just made, so the
 			' inserted quote is never doubled again.
 			i = InStr(i + 2, szVal, "'")
@@ -2048,7 +2046,7 @@ GetSortSetting_Error:
 
 	Public Sub SaveSortSetting(ByVal lKey As Int32, ByVal szPath As String, ByVal szValue As String, ByVal sd As IScreenData, ByVal Col As Short, ByVal Sort As Short)
 		Dim Setting As Object
-		Dim szToSave() As Short
+		Dim iToSave() As Short
 		Dim c As Short
 
 		On Error GoTo SaveSortSetting_Error
@@ -2061,11 +2059,11 @@ GetSortSetting_Error:
 
 			Setting(Col) = Sort
 
-			ReDim szToSave(UBound(Setting))
-			For c = LBound(szToSave) To UBound(szToSave)
-				szToSave(c) = Setting(c)
+			ReDim iToSave(UBound(Setting))
+			For c = LBound(iToSave) To UBound(iToSave)
+				iToSave(c) = Setting(c)
 			Next c
-			Call SaveSettingBufferI(lKey, szPath, szValue, szToSave)
+			Call SaveSettingBufferI(lKey, szPath, szValue, iToSave)
 		End If
 
 
@@ -2107,7 +2105,7 @@ GetWidthSetting_Error:
 
 	Public Sub SaveWidthSetting(ByVal lKey As Int32, ByVal szPath As String, ByVal szValue As String, ByVal sd As IScreenData, ByVal Col As Short, ByVal Width As Int32)
 		Dim Setting As Object
-		Dim szToSave() As Int32
+		Dim lToSave() As Int32
 		Dim c As Short
 
 		On Error GoTo SaveWidthSetting_Error
@@ -2118,12 +2116,12 @@ GetWidthSetting_Error:
 		Setting = GetWidthSetting(lKey, szPath, szValue, sd, -1)
 		If (Col >= LBound(Setting)) And (Col <= UBound(Setting)) Then
 			Setting(Col) = Width
-			ReDim szToSave(UBound(Setting))
-			For c = LBound(szToSave) To UBound(szToSave)
+			ReDim lToSave(UBound(Setting))
+			For c = LBound(lToSave) To UBound(lToSave)
 				'  save just the range of columns
-				szToSave(c) = Setting(c)
+				lToSave(c) = Setting(c)
 			Next c
-			Call SaveSettingBufferL(lKey, szPath, szValue, szToSave)
+			Call SaveSettingBufferL(lKey, szPath, szValue, lToSave)
 		End If
 
 
@@ -2173,9 +2171,6 @@ ColumnWidth_Error:
 	''' message box.
 	''' </summary>
 	Public Function GetGUID(ByRef szNewGUID As String) As Int32
-		Dim pGuid As GUID
-
-		pGuid.Initialize()
 
 
 		On Error GoTo CreateGUID_Error
@@ -2199,16 +2194,16 @@ CreateGUID_Error:
 	End Function
 
 	Public Function GuidString(ByRef pguid As GUID, ByRef szGUID As String) As Int32
-		Dim x As String
+		Dim szBuffer As String
 		Dim hglobal As System.Runtime.InteropServices.GCHandle
 		Dim pstr As System.IntPtr
 
 		On Error GoTo GuidString_Error
 
-		x = New String(Chr(0), 38)
+		szBuffer = New String(Chr(0), 38)
 
 		' Get the string.
-		hglobal = System.Runtime.InteropServices.GCHandle.Alloc(x, System.Runtime.InteropServices.GCHandleType.Pinned)
+		hglobal = System.Runtime.InteropServices.GCHandle.Alloc(szBuffer, System.Runtime.InteropServices.GCHandleType.Pinned)
 
 		' Get the address of the data array.
 		pstr = hglobal.AddrOfPinnedObject()
@@ -2216,7 +2211,7 @@ CreateGUID_Error:
 
 		hglobal.Free()
 
-		szGUID = x
+		szGUID = szBuffer
 
 		GuidString = SUCCESS
 
