@@ -7,8 +7,6 @@ Imports VB6 = Microsoft.VisualBasic.Compatibility.VB6
 Partial Friend Class frmPanelView
 	Inherits System.Windows.Forms.Form
 	
-	Private d As Integer
-	
 	Private Sub chkPivot_CheckStateChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles chkPivot.CheckStateChanged
 		On Error GoTo ERROR_HANDLER
 		
