@@ -68,7 +68,6 @@ ErrHandler:
 
         On Error GoTo ErrHandler
 
-        Dim objAcctID As New clsAcctNumbers
         Dim lErr As Integer
         Dim strPanelSerialNum As String
         Dim sGuid As String
@@ -127,7 +126,6 @@ Exit_Routine:
 
         On Error Resume Next
 
-        objAcctID = Nothing
         rsRecordSet.Close()
         dbMain.Close()
         rsRecordSet = Nothing

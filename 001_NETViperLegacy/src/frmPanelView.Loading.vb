@@ -15,7 +15,6 @@ Partial Friend Class frmPanelView
         On Error GoTo ErrorHandler
 
         Dim ObjProgress As System.Windows.Forms.Form
-        Dim frmTemp As System.Windows.Forms.Form
         Dim rc As Integer
         Dim ProgBar As System.Windows.Forms.ProgressBar
         Dim PPage As PEGDLL.clsPropertyPage
@@ -70,7 +69,6 @@ ErrorExit:
 
         ObjProgress.Close()
         ObjProgress = Nothing
-        frmTemp = Nothing
         ProgBar = Nothing
         PPage = Nothing
         Cursor = System.Windows.Forms.Cursors.Default

@@ -135,7 +135,6 @@ listSpeedIndex_Error:
 	End Sub
 	
 	Private Sub TreeView1_NodeClick(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.TreeViewEventArgs)
-		Dim lSpeed As Short
 		Dim oNode As System.Windows.Forms.TreeNode
 		Dim lListIndex As Short
 		Dim bFound As Boolean
