@@ -183,7 +183,6 @@ ErrHandler:
 
 
         Dim YStart As Short
-        Dim sText As String
         Dim sTemp As String
 
 
@@ -195,8 +194,7 @@ ErrHandler:
             YStart = InStr(sTemp, "%" & VariableName & "%")
             If YStart > 0 Then
                 ' The extra 2 skips the two percent signs around the name.
-                sText = Mid(sTemp, 1, YStart - 1) & VariableValue & Mid(sTemp, YStart + Len(VariableName) + 2)
-                sTemp = sText
+                sTemp = Mid(sTemp, 1, YStart - 1) & VariableValue & Mid(sTemp, YStart + Len(VariableName) + 2)
             End If
         Loop While YStart > 0
 
@@ -260,7 +258,6 @@ ErrHandler:
 
 
         Dim nPos As Short
-        Dim sTemp As String
 
         SQL_String = szVal
 
@@ -269,8 +266,7 @@ ErrHandler:
         While nPos > 0
             ' Both Mid calls include the quote at nPos, so it is doubled, e.g. O'Brien becomes
             ' O''Brien. An empty or quote-free value comes back unchanged.
-            sTemp = Mid(szVal, 1, nPos) & Mid(szVal, nPos)
-            szVal = sTemp
+            szVal = Mid(szVal, 1, nPos) & Mid(szVal, nPos)
             ' Searching resumes two places on, after both quotes, so a doubled quote is not
             ' matched again.
             nPos = InStr(nPos + 2, szVal, "'")

@@ -199,9 +199,7 @@ ErrHandler:
             TreeNodeList.Clear()
             RecurseTreeNodes(TreeView1.SelectedNode.Nodes)
 
-            Dim lNodeCount As Integer
-            lNodeCount = TreeNodeList.Count - 1
-            For i = 0 To lNodeCount
+            For i = 0 To TreeNodeList.Count - 1
                 szPageID = fieldx(TreeNodeList.Item(i).Tag, 2, ";")
 
                 If szPageID <> "0" Then
