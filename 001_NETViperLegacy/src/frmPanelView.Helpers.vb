@@ -15,7 +15,7 @@ Partial Friend Class frmPanelView
 
         On Error GoTo ErrHandler
 
-        SetPropertyPage(FieldX(eventArgs.button.Tag, 2, ";"), -1, False)
+        SetPropertyPage(FieldX(eventArgs.button.Tag, eProperty.PropertyPage, ";"), -1, False)
 
 Exit_Routine:
         On Error Resume Next

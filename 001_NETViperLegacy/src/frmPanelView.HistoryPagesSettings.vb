@@ -200,7 +200,7 @@ ErrHandler:
             RecurseTreeNodes(TreeView1.SelectedNode.Nodes)
 
             For i = 0 To TreeNodeList.Count - 1
-                szPageID = fieldx(TreeNodeList.Item(i).Tag, 2, ";")
+                szPageID = fieldx(TreeNodeList.Item(i).Tag, eProperty.PropertyPage, ";")
 
                 If szPageID <> "0" Then
                     FirstDisplayNode = TreeNodeList.Item(i)
@@ -234,7 +234,7 @@ ErrHandler:
             If TreeView1.SelectedNode Is Nothing Then
                 bNeedsUpdate = True
             Else
-                If fieldx(TreeView1.SelectedNode.Tag, 2, ";") <> szPageID Then
+                If fieldx(TreeView1.SelectedNode.Tag, eProperty.PropertyPage, ";") <> szPageID Then
                     bNeedsUpdate = True
                 Else
                     bNeedsUpdate = False
@@ -243,7 +243,7 @@ ErrHandler:
 
             If bNeedsUpdate Then
                 For Each tmpNode In TreeView1.Nodes
-                    If fieldx(tmpNode.Tag, 2, ";") = szPageID Then
+                    If fieldx(tmpNode.Tag, eProperty.PropertyPage, ";") = szPageID Then
                         TreeView1.SelectedNode = tmpNode
                         Exit For
                     End If

@@ -270,7 +270,7 @@ ErrorHandler:
 
         If Not aNode Is Nothing Then
             Do
-                strLoc = fieldx(aNode.Tag, 2, ";")
+                strLoc = fieldx(aNode.Tag, eProperty.PropertyPage, ";")
                 If strLoc <> "0" Then
                     Tag_Renamed = strLoc
                     GetNodeIndex = aNode.Index
@@ -439,7 +439,7 @@ ErrorHandler:
                 TreeView1_NodeClick(TreeView1, New TreeViewEventArgs(N))
                 m_bAllowPPSet = True
 
-                SetPropertyPage(fieldx(N.Tag, 2, ";"), nIndex, False)
+                SetPropertyPage(fieldx(N.Tag, eProperty.PropertyPage, ";"), nIndex, False)
             End If
         End If
 

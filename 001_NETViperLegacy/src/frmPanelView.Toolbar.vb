@@ -54,7 +54,7 @@ Partial Friend Class frmPanelView
 				If mbChangeNode = False Then
 					' The page argument comes from the node's Tag, so every selectable node needs
 					' a Tag in the ';'-delimited form fieldx reads.
-					SetPropertyPage(fieldx(NewNode.Tag, 2, ";"), -1, False)
+					SetPropertyPage(fieldx(NewNode.Tag, eProperty.PropertyPage, ";"), -1, False)
 				End If
 			End If
 

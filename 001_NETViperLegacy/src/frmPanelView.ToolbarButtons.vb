@@ -343,7 +343,7 @@ PROC_ERR:
 
                 ' The page key is field 2 of the node's semicolon-separated Tag. The history index
                 ' is passed as the page's new position.
-                SetPropertyPage(fieldx(CStr(node.Tag), 2, ";"), iPageIndex, False)
+                SetPropertyPage(fieldx(CStr(node.Tag), eProperty.PropertyPage, ";"), iPageIndex, False)
 
             End If
         End If
