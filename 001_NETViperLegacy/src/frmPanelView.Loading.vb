@@ -102,12 +102,12 @@ ErrorHandler:
         rc = RequestInfo(pt, ac)
         Select Case currButton
 
-            Case 2S      '   Update parameters
+            Case btnCheck      '   Update parameters
                 ' Index 5 of the feature list gates button 2, and index 6 gates buttons 7 and 8. A
                 ' nonzero rc always denies these buttons.
                 bAllowed = (rc = 0) And ac(5)
 
-            Case 7S, 8S   '   Get history & extract history
+            Case btnHistory, btnGetHistory   '   Get history & extract history
                 bAllowed = (rc = 0) And ac(6)
 
             Case Else   '   default all other buttons
@@ -147,7 +147,7 @@ ErrorHandler:
         Select Case NewState
 
             Case eCommStates.csCONNECTING
-                btnMask = New Object() {2S, 3S, 4S, btnAL, 13S}
+                btnMask = New Object() {btnCheck, btnCompare, btnFindReplace, btnAL, btnAccountNotes}
 
                 Select Case mComState
                     ' Connecting from the disconnected state shows no message. A repeated connect,
@@ -162,11 +162,11 @@ ErrorHandler:
 
             Case eCommStates.csCONNECTED
 
-                btnMask = New Object() {2S, 3S, 4S, btnAL, 6S, 7S, 8S, 9S, 10S, 13S}
+                btnMask = New Object() {btnCheck, btnCompare, btnFindReplace, btnAL, btnSendReceive, btnHistory, btnGetHistory, btnDiagnostics, btnDisconnect, btnAccountNotes}
 
             Case eCommStates.csDISCONNECTED
 
-                btnMask = New Object() {2S, 3S, 4S, btnAL, 5S, 7S, 13S}
+                btnMask = New Object() {btnCheck, btnCompare, btnFindReplace, btnAL, btnCall, btnHistory, btnAccountNotes}
                 ' With no call up, the unattended listener (when the registry turns it on) has the modem.
                 If gUnattended Is Nothing Then InitUnattendedMode(Me, "UnattendedMode")
 
@@ -176,7 +176,7 @@ ErrorHandler:
 
             Case eCommStates.csLOCALCONNECTED
 
-                btnMask = New Object() {2S, 3S, 4S, btnAL, 10S, 7S, 13S}
+                btnMask = New Object() {btnCheck, btnCompare, btnFindReplace, btnAL, btnDisconnect, btnHistory, btnAccountNotes}
 
         End Select
 
@@ -388,43 +388,43 @@ ErrorHandler:
                 nIndex = m_PageHistory.PageIndex + 1
 
             Case "BtnCheck"
-                ButtonClick(2)
+                ButtonClick(eToolbarButtons.tbCheck)
 
             Case "BtnCompare"
-                ButtonClick(3)
+                ButtonClick(eToolbarButtons.tbCompare)
 
             Case "BtnFind"
-                ButtonClick(4)
+                ButtonClick(eToolbarButtons.tbFind)
 
             Case "BtnConnect"
-                ButtonClick(5)
+                ButtonClick(eToolbarButtons.tbConnect)
 
             Case "BtnSend"
-                ButtonClick(6)
+                ButtonClick(eToolbarButtons.tbSend)
 
             Case "BtnViewHistory"
-                ButtonClick(7)
+                ButtonClick(eToolbarButtons.tbViewHistory)
 
             Case "BtnGetHistory"
-                ButtonClick(8)
+                ButtonClick(eToolbarButtons.tbGetHistory)
 
             Case "BtnDiag"
-                ButtonClick(9)
+                ButtonClick(eToolbarButtons.tbDiag)
 
             Case "BtnStop"
-                ButtonClick(10)
+                ButtonClick(eToolbarButtons.tbStop)
 
             Case "BtnSecurity"
                 ' The caption tells which of the two security actions the button currently stands
                 ' for.
                 If eventArgs.button.Caption = GetMultiString(158) Then
-                    ButtonClick(11)
+                    ButtonClick(eToolbarButtons.tbSecurity)
                 Else
-                    ButtonClick(12)
+                    ButtonClick(eToolbarButtons.tbSoftware)
                 End If
 
             Case "BtnAccountNotes"
-                ButtonClick(13)
+                ButtonClick(eToolbarButtons.tbAccountNotes)
 
         End Select
 

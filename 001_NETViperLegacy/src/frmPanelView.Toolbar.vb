@@ -297,34 +297,34 @@ ErrorHandler:
 			On Error GoTo ErrorHandler
 			' **PURPOSE: Returns the current state of a given cool button
 			Select Case BtnNo
-				Case 0
+				Case eToolbarButtons.tbBack
 					EnabledToolbarButton = obtnBack.Enabled
-				Case 1
+				Case eToolbarButtons.tbForward
 					EnabledToolbarButton = obtnForward.Enabled
-				Case 2
+				Case eToolbarButtons.tbCheck
 					EnabledToolbarButton = obtnCheck.Enabled
-				Case 3
+				Case eToolbarButtons.tbCompare
 					EnabledToolbarButton = obtnCompare.Enabled
-				Case 4
+				Case eToolbarButtons.tbFind
 					EnabledToolbarButton = obtnFindReplace.Enabled
-				Case 5
+				Case eToolbarButtons.tbConnect
 					EnabledToolbarButton = obtnCall.Enabled
-				Case 6
+				Case eToolbarButtons.tbSend
 					EnabledToolbarButton = obtnSendReceive.Enabled
-				Case 7
+				Case eToolbarButtons.tbViewHistory
 					EnabledToolbarButton = obtnHistory.Enabled
-				Case 8
+				Case eToolbarButtons.tbGetHistory
 					EnabledToolbarButton = obtnGetHistory.Enabled
-				Case 9
+				Case eToolbarButtons.tbDiag
 					EnabledToolbarButton = obtnDiagnostics.Enabled
-				Case 10
+				Case eToolbarButtons.tbStop
 					EnabledToolbarButton = obtnDisconnect.Enabled
-				Case 11
+				Case eToolbarButtons.tbSecurity
 					EnabledToolbarButton = obtnAuthorityLevel.Enabled
 				' 11 and 12 both read the authority button, so they always report the same state.
-				Case 12
+				Case eToolbarButtons.tbSoftware
 					EnabledToolbarButton = obtnAuthorityLevel.Enabled
-				Case 13
+				Case eToolbarButtons.tbAccountNotes
 					EnabledToolbarButton = obtnAccountNotes.Enabled
 			End Select
 ExitProc:
@@ -345,37 +345,37 @@ ErrorHandler:
 			'               Value - boolean to inidicate state
 			Select Case BtnNo
 
-				Case 0
+				Case eToolbarButtons.tbBack
 					obtnBack.Enabled = Value
-				Case 1
+				Case eToolbarButtons.tbForward
 					obtnForward.Enabled = Value
-				Case 2
+				Case eToolbarButtons.tbCheck
 					obtnCheck.Enabled = Value
-				Case 3
+				Case eToolbarButtons.tbCompare
 					obtnCompare.Enabled = Value
-				Case 4
+				Case eToolbarButtons.tbFind
 					obtnFindReplace.Enabled = Value
-				Case 5
+				Case eToolbarButtons.tbConnect
 					obtnCall.Enabled = Value
-				Case 6
+				Case eToolbarButtons.tbSend
 					obtnSendReceive.Enabled = Value
-				Case 7
+				Case eToolbarButtons.tbViewHistory
 					obtnHistory.Enabled = Value
-				Case 8
+				Case eToolbarButtons.tbGetHistory
 					obtnGetHistory.Enabled = Value
-				Case 9
+				Case eToolbarButtons.tbDiag
 					obtnDiagnostics.Enabled = Value
-				Case 10
+				Case eToolbarButtons.tbStop
 					obtnDisconnect.Enabled = Value
-				Case 11
+				Case eToolbarButtons.tbSecurity
 					obtnAuthorityLevel.Text = GetMultiString(158) ' "Au&thority Level"
 					obtnAuthorityLevel.Enabled = Value
 				' 12 drives the same button as 11 but switches its caption to the 645 text;
 				' whichever of 11 or 12 is set last decides the caption.
-				Case 12
+				Case eToolbarButtons.tbSoftware
 					obtnAuthorityLevel.Text = GetMultiString(645) ' "Acc&ept"
 					obtnAuthorityLevel.Enabled = Value
-				Case 13
+				Case eToolbarButtons.tbAccountNotes
 					obtnAccountNotes.Enabled = Value
 			End Select
 ExitProc:
@@ -405,7 +405,7 @@ ErrorHandler:
 		On Error GoTo ErrorHandler
 		' Because 11 and 12 share one button, the result holds both or neither. For example, if 3,
 		' 4, 11 and 12 are the only enabled buttons, bEnabled True gives {3, 4, 11, 12}.
-		For iBtnNo = 2 To 13
+		For iBtnNo = eToolbarButtons.tbCheck To eToolbarButtons.tbAccountNotes
 			If Me.EnabledToolbarButton(iBtnNo) = bEnabled Then
 				If Not bEntryFound Then
 					' The array is grown one slot at a time so it holds only matching button
