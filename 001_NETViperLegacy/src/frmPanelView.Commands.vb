@@ -125,7 +125,7 @@ ErrorHandler:
             Case eToolbarButtons.tbSecurity
                 SetAuthorityLevel()
             Case eToolbarButtons.tbSoftware
-                If PEG.SaveLevels(IIf(m_Panel.lPanelTypeID = 59 And Not chkExpert.Checked, gAppPath & "\PegDefs\EZ300PRS_basic.peg", m_Panel.PEGFileName)) Then Err.Raise(-2147218149)
+                If PEG.SaveLevels(IIf(m_Panel.lPanelTypeID = ePanelType.pnlEz300 And Not chkExpert.Checked, gAppPath & "\PegDefs\EZ300PRS_basic.peg", m_Panel.PEGFileName)) Then Err.Raise(-2147218149)
                 btnAL = eToolbarButtons.tbSecurity
                 VisibleToolbarButton(btnAL) = True
             Case eToolbarButtons.tbConnect

@@ -219,7 +219,7 @@ ErrorHandler:
         'whether a panel is EZ or not is determined by its datatable name and
         'not the PEG name selected on the property sheet.
 
-        If ((m_Panel.lPanelTypeID = 59) And (Not chkExpert.Checked)) Then
+        If ((m_Panel.lPanelTypeID = ePanelType.pnlEz300) And (Not chkExpert.Checked)) Then
             strPEGFileName = gAppPath & "\PegDefs\EZ300PRS_basic.peg"
             I = PEG.Load(strPEGFileName)
         Else

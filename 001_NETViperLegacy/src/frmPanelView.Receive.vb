@@ -214,7 +214,7 @@ AddError1:
         Dim iReturn As Integer
         ' Panel type 59 with expert mode off saves to the fixed basic PEG file. Every other case
         ' saves to the panel's own PEG file.
-        If (m_Panel.lPanelTypeID = 59) And (chkExpert.Checked = False) Then
+        If (m_Panel.lPanelTypeID = ePanelType.pnlEz300) And (chkExpert.Checked = False) Then
             iReturn = PEG.SaveCol(gAppPath & "\PegDefs\" & "EZ300PRS_basic.peg")
         Else
             iReturn = PEG.SaveCol(m_Panel.PEGFileName)
