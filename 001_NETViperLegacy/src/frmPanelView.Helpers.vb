@@ -86,7 +86,7 @@ ErrHandler:
         lErr = OpenSecureDB("Panel", dbMain, False)
         If lErr <> 0 Then Err.Raise(lErr)
 
-        lErr = gDbObj.CreateDynaWise(dbMain, rsRecordSet, "SELECT AccountID,GUID FROM Panel", 2, "Panel", 4)
+        lErr = gDbObj.CreateDynaWise(dbMain, rsRecordSet, "SELECT AccountID,GUID FROM Panel", DAO.RecordsetTypeEnum.dbOpenDynaset, "Panel", DAO.RecordsetOptionEnum.dbReadOnly)
         If lErr <> 0 Then Err.Raise(-2147218902)
 
         rsRecordSet.FindFirst("[GUID] = '" & SQL_String(sGuid) & "'")

@@ -47,7 +47,7 @@ Partial Friend Class frmPanelView
         ' Doubling quotes keeps a quote in the GUID from ending the SQL literal.
         strSQL = "SELECT * FROM tPnlActs WHERE PanelGUID = '" & Replace(obj.PanelGUID, "'", "''") & "'"
 
-        ErrNum = gDbObj.CreateDynaWise(db, lastRS, strSQL, 2, "tPnlActs", 4)
+        ErrNum = gDbObj.CreateDynaWise(db, lastRS, strSQL, DAO.RecordsetTypeEnum.dbOpenDynaset, "tPnlActs", DAO.RecordsetOptionEnum.dbReadOnly)
         If ErrNum <> 0 Then
             Err.Raise(-2147218902)
         End If
@@ -69,7 +69,7 @@ Partial Friend Class frmPanelView
         lastRS.Close()
 
         If rs Is Nothing Then
-            ErrNum = gDbObj.CreateDynaWise(db, hstRS, "History", 2, "History", 4)
+            ErrNum = gDbObj.CreateDynaWise(db, hstRS, "History", DAO.RecordsetTypeEnum.dbOpenDynaset, "History", DAO.RecordsetOptionEnum.dbReadOnly)
             If ErrNum <> 0 Then
                 Err.Raise(-2147218902)
             End If
@@ -417,7 +417,7 @@ ErrHandler:
 
         SQL = "SELECT * FROM [PanelTypes] WHERE [PanelTypeID] = " & CPanel.lPanelTypeID
 
-        ErrNum = gDbObj.CreateDynaWise(db, rs, SQL, 2, "PanelTypes", 4)
+        ErrNum = gDbObj.CreateDynaWise(db, rs, SQL, DAO.RecordsetTypeEnum.dbOpenDynaset, "PanelTypes", DAO.RecordsetOptionEnum.dbReadOnly)
         If ErrNum <> 0 Then
             Err.Raise(-2147218902)
         End If
@@ -445,7 +445,7 @@ ErrHandler:
 
         SQL = "SELECT * FROM [tblEncryptionKey] WHERE [ID] = " & CPanel.iEncryptionKeyID
 
-        ErrNum = gDbObj.CreateDynaWise(db, rs, SQL, 2, "tblEncryptionKey", 4)
+        ErrNum = gDbObj.CreateDynaWise(db, rs, SQL, DAO.RecordsetTypeEnum.dbOpenDynaset, "tblEncryptionKey", DAO.RecordsetOptionEnum.dbReadOnly)
         If ErrNum <> 0 Then
             Err.Raise(-2147218902)
         End If
@@ -470,7 +470,7 @@ ErrHandler:
         ' ModemProps is keyed by panel type ID, while ModemStrings is keyed by the group ID read
         ' above.
         SQL = "SELECT * FROM [ModemProps] WHERE [ID] = " & CPanel.lPanelTypeID
-        ErrNum = gDbObj.CreateDynaWise(db, rs, SQL, 2, "ModemProps", 4)
+        ErrNum = gDbObj.CreateDynaWise(db, rs, SQL, DAO.RecordsetTypeEnum.dbOpenDynaset, "ModemProps", DAO.RecordsetOptionEnum.dbReadOnly)
         If ErrNum <> 0 Then
             Err.Raise(-2147218902)
         End If
@@ -506,7 +506,7 @@ ErrHandler:
 
         SQL = "SELECT * FROM ModemStrings WHERE [ID] = " & panGroupID
 
-        ErrNum = gDbObj.CreateDynaWise(db, rs, SQL, 2, "ModemStrings", 4)
+        ErrNum = gDbObj.CreateDynaWise(db, rs, SQL, DAO.RecordsetTypeEnum.dbOpenDynaset, "ModemStrings", DAO.RecordsetOptionEnum.dbReadOnly)
         If ErrNum <> 0 Then
             Err.Raise(-2147218902)
         End If
