@@ -89,10 +89,10 @@ ErrorHandler:
 		
 		Dim iRow As Short
 		Dim iCol As Short
-		Dim w As Integer
-		Dim x As Integer
-		Dim y As Integer
-		Dim h As Integer
+		Dim lTop As Integer
+		Dim lLeft As Integer
+		Dim lWidth As Integer
+		Dim lHeight As Integer
 		Dim sUseTankLevelDescription As String
 		Dim iEditLevel As Short
 		
@@ -122,15 +122,15 @@ ErrorHandler:
 						If gOperator.iAuthorityLevel >= iEditLevel Then
 							If (mComState <> eCommStates.csBUSY) And (mComState <> eCommStates.csBUSYDISCONNECTING) Then
 								' Form and grid positions are turned into twips so they add to
-								' CellTop and CellLeft. w holds the top edge, x the left edge, y
-								' the width and h the height, in the order DblClick takes them.
-								w = VB6.PixelsToTwipsY(Me.Top) + VB6.PixelsToTwipsY(vsfGrid.Top) + vsfGrid.CellTop + 345
-								x = VB6.PixelsToTwipsX(Me.Left) + VB6.PixelsToTwipsX(vsfGrid.Left) + vsfGrid.CellLeft + 75
-								y = vsfGrid.CellWidth
-								h = vsfGrid.CellHeight
+								' CellTop and CellLeft. They are passed in the order DblClick
+								' takes them: top edge, left edge, width, height.
+								lTop = VB6.PixelsToTwipsY(Me.Top) + VB6.PixelsToTwipsY(vsfGrid.Top) + vsfGrid.CellTop + 345
+								lLeft = VB6.PixelsToTwipsX(Me.Left) + VB6.PixelsToTwipsX(vsfGrid.Left) + vsfGrid.CellLeft + 75
+								lWidth = vsfGrid.CellWidth
+								lHeight = vsfGrid.CellHeight
 								'**** Added to Fix Problem
 								If Not ppCurrent.PEGParameters.Item(iRow).DSObjects.Item(iCol) Is Nothing Then
-									ppCurrent.PEGParameters.Item(iRow).DSObjects.Item(iCol).DblClick((Me), w, x, y, h)
+									ppCurrent.PEGParameters.Item(iRow).DSObjects.Item(iCol).DblClick((Me), lTop, lLeft, lWidth, lHeight)
 								End If
 								
 								' After an edit on a panel flagged both stolen and dirty, the
@@ -211,10 +211,10 @@ ErrorHandler:
 		On Error GoTo ErrorHandler
 		If ppCurrent Is Nothing Then Exit Sub
 		
-		Dim w As Integer
-		Dim x As Integer
-		Dim y As Integer
-		Dim h As Integer
+		Dim lTop As Integer
+		Dim lLeft As Integer
+		Dim lWidth As Integer
+		Dim lHeight As Integer
 		Dim iRow As Short
 		Dim iCol As Short
 		Dim sUseTankLevelDescription As String
@@ -244,10 +244,10 @@ ErrorHandler:
 				' prmCurrent is set by the click and row/column change handlers, so the type
 				' tested here comes from the last selection.
 				If Not prmCurrent Is Nothing Then
-					w = VB6.PixelsToTwipsY(Me.Top) + VB6.PixelsToTwipsY(vsfGrid.Top) + vsfGrid.CellTop + 360
-					x = VB6.PixelsToTwipsX(Me.Left) + VB6.PixelsToTwipsX(vsfGrid.Left) + vsfGrid.CellLeft + 90
-					y = vsfGrid.CellWidth - 45
-					h = vsfGrid.CellHeight
+					lTop = VB6.PixelsToTwipsY(Me.Top) + VB6.PixelsToTwipsY(vsfGrid.Top) + vsfGrid.CellTop + 360
+					lLeft = VB6.PixelsToTwipsX(Me.Left) + VB6.PixelsToTwipsX(vsfGrid.Left) + vsfGrid.CellLeft + 90
+					lWidth = vsfGrid.CellWidth - 45
+					lHeight = vsfGrid.CellHeight
 					Select Case prmCurrent.ParamType
 						' Types 7, 8 and 10 open the editor on any other key. The typed character
 						' goes to the editor through PEG.KeyPress.
@@ -257,7 +257,7 @@ ErrorHandler:
 									If gOperator.iAuthorityLevel >= iEditLevel Then
 										If (mComState <> eCommStates.csBUSY) And (mComState <> eCommStates.csBUSYDISCONNECTING) Then
 											PEG.KeyPress = Chr(e.keyAscii)
-											ppCurrent.PEGParameters.Item(iRow).DSObjects.Item(iCol).Click((Me), w, x, y, h)
+											ppCurrent.PEGParameters.Item(iRow).DSObjects.Item(iCol).Click((Me), lTop, lLeft, lWidth, lHeight)
 											If m_bPanelStolen And m_bPanelDirty Then
 												DirtyPanel = False
 												PEG.PIF.LoadPIF(m_szPIFDataFile)
@@ -287,7 +287,7 @@ ErrorHandler:
 											If (mComState <> eCommStates.csBUSY) And (mComState <> eCommStates.csBUSYDISCONNECTING) Then
 												PEG.KeyPress = Chr(e.keyAscii)
 												If iCol <> 0 Then
-													ppCurrent.PEGParameters.Item(iRow).DSObjects.Item(iCol).Click((Me), w, x, y, h)
+													ppCurrent.PEGParameters.Item(iRow).DSObjects.Item(iCol).Click((Me), lTop, lLeft, lWidth, lHeight)
 												End If
 												If m_bPanelStolen And m_bPanelDirty Then
 													DirtyPanel = False
