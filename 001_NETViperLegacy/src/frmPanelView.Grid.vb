@@ -251,7 +251,7 @@ ErrorHandler:
 					Select Case prmCurrent.ParamType
 						' Types 7, 8 and 10 open the editor on any other key. The typed character
 						' goes to the editor through PEG.KeyPress.
-						Case 7, 8, 10
+						Case NET_RpsTLB.IDSObject.eDSObjTypes.DS_NUMBER, NET_RpsTLB.IDSObject.eDSObjTypes.DS_TEXT, NET_RpsTLB.IDSObject.eDSObjTypes.DS_LIST
 							If Not ppCurrent.PEGParameters.Item(iRow).ReadOnly_Renamed Then
 								If bPanelEditable Then
 									If gOperator.iAuthorityLevel >= iEditLevel Then
@@ -278,7 +278,7 @@ ErrorHandler:
 							End If
 						' Types 0 and 14 react only to the space key. Type 9 and unlisted types do
 						' nothing.
-						Case 0, 14
+						Case NET_RpsTLB.IDSObject.eDSObjTypes.DS_CHECK, 14
 							' Open and close the combo box
 							If e.keyAscii = Asc(" ") Then
 								If Not ppCurrent.PEGParameters.Item(iRow).ReadOnly_Renamed Then
@@ -308,7 +308,7 @@ ErrorHandler:
 									Beep()
 								End If
 							End If
-						Case 9
+						Case NET_RpsTLB.IDSObject.eDSObjTypes.DS_OSP
 							' Do Nothing
 					End Select
 				End If
