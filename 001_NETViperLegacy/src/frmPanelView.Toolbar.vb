@@ -80,7 +80,7 @@ ErrorHandler:
 		On Error GoTo ErrorHandler
 		Select Case KeyCode
 			' 116 is the key code for F5.
-			Case 116
+			Case Keys.F5
 				SetAuthorityLevel()
 				KeyCode = 0
 		End Select
