@@ -69,7 +69,7 @@ ErrHandler:
         On Error GoTo ErrHandler
 
         Dim lErr As Integer
-        Dim strPanelSerialNum As String
+        Dim strPanelAcctID As String
         Dim sGuid As String
         Dim dbMain As DAO.Database
         Dim rsRecordSet As DAO.Recordset
@@ -91,27 +91,27 @@ ErrHandler:
 
         rsRecordSet.FindFirst("[GUID] = '" & SQL_String(sGuid) & "'")
 
-        ' With no matching row, strPanelSerialNum stays Nothing, which VB string comparison treats
+        ' With no matching row, strPanelAcctID stays Nothing, which VB string comparison treats
         ' as equal to "".
         If rsRecordSet.NoMatch = False Then
             If IsDBNull(rsRecordSet.Fields("AccountID").Value) = False Then
-                strPanelSerialNum = rsRecordSet.Fields("AccountID").Value
+                strPanelAcctID = rsRecordSet.Fields("AccountID").Value
 
             Else
-                strPanelSerialNum = ""
+                strPanelAcctID = ""
 
             End If
         End If
 
-        If strAcctID = strPanelSerialNum Then
+        If strAcctID = strPanelAcctID Then
             lErr = 0
 
         Else
-            If strPanelSerialNum = "" Then
+            If strPanelAcctID = "" Then
                 lErr = 1
             Else
                 'Check to see if companies match
-                If VB.Left(strAcctID, InStr(strAcctID & ",", ",") - 1) <> VB.Left(strPanelSerialNum, InStr(strPanelSerialNum & ",", ",") - 1) Then
+                If VB.Left(strAcctID, InStr(strAcctID & ",", ",") - 1) <> VB.Left(strPanelAcctID, InStr(strPanelAcctID & ",", ",") - 1) Then
                     lErr = 2
 
                 Else
