@@ -95,20 +95,20 @@ ErrorHandler:
 
         On Error GoTo ErrorHandler
 
-        Dim ac As Object
+        Dim vInfo As Object
         Dim rc As Integer
 
         '   Get the list of available properties
-        rc = RequestInfo(pt, ac)
+        rc = RequestInfo(pt, vInfo)
         Select Case currButton
 
             Case btnCheck      '   Update parameters
                 ' Index 5 of the feature list gates button 2, and index 6 gates buttons 7 and 8. A
                 ' nonzero rc always denies these buttons.
-                bAllowed = (rc = 0) And ac(5)
+                bAllowed = (rc = 0) And vInfo(5)
 
             Case btnHistory, btnGetHistory   '   Get history & extract history
-                bAllowed = (rc = 0) And ac(6)
+                bAllowed = (rc = 0) And vInfo(6)
 
             Case Else   '   default all other buttons
                 ' Every other button is allowed whatever RequestInfo returned.
