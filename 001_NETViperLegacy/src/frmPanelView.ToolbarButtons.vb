@@ -203,7 +203,7 @@ PROC_ERR:
                         Case eToolbarButtons.tbCompare
                             ' Compare, history and diagnostics stay visible but are disabled when
                             ' the operator's level is below gFeatures(2), (1) or (3) respectively.
-                            obtnCompare.Enabled = CBool(gOperator.iAuthorityLevel >= gFeatures(2))
+                            obtnCompare.Enabled = CBool(gOperator.iAuthorityLevel >= gFeatures(eSecurityFeatureID.secCompare))
                             obtnCompare.Visible = True
                             ToolBarDOTNET.Items.Add(obtnCompare)
                         Case eToolbarButtons.tbFind
@@ -219,15 +219,15 @@ PROC_ERR:
                             obtnSendReceive.Visible = True
                             ToolBarDOTNET.Items.Add(obtnSendReceive)
                         Case eToolbarButtons.tbViewHistory
-                            obtnHistory.Enabled = CBool(gOperator.iAuthorityLevel >= gFeatures(1))
+                            obtnHistory.Enabled = CBool(gOperator.iAuthorityLevel >= gFeatures(eSecurityFeatureID.secHistory))
                             obtnHistory.Visible = True
                             ToolBarDOTNET.Items.Add(obtnHistory)
                         Case eToolbarButtons.tbGetHistory
-                            obtnGetHistory.Enabled = CBool(gOperator.iAuthorityLevel >= gFeatures(1))
+                            obtnGetHistory.Enabled = CBool(gOperator.iAuthorityLevel >= gFeatures(eSecurityFeatureID.secHistory))
                             obtnGetHistory.Visible = True
                             ToolBarDOTNET.Items.Add(obtnGetHistory)
                         Case eToolbarButtons.tbDiag
-                            obtnDiagnostics.Enabled = CBool(gOperator.iAuthorityLevel >= gFeatures(3))
+                            obtnDiagnostics.Enabled = CBool(gOperator.iAuthorityLevel >= gFeatures(eSecurityFeatureID.secDiagnostics))
                             obtnDiagnostics.Visible = True
                             ToolBarDOTNET.Items.Add(obtnDiagnostics)
                         Case eToolbarButtons.tbStop
