@@ -15,7 +15,7 @@ Partial Friend Class frmPanelView
 
         On Error GoTo ErrHandler
 
-        SetPropertyPage(FieldX(eventArgs.button.Tag, 2, ";"), -1, False)
+        SetPropertyPage(FieldX(eventArgs.button.Tag, eProperty.PropertyPage, ";"), -1, False)
 
 Exit_Routine:
         On Error Resume Next
@@ -68,9 +68,8 @@ ErrHandler:
 
         On Error GoTo ErrHandler
 
-        Dim objAcctID As New clsAcctNumbers
         Dim lErr As Integer
-        Dim strPanelSerialNum As String
+        Dim strPanelAcctID As String
         Dim sGuid As String
         Dim dbMain As DAO.Database
         Dim rsRecordSet As DAO.Recordset
@@ -87,32 +86,32 @@ ErrHandler:
         lErr = OpenSecureDB("Panel", dbMain, False)
         If lErr <> 0 Then Err.Raise(lErr)
 
-        lErr = gDbObj.CreateDynaWise(dbMain, rsRecordSet, "SELECT AccountID,GUID FROM Panel", 2, "Panel", 4)
+        lErr = gDbObj.CreateDynaWise(dbMain, rsRecordSet, "SELECT AccountID,GUID FROM Panel", DAO.RecordsetTypeEnum.dbOpenDynaset, "Panel", DAO.RecordsetOptionEnum.dbReadOnly)
         If lErr <> 0 Then Err.Raise(-2147218902)
 
         rsRecordSet.FindFirst("[GUID] = '" & SQL_String(sGuid) & "'")
 
-        ' With no matching row, strPanelSerialNum stays Nothing, which VB string comparison treats
+        ' With no matching row, strPanelAcctID stays Nothing, which VB string comparison treats
         ' as equal to "".
         If rsRecordSet.NoMatch = False Then
             If IsDBNull(rsRecordSet.Fields("AccountID").Value) = False Then
-                strPanelSerialNum = rsRecordSet.Fields("AccountID").Value
+                strPanelAcctID = rsRecordSet.Fields("AccountID").Value
 
             Else
-                strPanelSerialNum = ""
+                strPanelAcctID = ""
 
             End If
         End If
 
-        If strAcctID = strPanelSerialNum Then
+        If strAcctID = strPanelAcctID Then
             lErr = 0
 
         Else
-            If strPanelSerialNum = "" Then
+            If strPanelAcctID = "" Then
                 lErr = 1
             Else
                 'Check to see if companies match
-                If VB.Left(strAcctID, InStr(strAcctID & ",", ",") - 1) <> VB.Left(strPanelSerialNum, InStr(strPanelSerialNum & ",", ",") - 1) Then
+                If VB.Left(strAcctID, InStr(strAcctID & ",", ",") - 1) <> VB.Left(strPanelAcctID, InStr(strPanelAcctID & ",", ",") - 1) Then
                     lErr = 2
 
                 Else
@@ -127,7 +126,6 @@ Exit_Routine:
 
         On Error Resume Next
 
-        objAcctID = Nothing
         rsRecordSet.Close()
         dbMain.Close()
         rsRecordSet = Nothing
@@ -185,7 +183,6 @@ ErrHandler:
 
 
         Dim YStart As Short
-        Dim sText As String
         Dim sTemp As String
 
 
@@ -197,8 +194,7 @@ ErrHandler:
             YStart = InStr(sTemp, "%" & VariableName & "%")
             If YStart > 0 Then
                 ' The extra 2 skips the two percent signs around the name.
-                sText = Mid(sTemp, 1, YStart - 1) & VariableValue & Mid(sTemp, YStart + Len(VariableName) + 2)
-                sTemp = sText
+                sTemp = Mid(sTemp, 1, YStart - 1) & VariableValue & Mid(sTemp, YStart + Len(VariableName) + 2)
             End If
         Loop While YStart > 0
 
@@ -262,7 +258,6 @@ ErrHandler:
 
 
         Dim nPos As Short
-        Dim sTemp As String
 
         SQL_String = szVal
 
@@ -271,8 +266,7 @@ ErrHandler:
         While nPos > 0
             ' Both Mid calls include the quote at nPos, so it is doubled, e.g. O'Brien becomes
             ' O''Brien. An empty or quote-free value comes back unchanged.
-            sTemp = Mid(szVal, 1, nPos) & Mid(szVal, nPos)
-            szVal = sTemp
+            szVal = Mid(szVal, 1, nPos) & Mid(szVal, nPos)
             ' Searching resumes two places on, after both quotes, so a doubled quote is not
             ' matched again.
             nPos = InStr(nPos + 2, szVal, "'")

@@ -15,7 +15,6 @@ Partial Friend Class frmPanelView
         On Error GoTo ErrorHandler
 
         Dim ObjProgress As System.Windows.Forms.Form
-        Dim frmTemp As System.Windows.Forms.Form
         Dim rc As Integer
         Dim ProgBar As System.Windows.Forms.ProgressBar
         Dim PPage As PEGDLL.clsPropertyPage
@@ -70,7 +69,6 @@ ErrorExit:
 
         ObjProgress.Close()
         ObjProgress = Nothing
-        frmTemp = Nothing
         ProgBar = Nothing
         PPage = Nothing
         Cursor = System.Windows.Forms.Cursors.Default
@@ -97,20 +95,20 @@ ErrorHandler:
 
         On Error GoTo ErrorHandler
 
-        Dim ac As Object
+        Dim vInfo As Object
         Dim rc As Integer
 
         '   Get the list of available properties
-        rc = RequestInfo(pt, ac)
+        rc = RequestInfo(pt, vInfo)
         Select Case currButton
 
-            Case 2S      '   Update parameters
+            Case btnCheck      '   Update parameters
                 ' Index 5 of the feature list gates button 2, and index 6 gates buttons 7 and 8. A
                 ' nonzero rc always denies these buttons.
-                bAllowed = (rc = 0) And ac(5)
+                bAllowed = (rc = 0) And vInfo(5)
 
-            Case 7S, 8S   '   Get history & extract history
-                bAllowed = (rc = 0) And ac(6)
+            Case btnHistory, btnGetHistory   '   Get history & extract history
+                bAllowed = (rc = 0) And vInfo(6)
 
             Case Else   '   default all other buttons
                 ' Every other button is allowed whatever RequestInfo returned.
@@ -149,7 +147,7 @@ ErrorHandler:
         Select Case NewState
 
             Case eCommStates.csCONNECTING
-                btnMask = New Object() {2S, 3S, 4S, btnAL, 13S}
+                btnMask = New Object() {btnCheck, btnCompare, btnFindReplace, btnAL, btnAccountNotes}
 
                 Select Case mComState
                     ' Connecting from the disconnected state shows no message. A repeated connect,
@@ -164,11 +162,11 @@ ErrorHandler:
 
             Case eCommStates.csCONNECTED
 
-                btnMask = New Object() {2S, 3S, 4S, btnAL, 6S, 7S, 8S, 9S, 10S, 13S}
+                btnMask = New Object() {btnCheck, btnCompare, btnFindReplace, btnAL, btnSendReceive, btnHistory, btnGetHistory, btnDiagnostics, btnDisconnect, btnAccountNotes}
 
             Case eCommStates.csDISCONNECTED
 
-                btnMask = New Object() {2S, 3S, 4S, btnAL, 5S, 7S, 13S}
+                btnMask = New Object() {btnCheck, btnCompare, btnFindReplace, btnAL, btnCall, btnHistory, btnAccountNotes}
                 ' With no call up, the unattended listener (when the registry turns it on) has the modem.
                 If gUnattended Is Nothing Then InitUnattendedMode(Me, "UnattendedMode")
 
@@ -178,7 +176,7 @@ ErrorHandler:
 
             Case eCommStates.csLOCALCONNECTED
 
-                btnMask = New Object() {2S, 3S, 4S, btnAL, 10S, 7S, 13S}
+                btnMask = New Object() {btnCheck, btnCompare, btnFindReplace, btnAL, btnDisconnect, btnHistory, btnAccountNotes}
 
         End Select
 
@@ -221,7 +219,7 @@ ErrorHandler:
         'whether a panel is EZ or not is determined by its datatable name and
         'not the PEG name selected on the property sheet.
 
-        If ((m_Panel.lPanelTypeID = 59) And (Not chkExpert.Checked)) Then
+        If ((m_Panel.lPanelTypeID = ePanelType.pnlEz300) And (Not chkExpert.Checked)) Then
             strPEGFileName = gAppPath & "\PegDefs\EZ300PRS_basic.peg"
             I = PEG.Load(strPEGFileName)
         Else
@@ -272,7 +270,7 @@ ErrorHandler:
 
         If Not aNode Is Nothing Then
             Do
-                strLoc = fieldx(aNode.Tag, 2, ";")
+                strLoc = fieldx(aNode.Tag, eProperty.PropertyPage, ";")
                 If strLoc <> "0" Then
                     Tag_Renamed = strLoc
                     GetNodeIndex = aNode.Index
@@ -390,43 +388,43 @@ ErrorHandler:
                 nIndex = m_PageHistory.PageIndex + 1
 
             Case "BtnCheck"
-                ButtonClick(2)
+                ButtonClick(eToolbarButtons.tbCheck)
 
             Case "BtnCompare"
-                ButtonClick(3)
+                ButtonClick(eToolbarButtons.tbCompare)
 
             Case "BtnFind"
-                ButtonClick(4)
+                ButtonClick(eToolbarButtons.tbFind)
 
             Case "BtnConnect"
-                ButtonClick(5)
+                ButtonClick(eToolbarButtons.tbConnect)
 
             Case "BtnSend"
-                ButtonClick(6)
+                ButtonClick(eToolbarButtons.tbSend)
 
             Case "BtnViewHistory"
-                ButtonClick(7)
+                ButtonClick(eToolbarButtons.tbViewHistory)
 
             Case "BtnGetHistory"
-                ButtonClick(8)
+                ButtonClick(eToolbarButtons.tbGetHistory)
 
             Case "BtnDiag"
-                ButtonClick(9)
+                ButtonClick(eToolbarButtons.tbDiag)
 
             Case "BtnStop"
-                ButtonClick(10)
+                ButtonClick(eToolbarButtons.tbStop)
 
             Case "BtnSecurity"
                 ' The caption tells which of the two security actions the button currently stands
                 ' for.
                 If eventArgs.button.Caption = GetMultiString(158) Then
-                    ButtonClick(11)
+                    ButtonClick(eToolbarButtons.tbSecurity)
                 Else
-                    ButtonClick(12)
+                    ButtonClick(eToolbarButtons.tbSoftware)
                 End If
 
             Case "BtnAccountNotes"
-                ButtonClick(13)
+                ButtonClick(eToolbarButtons.tbAccountNotes)
 
         End Select
 
@@ -441,7 +439,7 @@ ErrorHandler:
                 TreeView1_NodeClick(TreeView1, New TreeViewEventArgs(N))
                 m_bAllowPPSet = True
 
-                SetPropertyPage(fieldx(N.Tag, 2, ";"), nIndex, False)
+                SetPropertyPage(fieldx(N.Tag, eProperty.PropertyPage, ";"), nIndex, False)
             End If
         End If
 
