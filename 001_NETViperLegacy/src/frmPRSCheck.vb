@@ -33,10 +33,10 @@ Partial Friend Class frmPRSCheck
         Dim j As Short
         Dim szItems As String
 
-        Dim colNissIDS As Collection
+        Dim colPages As Collection
+        Dim colParams As Collection
         Dim colItems As Collection
         Dim colEntries As Collection
-        Dim colEntryIDS As Collection
 
         ' Keeps only the header row, which clears any earlier results.
         Me.vsfPRSCheck.Rows = 1
@@ -61,12 +61,20 @@ Partial Friend Class frmPRSCheck
 
             ' Each page starts with four empty collections. They are created on the first page and
             ' emptied in place on later ones; Collection indexes from 1.
-            If colNissIDS IsNot Nothing Then
-                Do While colNissIDS.Count > 0
-                    colNissIDS.Remove(1)
+            If colPages IsNot Nothing Then
+                Do While colPages.Count > 0
+                    colPages.Remove(1)
                 Loop
             Else
-                colNissIDS = New Collection
+                colPages = New Collection
+            End If
+
+            If colParams IsNot Nothing Then
+                Do While colParams.Count > 0
+                    colParams.Remove(1)
+                Loop
+            Else
+                colParams = New Collection
             End If
 
             If colItems IsNot Nothing Then
@@ -85,20 +93,12 @@ Partial Friend Class frmPRSCheck
                 colEntries = New Collection
             End If
 
-            If colEntryIDS IsNot Nothing Then
-                Do While colEntryIDS.Count > 0
-                    colEntryIDS.Remove(1)
-                Loop
-            Else
-                colEntryIDS = New Collection
-            End If
-
-            Me.mPIF.PRSCheck(i, colNissIDS, colItems, colEntries, colEntryIDS)
+            Me.mPIF.PRSCheck(i, colPages, colParams, colItems, colEntries)
 
             ' A blank row is added only when the grid already holds data rows and this page found
             ' something. There is no blank row before the first results, and none for empty pages.
             ' Three tabs make four empty cells.
-            If (Me.vsfPRSCheck.Rows > 1) And (colNissIDS.Count > 0) Then
+            If (Me.vsfPRSCheck.Rows > 1) And (colPages.Count > 0) Then
                 'Add a blank line if this is not the first page
                 szItems = vbTab & vbTab & vbTab
                 Me.vsfPRSCheck.AddItem(szItems)
@@ -106,9 +106,9 @@ Partial Friend Class frmPRSCheck
 
             ' The four collections are read in parallel by the same index, so PRSCheck must fill
             ' them to equal counts. The field order matches eColID.
-            For j = 1 To colNissIDS.Count
-                szItems = colNissIDS(j) & vbTab & colItems(j) _
-                    & vbTab & colEntries(j) & vbTab & colEntryIDS(j)
+            For j = 1 To colPages.Count
+                szItems = colPages(j) & vbTab & colParams(j) _
+                    & vbTab & colItems(j) & vbTab & colEntries(j)
                 Me.vsfPRSCheck.AddItem(szItems)
             Next j
 
@@ -124,10 +124,10 @@ Partial Friend Class frmPRSCheck
 BeginCheckExit:
         On Error Resume Next
 
-        colNissIDS = Nothing
+        colPages = Nothing
+        colParams = Nothing
         colItems = Nothing
         colEntries = Nothing
-        colEntryIDS = Nothing
 
         System.Windows.Forms.Cursor.Current = System.Windows.Forms.Cursors.Default
         Exit Function
