@@ -323,7 +323,7 @@ Form_Activate_Error:
         Dim iCol As Short
 
         With Me.vsfPRSCheck
-            For iCol = 0 To 3
+            For iCol = 0 To eColID.colENTRY
                 .set_TextMatrix(0, iCol, rgHeaders(iCol))
                 .set_ColAlignment(iCol, rgAlignments(iCol))
                 ' ColumnWidth gets a 1-based column number and the width from rgWidths; those
@@ -471,28 +471,28 @@ Form_Load_Error:
                 rsPRSCheck.Fields("ID").Value = CStr(i)
             End If
 
-            szText.Value = Me.vsfPRSCheck.get_TextMatrix(i, 0)
+            szText.Value = Me.vsfPRSCheck.get_TextMatrix(i, eColID.colPAGE)
 
             ' A page repeated from the row above is stored blank, so the report shows it once, as
             ' the merged grid does. Row 1 is compared with the header row.
-            If (RTrim(szText.Value) = Me.vsfPRSCheck.get_TextMatrix(i - 1, 0)) Then
+            If (RTrim(szText.Value) = Me.vsfPRSCheck.get_TextMatrix(i - 1, eColID.colPAGE)) Then
                 rsPRSCheck.Fields("Page").Value = ""
             Else
                 rsPRSCheck.Fields("Page").Value = szText.Value
             End If
 
-            szText.Value = Me.vsfPRSCheck.get_TextMatrix(i, 1)
+            szText.Value = Me.vsfPRSCheck.get_TextMatrix(i, eColID.colPARAMETER)
 
-            If (RTrim(szText.Value) = Me.vsfPRSCheck.get_TextMatrix(i - 1, 1)) Then
+            If (RTrim(szText.Value) = Me.vsfPRSCheck.get_TextMatrix(i - 1, eColID.colPARAMETER)) Then
                 rsPRSCheck.Fields("Parameter").Value = ""
             Else
                 rsPRSCheck.Fields("Parameter").Value = szText.Value
             End If
 
-            szText.Value = Me.vsfPRSCheck.get_TextMatrix(i, 2)
+            szText.Value = Me.vsfPRSCheck.get_TextMatrix(i, eColID.colITEM)
             rsPRSCheck.Fields("Item").Value = szText.Value
 
-            szText.Value = Me.vsfPRSCheck.get_TextMatrix(i, 3)
+            szText.Value = Me.vsfPRSCheck.get_TextMatrix(i, eColID.colENTRY)
             rsPRSCheck.Fields("Entry").Value = szText.Value
 
             If (Me.vsfPRSCheck.get_TextMatrix(i, eColID.colITEM) = "") And _
