@@ -451,7 +451,7 @@ Form_Load_Error:
             Err.Raise(-2147218903)
         End If
 
-        rc = modDbObj.gDbObj.CreateDynaWise(dbPRSCheck, rsPRSCheck, "tblPRSCheck", 2, "tblPRSCheck", 0)
+        rc = modDbObj.gDbObj.CreateDynaWise(dbPRSCheck, rsPRSCheck, "tblPRSCheck", DAO.RecordsetTypeEnum.dbOpenDynaset, "tblPRSCheck", 0)
         If rc Then
             Err.Raise(-2147218902)
         End If

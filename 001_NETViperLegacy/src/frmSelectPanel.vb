@@ -62,7 +62,7 @@ Friend Class frmSelectPanel
         'IF lpaneltype = 0 THEN IT IS A GOT PANEL ELSE A SCC PANEL
         SQL = "SELECT * FROM [Panel] WHERE [PanelType] = " & CStr(lPanelType) & " ORDER BY Name ASC"
 
-        nStatus = gDbObj.CreateDynaWise(ws, rs, SQL, 2, "Panel", 4)
+        nStatus = gDbObj.CreateDynaWise(ws, rs, SQL, DAO.RecordsetTypeEnum.dbOpenDynaset, "Panel", DAO.RecordsetOptionEnum.dbReadOnly)
         ' Every query failure is reported as the same fixed error number.
         If nStatus <> 0 Then Err.Raise(vbObjectError + 2602)
 

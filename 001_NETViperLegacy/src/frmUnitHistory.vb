@@ -193,7 +193,7 @@ ERROR_HANDLER:
 			Err.Raise(lRetVal)
 		End If
 		
-		lRetVal = gDbObj.CreateDynaWise(DB, RS, SQL, DAO.RecordsetTypeEnum.dbOpenDynaset, "History", 4)
+		lRetVal = gDbObj.CreateDynaWise(DB, RS, SQL, DAO.RecordsetTypeEnum.dbOpenDynaset, "History", DAO.RecordsetOptionEnum.dbReadOnly)
 		If lRetVal <> 0 Then
 			Err.Raise(vbObjectError + 2602)
 		End If
