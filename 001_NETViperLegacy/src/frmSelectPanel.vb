@@ -42,7 +42,7 @@ Friend Class frmSelectPanel
         '      szName and Description are the panels Name and Description
 
         Dim rs As DAO.Recordset
-        Dim ws As DAO.Database
+        Dim db As DAO.Database
 
         On Error GoTo ERR_HANDLER
 
@@ -55,14 +55,14 @@ Friend Class frmSelectPanel
         Dim sType As String
         Dim bAccessMode As Boolean = False
 
-        nStatus = OpenSecureDB(sDBName, ws, bAccessMode)
+        nStatus = OpenSecureDB(sDBName, db, bAccessMode)
         ' A failed open is raised, so the function returns that status as its error number.
         If nStatus <> 0 Then Err.Raise(nStatus)
 
         'IF lpaneltype = 0 THEN IT IS A GOT PANEL ELSE A SCC PANEL
         SQL = "SELECT * FROM [Panel] WHERE [PanelType] = " & CStr(lPanelType) & " ORDER BY Name ASC"
 
-        nStatus = gDbObj.CreateDynaWise(ws, rs, SQL, DAO.RecordsetTypeEnum.dbOpenDynaset, "Panel", DAO.RecordsetOptionEnum.dbReadOnly)
+        nStatus = gDbObj.CreateDynaWise(db, rs, SQL, DAO.RecordsetTypeEnum.dbOpenDynaset, "Panel", DAO.RecordsetOptionEnum.dbReadOnly)
         ' Every query failure is reported as the same fixed error number.
         If nStatus <> 0 Then Err.Raise(vbObjectError + 2602)
 
@@ -87,7 +87,7 @@ Friend Class frmSelectPanel
             rs.MoveNext()
         Loop
         rs.Close()
-        ws.Close()
+        db.Close()
 
         System.Windows.Forms.Cursor.Current = System.Windows.Forms.Cursors.Default
         'TTS 4142
@@ -113,10 +113,10 @@ PROC_EXIT:
         ' These were already closed on the normal path, and rs is unset if the error came before
         ' the query. Resume Next ignores both cases.
         rs.Close()
-        ws.Close()
+        db.Close()
 
         rs = Nothing
-        ws = Nothing
+        db = Nothing
 
         Exit Function
 
