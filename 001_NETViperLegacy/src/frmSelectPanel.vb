@@ -235,13 +235,13 @@ ERR_HANDLER:
 
         With vsfPanels
 
-            For iLoop = 0 To 1
+            For iLoop = eColID.colID To eColID.colPIFDATFILE
                 .set_TextMatrix(0, iLoop, vHdr(iLoop))
                 .set_ColAlignment(iLoop, vHdrAlign(iLoop))
                 .set_ColWidth(iLoop, 0)
             Next iLoop
 
-            For iLoop = 2 To 4
+            For iLoop = eColID.colNAME To eColID.colTYPE
                 .set_TextMatrix(0, iLoop, vHdr(iLoop))
                 .set_ColAlignment(iLoop, vHdrAlign(iLoop))
                 ' The index passed is one less than the grid column. For example, column 2 passes
