@@ -67,7 +67,6 @@ Friend Class frmPanelUpdate
         ' Outputs : None
         '---------------------------------------------------------------------------------
         Dim sBuf As String
-        Dim tmp As String
 
         On Error GoTo PROC_ERR
 
@@ -88,8 +87,7 @@ Friend Class frmPanelUpdate
 
         ' The received panel data is expected in this file in the install folder. Save copies it
         ' over the stored file, and Cancel and Save delete it.
-        tmp = gRPSInstalledPath & "\" & "tempdat.000"
-        mTargetFile = tmp
+        mTargetFile = gRPSInstalledPath & "\" & "tempdat.000"
 
         set_top_most(Me, True)
         ' Show is modeless, so Display returns at once. The operator's choice is handled in the
