@@ -273,7 +273,7 @@ PROC_ERR:
 
     Private Sub cmdSave_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdSave.Click
         Dim lRetVal As Integer
-        Dim tmp As String
+        Dim sPanelLabel As String
         Dim objAcct As clsAcctNumbers
         Dim AcctArray As Object, PhoneArray As Object
         Dim oDATModifier As RAMV.DatFileIntegration.DatFileOperations
@@ -336,15 +336,15 @@ PROC_ERR:
         ' Element 0 holds the first account number. When it is blank, the panel label uses the
         ' text without an account.
         If Trim(AcctArray(0)) = "" Then
-            tmp = GetMultiString(535)
-            tmp = ReplaceVariable(tmp, "PANEL", mPanel.sName)
+            sPanelLabel = GetMultiString(535)
+            sPanelLabel = ReplaceVariable(sPanelLabel, "PANEL", mPanel.sName)
         Else
-            tmp = GetMultiString(536)
-            tmp = ReplaceVariable(tmp, "PANEL", mPanel.sName)
-            tmp = ReplaceVariable(tmp, "ACCOUNT", Trim(AcctArray(0)))
+            sPanelLabel = GetMultiString(536)
+            sPanelLabel = ReplaceVariable(sPanelLabel, "PANEL", mPanel.sName)
+            sPanelLabel = ReplaceVariable(sPanelLabel, "ACCOUNT", Trim(AcctArray(0)))
         End If
 
-        frmPanelView.DefInstance.lblPanel.Text = tmp
+        frmPanelView.DefInstance.lblPanel.Text = sPanelLabel
         ' The receive time is set before Save so the stored value and the label below show the
         ' same moment.
         mPanel.dLastReceive = Now
