@@ -411,8 +411,8 @@ PROC_ERR:
 
         On Error GoTo PROC_ERR
 
-        Dim oForm As New RPSFont.clsFont
-        oForm.SetFont(Me.Controls)
+        Dim oFont As New RPSFont.clsFont
+        oFont.SetFont(Me.Controls)
 
         Call VBLM_SetProperties()
 

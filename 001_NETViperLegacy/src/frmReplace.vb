@@ -610,8 +610,8 @@ ErrHandler:
 	
 	Private Sub frmReplace_Load(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles MyBase.Load
 		
-		Dim VBFO_Form As New clsFont
-		VBFO_Form.SetFont(Me.Controls)
+		Dim objFont As New clsFont
+		objFont.SetFont(Me.Controls)
 		
 		VBLM_SetProperties()
 		
