@@ -191,7 +191,7 @@ ErrHandler:
 		GetVBTree(mPeg.TREE)
 		
 		Dim iFindNode, iFindParam, iFindDSO As Integer
-		Dim iStartNode, iStartParam, iStartDSO As Integer
+		Dim iStartNode, iEndParam, iEndDSO As Integer
 		
 		Dim sLookFor As String
 		Dim bFound As Boolean
@@ -230,7 +230,7 @@ ErrHandler:
 		
 		iFindNode = mNode.Index
 		' iFindParam and iFindDSO are where we start looking
-		' but then we change iStartParam and iStartDSO to start at 1
+		' but then we change them to start at 1
 		
 		With mPeg.PropertyPages.Item(sProp)
 			' In a pivoted page parameters run across columns and objects down rows; otherwise
@@ -279,26 +279,26 @@ ErrHandler:
 				mPeg.LoadPropertyPage(mProp.ID)
 				
 				If (iFindNode = mlInitialNode) And mbWrapped Then
-					iStartParam = mlInitialParam
+					iEndParam = mlInitialParam
 				Else
-					iStartParam = mProp.ParameterCount
+					iEndParam = mProp.ParameterCount
 				End If
 				
-				Do While iFindParam <= iStartParam And Not bFound And Not bSuspendFind
+				Do While iFindParam <= iEndParam And Not bFound And Not bSuspendFind
 					System.Windows.Forms.Application.DoEvents()
 					mParam = mProp.PEGParameters.Item(iFindParam)
 					
 					If iFindNode = mlInitialNode And iFindParam = mlInitialParam And mbWrapped Then
-						iStartDSO = mlInitialDSO
+						iEndDSO = mlInitialDSO
 					Else
-						iStartDSO = mProp.SubItemCount
+						iEndDSO = mProp.SubItemCount
 					End If
 					
 					' Parameters above the operator's view level are never compared, so their
 					' values can be neither found nor replaced.
 					If Not (gOperator.iAuthorityLevel < mParam.ViewLevel) Then 'Skip this parameter entirely if the user can't view it.
 						
-						Do While (iFindDSO <= iStartDSO) And Not bFound And Not bSuspendFind
+						Do While (iFindDSO <= iEndDSO) And Not bFound And Not bSuspendFind
 							
 							System.Windows.Forms.Application.DoEvents()
 							
