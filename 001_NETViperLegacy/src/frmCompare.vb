@@ -57,7 +57,7 @@ Friend Class frmCompare
 		Dim objDSObj As IDSObject
 		Dim varSourceItemVal As Object
 		Dim varTargetItemVal As Object
-		Dim sItemNum As String
+		Dim sPageName As String
 		Dim sItemDesc As String
 		Dim sRowData As String
 		Dim iDayCtr As Short
@@ -96,8 +96,8 @@ Friend Class frmCompare
 
 				Application.DoEvents()
 
-				' save parm name
-				sItemNum = objPage.Text
+				' save page name
+				sPageName = objPage.Text
 
 				' cycle through all items in parameters
 				For Each objDSObj In objParm.DSObjects
@@ -151,13 +151,13 @@ Friend Class frmCompare
 										' The marker text goes in the column of whichever side has
 										' the day set, and the other column stays empty.
 										If varSourceItemVal(iDayCtr) Then
-											sRowData = sItemNum & vbTab & objParm.Text & vbTab & sItemDesc & " (" & GetHolidayIndexDay(iDayCtr) & ")" & vbTab & GetMultiString(1905) & vbTab
+											sRowData = sPageName & vbTab & objParm.Text & vbTab & sItemDesc & " (" & GetHolidayIndexDay(iDayCtr) & ")" & vbTab & GetMultiString(1905) & vbTab
 										Else
-											sRowData = sItemNum & vbTab & objParm.Text & vbTab & sItemDesc & " (" & GetHolidayIndexDay(iDayCtr) & ")" & vbTab & vbTab & GetMultiString(1905)
+											sRowData = sPageName & vbTab & objParm.Text & vbTab & sItemDesc & " (" & GetHolidayIndexDay(iDayCtr) & ")" & vbTab & vbTab & GetMultiString(1905)
 										End If
 										vsfCompare.AddItem(sRowData)
 									Else
-										vsfCompare.AddItem(sItemNum & vbTab & objParm.Text & vbTab & sItemDesc & vbTab & vbTab)
+										vsfCompare.AddItem(sPageName & vbTab & objParm.Text & vbTab & sItemDesc & vbTab & vbTab)
 										' Without view authority only one blank-valued row is
 										' added for the item, not one row per differing day.
 										Exit For
@@ -172,9 +172,9 @@ Friend Class frmCompare
 								varSourceItemVal = Replace(CStr(varSourceItemVal), Chr(0), "") ' remove embedded nulls
 								' if access not authorized, don't display parameters values
 								If gOperator.iAuthorityLevel >= objParm.ViewLevel Then
-									sRowData = sItemNum & vbTab & objParm.Text & vbTab & sItemDesc & vbTab & varSourceItemVal & vbTab & varTargetItemVal
+									sRowData = sPageName & vbTab & objParm.Text & vbTab & sItemDesc & vbTab & varSourceItemVal & vbTab & varTargetItemVal
 								Else
-									sRowData = sItemNum & vbTab & objParm.Text & vbTab & sItemDesc & vbTab & vbTab
+									sRowData = sPageName & vbTab & objParm.Text & vbTab & sItemDesc & vbTab & vbTab
 								End If
 								vsfCompare.AddItem(sRowData)
 							End If
