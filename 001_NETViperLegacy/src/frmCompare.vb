@@ -575,7 +575,7 @@ ErrHand:
 		objReporter.CallBack(oCB)
 
 		' create report
-		iRet = objReporter.StartCompareReport(CType(vsfCompare, Object))
+		iRet = objReporter.StartCompareReport(vsfCompare)
 		If iRet <> 0 Then
 			Err.Raise(-2147218002)
 		End If
