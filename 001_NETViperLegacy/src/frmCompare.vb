@@ -401,9 +401,9 @@ ErrHand:
 	Private Sub cmdOK_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdOK.Click
 		On Error GoTo ErrHand
 
-		Dim m_DatIntegration As New DatFileOperations
+		Dim oDatIntegration As New DatFileOperations
 		' The temp file is deleted here and again in FormClosed.
-		m_DatIntegration.DeleteTempDatFile("temp_cmpr.dat")
+		oDatIntegration.DeleteTempDatFile("temp_cmpr.dat")
 
 		' Setting the result ends ShowDialog in Display; under Mono, Hide would leave the owner window disabled.
 		m_bInterrupted = True
@@ -649,7 +649,7 @@ ErrHand:
 	End Sub
 
 	Private Sub frmCompare_FormClosed(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosedEventArgs) Handles MyBase.FormClosed
-		Dim m_DatIntegration As New DatFileOperations
-		m_DatIntegration.DeleteTempDatFile("temp_cmpr.dat")
+		Dim oDatIntegration As New DatFileOperations
+		oDatIntegration.DeleteTempDatFile("temp_cmpr.dat")
 	End Sub
 End Class
