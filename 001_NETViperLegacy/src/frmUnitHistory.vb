@@ -37,7 +37,6 @@ Friend Class frmUnitHistory
 		
 		Dim szSelTblHistory As String
 		Dim szTitle As String
-		Dim mIScreenData As IScreenData
 		
 		Try
 			'RetrieveButton is optional
@@ -177,8 +176,6 @@ ERROR_HANDLER:
 	Private Sub FillHistoryData(ByRef fa As AxVSFlex8U.AxVSFlexGrid, ByRef SQL As String)
 		
 		Dim RS As DAO.Recordset
-		Dim szDisplayText As String
-		Dim szDisplay As String
 		Dim DB As DAO.Database
 		Dim dataDatabase As String = "History"
 		
