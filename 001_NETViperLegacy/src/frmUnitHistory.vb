@@ -203,7 +203,7 @@ ERROR_HANDLER:
 		DateConv = CreateObject("DateConversions.CDate")
 		
 		Select Case giPanelType
-			Case 1, 2, 3, 4, 5, 6, 17, 18, 37, 38, 39, 49, 50, 51
+			Case ePanelType.pnl9412, ePanelType.pnl9112, ePanelType.pnl7412, ePanelType.pnl7212, ePanelType.pnl5800, ePanelType.pnl5900, ePanelType.pnl9112B1, ePanelType.pnl7212B1, ePanelType.pnl9512G, ePanelType.pnl7512G, ePanelType.pnl7312G, ePanelType.pnl9412GV2, ePanelType.pnl7412GV2, ePanelType.pnl7212GV2
 				szLongFormatDateTime = DateConv.GetDateTimeFormatWithoutYearAndSec()
 			Case Else
 				szLongFormatDateTime = DateConv.GetDateTimeFormatWithoutSec()
