@@ -566,7 +566,7 @@ ErrHand:
 		oCB = New frmCallBack
 
 		' This resolves to the application folder plus "NET_RPSReport.dll".
-		szAssembly = AppDomain.CurrentDomain.BaseDirectory & "NET_" & "RPSReport.clsReporter".Substring(0, "RPSReport.clsReporter".IndexOf(".")) & ".dll"
+		szAssembly = AppDomain.CurrentDomain.BaseDirectory & "NET_" & REPORT_SERVER.Substring(0, REPORT_SERVER.IndexOf(".")) & ".dll"
 		objAssembly = System.Reflection.Assembly.LoadFrom(szAssembly)  'Load the assembly
 		objReporter = objAssembly.CreateInstance("NET_RPSReport.clsReporter", True)
 		objReporter.PanelGUID = m_szPanelGUID
