@@ -57,7 +57,7 @@ Friend Class frmCompare
 		Dim objDSObj As IDSObject
 		Dim varSourceItemVal As Object
 		Dim varTargetItemVal As Object
-		Dim sItemNum As String
+		Dim sPageName As String
 		Dim sItemDesc As String
 		Dim sRowData As String
 		Dim iDayCtr As Short
@@ -96,8 +96,8 @@ Friend Class frmCompare
 
 				Application.DoEvents()
 
-				' save parm name
-				sItemNum = objPage.Text
+				' save page name
+				sPageName = objPage.Text
 
 				' cycle through all items in parameters
 				For Each objDSObj In objParm.DSObjects
@@ -151,13 +151,13 @@ Friend Class frmCompare
 										' The marker text goes in the column of whichever side has
 										' the day set, and the other column stays empty.
 										If varSourceItemVal(iDayCtr) Then
-											sRowData = sItemNum & vbTab & objParm.Text & vbTab & sItemDesc & " (" & GetHolidayIndexDay(iDayCtr) & ")" & vbTab & GetMultiString(1905) & vbTab
+											sRowData = sPageName & vbTab & objParm.Text & vbTab & sItemDesc & " (" & GetHolidayIndexDay(iDayCtr) & ")" & vbTab & GetMultiString(1905) & vbTab
 										Else
-											sRowData = sItemNum & vbTab & objParm.Text & vbTab & sItemDesc & " (" & GetHolidayIndexDay(iDayCtr) & ")" & vbTab & vbTab & GetMultiString(1905)
+											sRowData = sPageName & vbTab & objParm.Text & vbTab & sItemDesc & " (" & GetHolidayIndexDay(iDayCtr) & ")" & vbTab & vbTab & GetMultiString(1905)
 										End If
 										vsfCompare.AddItem(sRowData)
 									Else
-										vsfCompare.AddItem(sItemNum & vbTab & objParm.Text & vbTab & sItemDesc & vbTab & vbTab)
+										vsfCompare.AddItem(sPageName & vbTab & objParm.Text & vbTab & sItemDesc & vbTab & vbTab)
 										' Without view authority only one blank-valued row is
 										' added for the item, not one row per differing day.
 										Exit For
@@ -172,9 +172,9 @@ Friend Class frmCompare
 								varSourceItemVal = Replace(CStr(varSourceItemVal), Chr(0), "") ' remove embedded nulls
 								' if access not authorized, don't display parameters values
 								If gOperator.iAuthorityLevel >= objParm.ViewLevel Then
-									sRowData = sItemNum & vbTab & objParm.Text & vbTab & sItemDesc & vbTab & varSourceItemVal & vbTab & varTargetItemVal
+									sRowData = sPageName & vbTab & objParm.Text & vbTab & sItemDesc & vbTab & varSourceItemVal & vbTab & varTargetItemVal
 								Else
-									sRowData = sItemNum & vbTab & objParm.Text & vbTab & sItemDesc & vbTab & vbTab
+									sRowData = sPageName & vbTab & objParm.Text & vbTab & sItemDesc & vbTab & vbTab
 								End If
 								vsfCompare.AddItem(sRowData)
 							End If
@@ -401,9 +401,9 @@ ErrHand:
 	Private Sub cmdOK_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdOK.Click
 		On Error GoTo ErrHand
 
-		Dim m_DatIntegration As New DatFileOperations
+		Dim oDatIntegration As New DatFileOperations
 		' The temp file is deleted here and again in FormClosed.
-		m_DatIntegration.DeleteTempDatFile("temp_cmpr.dat")
+		oDatIntegration.DeleteTempDatFile("temp_cmpr.dat")
 
 		' Setting the result ends ShowDialog in Display; under Mono, Hide would leave the owner window disabled.
 		m_bInterrupted = True
@@ -566,7 +566,7 @@ ErrHand:
 		oCB = New frmCallBack
 
 		' This resolves to the application folder plus "NET_RPSReport.dll".
-		szAssembly = AppDomain.CurrentDomain.BaseDirectory & "NET_" & "RPSReport.clsReporter".Substring(0, "RPSReport.clsReporter".IndexOf(".")) & ".dll"
+		szAssembly = AppDomain.CurrentDomain.BaseDirectory & "NET_" & REPORT_SERVER.Substring(0, REPORT_SERVER.IndexOf(".")) & ".dll"
 		objAssembly = System.Reflection.Assembly.LoadFrom(szAssembly)  'Load the assembly
 		objReporter = objAssembly.CreateInstance("NET_RPSReport.clsReporter", True)
 		objReporter.PanelGUID = m_szPanelGUID
@@ -575,7 +575,7 @@ ErrHand:
 		objReporter.CallBack(oCB)
 
 		' create report
-		iRet = objReporter.StartCompareReport(CType(vsfCompare, Object))
+		iRet = objReporter.StartCompareReport(vsfCompare)
 		If iRet <> 0 Then
 			Err.Raise(-2147218002)
 		End If
@@ -649,7 +649,7 @@ ErrHand:
 	End Sub
 
 	Private Sub frmCompare_FormClosed(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosedEventArgs) Handles MyBase.FormClosed
-		Dim m_DatIntegration As New DatFileOperations
-		m_DatIntegration.DeleteTempDatFile("temp_cmpr.dat")
+		Dim oDatIntegration As New DatFileOperations
+		oDatIntegration.DeleteTempDatFile("temp_cmpr.dat")
 	End Sub
 End Class

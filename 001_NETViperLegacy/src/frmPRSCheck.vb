@@ -33,10 +33,10 @@ Partial Friend Class frmPRSCheck
         Dim j As Short
         Dim szItems As String
 
-        Dim colNissIDS As Collection
+        Dim colPages As Collection
+        Dim colParams As Collection
         Dim colItems As Collection
         Dim colEntries As Collection
-        Dim colEntryIDS As Collection
 
         ' Keeps only the header row, which clears any earlier results.
         Me.vsfPRSCheck.Rows = 1
@@ -61,12 +61,20 @@ Partial Friend Class frmPRSCheck
 
             ' Each page starts with four empty collections. They are created on the first page and
             ' emptied in place on later ones; Collection indexes from 1.
-            If colNissIDS IsNot Nothing Then
-                Do While colNissIDS.Count > 0
-                    colNissIDS.Remove(1)
+            If colPages IsNot Nothing Then
+                Do While colPages.Count > 0
+                    colPages.Remove(1)
                 Loop
             Else
-                colNissIDS = New Collection
+                colPages = New Collection
+            End If
+
+            If colParams IsNot Nothing Then
+                Do While colParams.Count > 0
+                    colParams.Remove(1)
+                Loop
+            Else
+                colParams = New Collection
             End If
 
             If colItems IsNot Nothing Then
@@ -85,20 +93,12 @@ Partial Friend Class frmPRSCheck
                 colEntries = New Collection
             End If
 
-            If colEntryIDS IsNot Nothing Then
-                Do While colEntryIDS.Count > 0
-                    colEntryIDS.Remove(1)
-                Loop
-            Else
-                colEntryIDS = New Collection
-            End If
-
-            Me.mPIF.PRSCheck(i, colNissIDS, colItems, colEntries, colEntryIDS)
+            Me.mPIF.PRSCheck(i, colPages, colParams, colItems, colEntries)
 
             ' A blank row is added only when the grid already holds data rows and this page found
             ' something. There is no blank row before the first results, and none for empty pages.
             ' Three tabs make four empty cells.
-            If (Me.vsfPRSCheck.Rows > 1) And (colNissIDS.Count > 0) Then
+            If (Me.vsfPRSCheck.Rows > 1) And (colPages.Count > 0) Then
                 'Add a blank line if this is not the first page
                 szItems = vbTab & vbTab & vbTab
                 Me.vsfPRSCheck.AddItem(szItems)
@@ -106,9 +106,9 @@ Partial Friend Class frmPRSCheck
 
             ' The four collections are read in parallel by the same index, so PRSCheck must fill
             ' them to equal counts. The field order matches eColID.
-            For j = 1 To colNissIDS.Count
-                szItems = colNissIDS(j) & vbTab & colItems(j) _
-                    & vbTab & colEntries(j) & vbTab & colEntryIDS(j)
+            For j = 1 To colPages.Count
+                szItems = colPages(j) & vbTab & colParams(j) _
+                    & vbTab & colItems(j) & vbTab & colEntries(j)
                 Me.vsfPRSCheck.AddItem(szItems)
             Next j
 
@@ -124,10 +124,10 @@ Partial Friend Class frmPRSCheck
 BeginCheckExit:
         On Error Resume Next
 
-        colNissIDS = Nothing
+        colPages = Nothing
+        colParams = Nothing
         colItems = Nothing
         colEntries = Nothing
-        colEntryIDS = Nothing
 
         System.Windows.Forms.Cursor.Current = System.Windows.Forms.Cursors.Default
         Exit Function
@@ -323,7 +323,7 @@ Form_Activate_Error:
         Dim iCol As Short
 
         With Me.vsfPRSCheck
-            For iCol = 0 To 3
+            For iCol = 0 To eColID.colENTRY
                 .set_TextMatrix(0, iCol, rgHeaders(iCol))
                 .set_ColAlignment(iCol, rgAlignments(iCol))
                 ' ColumnWidth gets a 1-based column number and the width from rgWidths; those
@@ -451,7 +451,7 @@ Form_Load_Error:
             Err.Raise(-2147218903)
         End If
 
-        rc = modDbObj.gDbObj.CreateDynaWise(dbPRSCheck, rsPRSCheck, "tblPRSCheck", 2, "tblPRSCheck", 0)
+        rc = modDbObj.gDbObj.CreateDynaWise(dbPRSCheck, rsPRSCheck, "tblPRSCheck", DAO.RecordsetTypeEnum.dbOpenDynaset, "tblPRSCheck", 0)
         If rc Then
             Err.Raise(-2147218902)
         End If
@@ -471,28 +471,28 @@ Form_Load_Error:
                 rsPRSCheck.Fields("ID").Value = CStr(i)
             End If
 
-            szText.Value = Me.vsfPRSCheck.get_TextMatrix(i, 0)
+            szText.Value = Me.vsfPRSCheck.get_TextMatrix(i, eColID.colPAGE)
 
             ' A page repeated from the row above is stored blank, so the report shows it once, as
             ' the merged grid does. Row 1 is compared with the header row.
-            If (RTrim(szText.Value) = Me.vsfPRSCheck.get_TextMatrix(i - 1, 0)) Then
+            If (RTrim(szText.Value) = Me.vsfPRSCheck.get_TextMatrix(i - 1, eColID.colPAGE)) Then
                 rsPRSCheck.Fields("Page").Value = ""
             Else
                 rsPRSCheck.Fields("Page").Value = szText.Value
             End If
 
-            szText.Value = Me.vsfPRSCheck.get_TextMatrix(i, 1)
+            szText.Value = Me.vsfPRSCheck.get_TextMatrix(i, eColID.colPARAMETER)
 
-            If (RTrim(szText.Value) = Me.vsfPRSCheck.get_TextMatrix(i - 1, 1)) Then
+            If (RTrim(szText.Value) = Me.vsfPRSCheck.get_TextMatrix(i - 1, eColID.colPARAMETER)) Then
                 rsPRSCheck.Fields("Parameter").Value = ""
             Else
                 rsPRSCheck.Fields("Parameter").Value = szText.Value
             End If
 
-            szText.Value = Me.vsfPRSCheck.get_TextMatrix(i, 2)
+            szText.Value = Me.vsfPRSCheck.get_TextMatrix(i, eColID.colITEM)
             rsPRSCheck.Fields("Item").Value = szText.Value
 
-            szText.Value = Me.vsfPRSCheck.get_TextMatrix(i, 3)
+            szText.Value = Me.vsfPRSCheck.get_TextMatrix(i, eColID.colENTRY)
             rsPRSCheck.Fields("Entry").Value = szText.Value
 
             If (Me.vsfPRSCheck.get_TextMatrix(i, eColID.colITEM) = "") And _

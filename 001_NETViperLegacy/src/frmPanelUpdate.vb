@@ -67,7 +67,6 @@ Friend Class frmPanelUpdate
         ' Outputs : None
         '---------------------------------------------------------------------------------
         Dim sBuf As String
-        Dim tmp As String
 
         On Error GoTo PROC_ERR
 
@@ -88,8 +87,7 @@ Friend Class frmPanelUpdate
 
         ' The received panel data is expected in this file in the install folder. Save copies it
         ' over the stored file, and Cancel and Save delete it.
-        tmp = gRPSInstalledPath & "\" & "tempdat.000"
-        mTargetFile = tmp
+        mTargetFile = gRPSInstalledPath & "\" & "tempdat.000"
 
         set_top_most(Me, True)
         ' Show is modeless, so Display returns at once. The operator's choice is handled in the
@@ -275,7 +273,7 @@ PROC_ERR:
 
     Private Sub cmdSave_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdSave.Click
         Dim lRetVal As Integer
-        Dim tmp As String
+        Dim sPanelLabel As String
         Dim objAcct As clsAcctNumbers
         Dim AcctArray As Object, PhoneArray As Object
         Dim oDATModifier As RAMV.DatFileIntegration.DatFileOperations
@@ -338,15 +336,15 @@ PROC_ERR:
         ' Element 0 holds the first account number. When it is blank, the panel label uses the
         ' text without an account.
         If Trim(AcctArray(0)) = "" Then
-            tmp = GetMultiString(535)
-            tmp = ReplaceVariable(tmp, "PANEL", mPanel.sName)
+            sPanelLabel = GetMultiString(535)
+            sPanelLabel = ReplaceVariable(sPanelLabel, "PANEL", mPanel.sName)
         Else
-            tmp = GetMultiString(536)
-            tmp = ReplaceVariable(tmp, "PANEL", mPanel.sName)
-            tmp = ReplaceVariable(tmp, "ACCOUNT", Trim(AcctArray(0)))
+            sPanelLabel = GetMultiString(536)
+            sPanelLabel = ReplaceVariable(sPanelLabel, "PANEL", mPanel.sName)
+            sPanelLabel = ReplaceVariable(sPanelLabel, "ACCOUNT", Trim(AcctArray(0)))
         End If
 
-        frmPanelView.DefInstance.lblPanel.Text = tmp
+        frmPanelView.DefInstance.lblPanel.Text = sPanelLabel
         ' The receive time is set before Save so the stored value and the label below show the
         ' same moment.
         mPanel.dLastReceive = Now
@@ -413,8 +411,8 @@ PROC_ERR:
 
         On Error GoTo PROC_ERR
 
-        Dim oForm As New RPSFont.clsFont
-        oForm.SetFont(Me.Controls)
+        Dim oFont As New RPSFont.clsFont
+        oFont.SetFont(Me.Controls)
 
         Call VBLM_SetProperties()
 

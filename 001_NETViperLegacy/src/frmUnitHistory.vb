@@ -37,7 +37,6 @@ Friend Class frmUnitHistory
 		
 		Dim szSelTblHistory As String
 		Dim szTitle As String
-		Dim mIScreenData As IScreenData
 		
 		Try
 			'RetrieveButton is optional
@@ -177,8 +176,6 @@ ERROR_HANDLER:
 	Private Sub FillHistoryData(ByRef fa As AxVSFlex8U.AxVSFlexGrid, ByRef SQL As String)
 		
 		Dim RS As DAO.Recordset
-		Dim szDisplayText As String
-		Dim szDisplay As String
 		Dim DB As DAO.Database
 		Dim dataDatabase As String = "History"
 		
@@ -193,7 +190,7 @@ ERROR_HANDLER:
 			Err.Raise(lRetVal)
 		End If
 		
-		lRetVal = gDbObj.CreateDynaWise(DB, RS, SQL, DAO.RecordsetTypeEnum.dbOpenDynaset, "History", 4)
+		lRetVal = gDbObj.CreateDynaWise(DB, RS, SQL, DAO.RecordsetTypeEnum.dbOpenDynaset, "History", DAO.RecordsetOptionEnum.dbReadOnly)
 		If lRetVal <> 0 Then
 			Err.Raise(vbObjectError + 2602)
 		End If
@@ -206,7 +203,7 @@ ERROR_HANDLER:
 		DateConv = CreateObject("DateConversions.CDate")
 		
 		Select Case giPanelType
-			Case 1, 2, 3, 4, 5, 6, 17, 18, 37, 38, 39, 49, 50, 51
+			Case ePanelType.pnl9412, ePanelType.pnl9112, ePanelType.pnl7412, ePanelType.pnl7212, ePanelType.pnl5800, ePanelType.pnl5900, ePanelType.pnl9112B1, ePanelType.pnl7212B1, ePanelType.pnl9512G, ePanelType.pnl7512G, ePanelType.pnl7312G, ePanelType.pnl9412GV2, ePanelType.pnl7412GV2, ePanelType.pnl7212GV2
 				szLongFormatDateTime = DateConv.GetDateTimeFormatWithoutYearAndSec()
 			Case Else
 				szLongFormatDateTime = DateConv.GetDateTimeFormatWithoutSec()
