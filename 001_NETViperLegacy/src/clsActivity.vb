@@ -28,14 +28,7 @@ Friend Class clsActivity
 	Public Function Load(Optional ByRef rs As DAO.Recordset = Nothing) As Integer
 
 		Dim lErrNum, lRetVal As Integer
-		Dim fRecordSetCreated As Boolean
 		Dim szTable As String
-		Dim nConnectionType As Short
-		Dim szConnect As String
-		Dim lOptions As Integer
-		Dim nLoginType, nSecurityLevel As Short
-		Dim sDatabase As String
-		Dim szPassword As String
 		Dim rsLclDbRecordset As DAO.Recordset
 		Dim dbLocal As DAO.Database
 
@@ -43,7 +36,7 @@ Friend Class clsActivity
 
 		If rs Is Nothing Then
 			szTable = "Activity"
-			lRetVal = OpenSecureDB(szTable, dbLocal, fRecordSetCreated)
+			lRetVal = OpenSecureDB(szTable, dbLocal, False)
 			If lRetVal Then Err.Raise(lRetVal)
 			lRetVal = gDbObj.CreateDynaWise(dbLocal, rsLclDbRecordset, "Activity", 2, "Activity", 4)
 			If lRetVal Then Err.Raise(-2147218902)
@@ -102,15 +95,6 @@ LocalErr:
 	Public Function AddEntry(Optional ByRef rs As DAO.Recordset = Nothing) As Integer
 
 		Dim lErrNum, lRetVal As Integer
-		Dim fRecordSetCreated As Boolean
-		Dim szTable As String
-		Dim nConnectionType As Short
-		Dim szConnect As String
-		Dim lOptions As Integer
-		Dim nLoginType As Short
-		Dim nSecurityLevel As Short
-		Dim sDatabase As String
-		Dim szPassword As String
 		Dim rsLclActRecordset As DAO.Recordset
 		Dim rsLclDbRecordset As DAO.Recordset
 		Dim rsLclTypRecordset As DAO.Recordset
@@ -123,7 +107,7 @@ LocalErr:
 
         On Error GoTo LocalErr
 
-        lRetVal = OpenSecureDB("ActivityTypes", dbLocal, fRecordSetCreated)
+        lRetVal = OpenSecureDB("ActivityTypes", dbLocal, False)
         If lRetVal Then Err.Raise(lRetVal)
 
         lRetVal = gDbObj.CreateDynaWise(dbLocal, rsLclTypRecordset, "ActivityTypes", 2, "ActivityTypes", 4)
@@ -257,14 +241,7 @@ LocalErr:
 	Public Function RemoveOldestEntries(Optional ByRef rs As DAO.Recordset = Nothing) As Integer
 
 		Dim lErrNum, lRetVal As Integer
-		Dim fRecordSetCreated As Boolean
 		Dim szTable As String
-		Dim nConnectionType As Short
-		Dim szConnect As String
-		Dim lOptions As Integer
-		Dim nLoginType, nSecurityLevel As Short
-		Dim sDatabase As String
-		Dim szPassword As String
 		Dim rsLclActRecordset As DAO.Recordset
 		Dim dbLocal As DAO.Database
 		Dim sSQL As String
@@ -274,7 +251,7 @@ LocalErr:
 
 		If rs Is Nothing Then
 			szTable = "Activity"
-			lRetVal = OpenSecureDB(szTable, dbLocal, fRecordSetCreated)
+			lRetVal = OpenSecureDB(szTable, dbLocal, False)
 			If lRetVal Then Err.Raise(lRetVal)
 
 			' See if we need to remove any old one
@@ -319,14 +296,11 @@ LocalErr:
 
     Private Function MaxEntries() As Integer
 
-        Dim lErrNum As Integer
         Dim szTable As String
-        Dim lOptions As Integer
         Dim rsLclDbRecordset As DAO.Recordset
         Dim dbLocal As DAO.Database
         Dim lRetVal As Long
 
-        On Error GoTo MaxEntriesErr
         On Error GoTo MaxEntriesErr
 
         szTable = "tblActivityLogSize"
