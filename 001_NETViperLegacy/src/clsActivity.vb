@@ -103,7 +103,7 @@ LocalErr:
 		Dim lCatID As Integer
 		Dim oAcctNums As clsAcctNumbers
 		Dim nMaxEntries As Integer
-        Dim nType As Short
+        Dim nStatus As Short
 
         On Error GoTo LocalErr
 
@@ -126,11 +126,11 @@ LocalErr:
         rsLclTypRecordset.FindFirst("[ID] = " & lCatID)
         If rsLclTypRecordset.NoMatch Then Err.Raise(-2147220498)
 
-        nType = rsLclTypRecordset.Fields.Item("Status").Value
+        nStatus = rsLclTypRecordset.Fields.Item("Status").Value
 
         rsLclTypRecordset.Close()
         ' Check if we really wanna log it
-        If nType = 1 Then
+        If nStatus = 1 Then
             ' Get a new GUID
             lRetVal = GetGUID(szGUID)
             If lRetVal Then Err.Raise(lRetVal)
