@@ -132,22 +132,18 @@ Err_Renamed:
 		Dim rsOp As DAO.Recordset
 		Dim db As DAO.Database
 		Dim iStatus As Integer
-		Dim bUseTrans As Boolean
 		Dim szTName As String
 		Dim eTType As Short
-		Dim szSQL As String
 		
 		If rs Is Nothing Then
 			szTName = "Operator"
-			bUseTrans = False
-			iStatus = OpenSecureDB(szTName, db, bUseTrans)
+			iStatus = OpenSecureDB(szTName, db, False)
 			If iStatus Then
 				Err.Raise(iStatus)
 			End If
 			
 			eTType = 2
-			szSQL = "Operator"
-			iStatus = gDbObj.CreateDynaWise(db, rsOp, szTName, eTType, szSQL, 0)
+			iStatus = gDbObj.CreateDynaWise(db, rsOp, szTName, eTType, szTName, 0)
 			If iStatus Then
 				Err.Raise(-2147218902)
 			End If
@@ -193,24 +189,20 @@ Err_Renamed:
 		Dim rsOp As DAO.Recordset
 		Dim db As DAO.Database
 		Dim iStatus As Integer
-		Dim bUseTrans As Boolean
 		Dim szTName As String
 		Dim eTType As Short
-		Dim szSQL As String
 		
 		Save = 0
 		
 		If rs Is Nothing Then
 			szTName = "Operator"
-			bUseTrans = False
-			iStatus = OpenSecureDB(szTName, db, bUseTrans)
+			iStatus = OpenSecureDB(szTName, db, False)
 			If iStatus Then
 				Err.Raise(iStatus)
 			End If
 			
 			eTType = 2
-			szSQL = "Operator"
-			iStatus = gDbObj.CreateDynaWise(db, rsOp, szTName, eTType, szSQL, 0)
+			iStatus = gDbObj.CreateDynaWise(db, rsOp, szTName, eTType, szTName, 0)
 			If iStatus Then
 				Err.Raise(-2147218902)
 			End If
@@ -286,22 +278,18 @@ Err_Renamed:
 		Dim rsOp As DAO.Recordset
 		Dim db As DAO.Database
 		Dim iStatus As Integer
-		Dim bUseTrans As Boolean
 		Dim szTName As String
 		Dim eTType As Short
-		Dim szSQL As String
 		
 		If rs Is Nothing Then
 			szTName = "Operator"
-			bUseTrans = False
-			iStatus = OpenSecureDB(szTName, db, bUseTrans)
+			iStatus = OpenSecureDB(szTName, db, False)
 			If iStatus Then
 				Err.Raise(iStatus)
 			End If
 			
 			eTType = 2
-			szSQL = "Operator"
-			iStatus = gDbObj.CreateDynaWise(db, rsOp, szTName, eTType, szSQL, 4)
+			iStatus = gDbObj.CreateDynaWise(db, rsOp, szTName, eTType, szTName, 4)
 			If iStatus Then
 				Err.Raise(-2147218902)
 			End If
