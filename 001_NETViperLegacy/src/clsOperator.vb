@@ -345,10 +345,10 @@ Err_Renamed:
 		Resume
 	End Function
 	
-	Public Function Copy( ByRef  opTarget As clsOperator) As Integer
+	Public Function Copy( ByRef  opSource As clsOperator) As Integer
 		On Error GoTo Err_Renamed
 		
-		With opTarget
+		With opSource
 			szUserName = .szUserName
 			szName = .szName
 			szDescription = .szDescription
