@@ -847,16 +847,16 @@ ErrorHandler:
     End Function
 
     ''' <summary>
-    ''' Values flow from pnlTarget into this instance. szGUID and the lock state are not copied, so
+    ''' Values flow from pnlSource into this instance. szGUID and the lock state are not copied, so
     ''' this instance keeps its own identity and lock files.
     ''' </summary>
-    Public Function Copy(ByRef pnlTarget As clsPanel) As Integer
+    Public Function Copy(ByRef pnlSource As clsPanel) As Integer
 
         On Error GoTo ErrorHandler
 
-        'Copies information in pnlTarget
+        'Copies information in pnlSource
 
-        With pnlTarget
+        With pnlSource
             Me.lPanelTypeID = .lPanelTypeID
             Me.sName = .sName
             Me.sDescription = .sDescription
