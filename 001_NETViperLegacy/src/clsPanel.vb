@@ -471,8 +471,8 @@ ErrorHandler:
         Dim dNullDate As Date
         Dim TempDate As Date
         Dim AcctNums As clsAcctNumbers
-        Dim saPhone(0) As String
-        Dim bIsLonelyPhone As Boolean
+        Dim saAccts(0) As String
+        Dim bNoBlankAcct As Boolean
 
         On Error GoTo ErrorHandler
 
@@ -514,15 +514,15 @@ ErrorHandler:
 
             'Call on the clsAcctNumbers class
             AcctNums = New clsAcctNumbers
-            ' For these panel types saPhone(0) is left unset instead of "0000".
-            bIsLonelyPhone = lPanelTypeID = PanelTypeEnum.CMC1 Or lPanelTypeID = PanelTypeEnum.ACR100E Or lPanelTypeID = PanelTypeEnum.ACR100IP Or lPanelTypeID = PanelTypeEnum.ACR50Plus Or lPanelTypeID = PanelTypeEnum.ACR50Total Or lPanelTypeID = PanelTypeEnum.SLT3_USC211
+            ' For these panel types saAccts(0) is left unset instead of "0000".
+            bNoBlankAcct = lPanelTypeID = PanelTypeEnum.CMC1 Or lPanelTypeID = PanelTypeEnum.ACR100E Or lPanelTypeID = PanelTypeEnum.ACR100IP Or lPanelTypeID = PanelTypeEnum.ACR50Plus Or lPanelTypeID = PanelTypeEnum.ACR50Total Or lPanelTypeID = PanelTypeEnum.SLT3_USC211
 
-            If Not bIsLonelyPhone Then
+            If Not bNoBlankAcct Then
                 'Create a blank account number array
-                saPhone(0) = "0000"
+                saAccts(0) = "0000"
             End If
             'To avoid picking up acct. numbers on cloned records
-            i = AcctNums.UpdateAcctNumberDatabase(szGUID, saPhone, Nothing)
+            i = AcctNums.UpdateAcctNumberDatabase(szGUID, saAccts, Nothing)
             If i Then Err.Raise(i)
 
             i = gDbObj.AddNewDsWise(rsRef, 2, "")
