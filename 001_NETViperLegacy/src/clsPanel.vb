@@ -464,7 +464,7 @@ ErrorHandler:
     Public Function Save(Optional ByRef rs As DAO.Recordset = Nothing) As Integer
         Dim rsRef As DAO.Recordset 'temp recordset reference
         Dim db As DAO.Database
-        Dim temp As String
+        Dim sFileName As String
         Dim sTempSQL As String
         Dim bNew As Boolean
         Dim i As Integer
@@ -502,9 +502,9 @@ ErrorHandler:
             If i Then Err.Raise(i)
 
             'Make up a PIFDataFileName
-            i = ObtainUniqueFileName(gPIFDataDir, "dat", temp)
+            i = ObtainUniqueFileName(gPIFDataDir, "dat", sFileName)
             If i Then Err.Raise(i)
-            PIFDataFileName = gPIFDataDir & "\" & temp
+            PIFDataFileName = gPIFDataDir & "\" & sFileName
 
             'copy source pifdef to a PIFDataFileName if needed
             PIFDEFSourceFile = gPIFDataDir & "\" & PIFDEFSourceFile
@@ -644,7 +644,7 @@ ErrorHandler:
 
         On Error GoTo ErrorHandler
 
-        Dim temp As String
+        Dim sSQL As String
         Dim sTempSQL As String
         Dim i As Integer
 
@@ -737,8 +737,8 @@ ErrorHandler:
             'Check to see if there are any time windows for the panel
             szTimeWindowGUID = ""
             lActionMask = 0
-            temp = "SELECT TimeWindowGUID,ActionMask FROM WorkList WHERE PanelGUID = '" & Replace(szGUID, "'", "''") & "'"
-            i = gDbObj.CreateDynaWise(db, rsRef, temp, DAO.RecordsetTypeEnum.dbOpenDynaset, "WorkList")
+            sSQL = "SELECT TimeWindowGUID,ActionMask FROM WorkList WHERE PanelGUID = '" & Replace(szGUID, "'", "''") & "'"
+            i = gDbObj.CreateDynaWise(db, rsRef, sSQL, DAO.RecordsetTypeEnum.dbOpenDynaset, "WorkList")
             If i Then Err.Raise(-2147218902)
             ' Only the first WorkList row for the panel is used.
             If rsRef.RecordCount > 0 Then
@@ -750,8 +750,8 @@ ErrorHandler:
                     'Don't store it unless it still exists
                     'the panel is a suspended panel.  If the time window for
                     'this panel is gone, then it is no longer suspended
-                    temp = "SELECT GUID FROM TimeWindows WHERE GUID = '" & Replace(rsRef.Fields("TimeWindowGUID").Value, "'", "''") & "'"
-                    i = gDbObj.CreateDynaWise(db, rsTW, temp, DAO.RecordsetTypeEnum.dbOpenDynaset, "TimeWindows", DAO.RecordsetOptionEnum.dbReadOnly)
+                    sSQL = "SELECT GUID FROM TimeWindows WHERE GUID = '" & Replace(rsRef.Fields("TimeWindowGUID").Value, "'", "''") & "'"
+                    i = gDbObj.CreateDynaWise(db, rsTW, sSQL, DAO.RecordsetTypeEnum.dbOpenDynaset, "TimeWindows", DAO.RecordsetOptionEnum.dbReadOnly)
                     If i Then Err.Raise(-2147218902)
                     ' A TimeWindowGUID that points to a deleted time window is cleared in WorkList
                     ' here. Load therefore writes to the database even though the panel row itself
@@ -780,8 +780,8 @@ ErrorHandler:
             rsRef.Close()
 
             'Get PIFDEF info
-            temp = "SELECT PifDefinition,PegDefinition,HelpFile FROM PanelTypes WHERE [PanelTypeID] = " & lPanelTypeID
-            i = gDbObj.CreateDynaWise(db, rsRef, temp, DAO.RecordsetTypeEnum.dbOpenDynaset, "PanelTypes", DAO.RecordsetOptionEnum.dbReadOnly)
+            sSQL = "SELECT PifDefinition,PegDefinition,HelpFile FROM PanelTypes WHERE [PanelTypeID] = " & lPanelTypeID
+            i = gDbObj.CreateDynaWise(db, rsRef, sSQL, DAO.RecordsetTypeEnum.dbOpenDynaset, "PanelTypes", DAO.RecordsetOptionEnum.dbReadOnly)
             If i Then Err.Raise(-2147218902)
             If Not rsRef.EOF Then
 
@@ -802,8 +802,8 @@ ErrorHandler:
             rsRef.Close()
 
 
-            temp = "SELECT Memo FROM PanelNotes WHERE PanelGUID = '" & Replace(szGUID, "'", "''") & "' AND [NoteTypeID] = 2"
-            i = gDbObj.CreateDynaWise(db, rsRef, temp, DAO.RecordsetTypeEnum.dbOpenDynaset, "PanelNotes", DAO.RecordsetOptionEnum.dbReadOnly)
+            sSQL = "SELECT Memo FROM PanelNotes WHERE PanelGUID = '" & Replace(szGUID, "'", "''") & "' AND [NoteTypeID] = 2"
+            i = gDbObj.CreateDynaWise(db, rsRef, sSQL, DAO.RecordsetTypeEnum.dbOpenDynaset, "PanelNotes", DAO.RecordsetOptionEnum.dbReadOnly)
             If i Then Err.Raise(-2147218902)
             If Not rsRef.EOF Then
                 sAcctNotes = "" & rsRef.Fields("Memo").Value
