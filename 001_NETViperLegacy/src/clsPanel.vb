@@ -597,7 +597,7 @@ ErrorHandler:
         rsRef.Fields("DatalockID").Value = iDatalockID
         rsRef.Fields("ConnectionType").Value = iConnectionType
 
-        i = CInt(gDbObj.UpdateDsWise(rsRef, 2, ""))
+        i = gDbObj.UpdateDsWise(rsRef, 2, "")
         If i Then Err.Raise(-2147218901)
 
         rsRef.Close()
