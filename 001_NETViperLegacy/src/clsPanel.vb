@@ -252,9 +252,9 @@ Friend Class clsPanel
                                             frmTemp.Close()
                                             System.Windows.Forms.Application.DoEvents()
                                             If sCategory = "T" Then
-                                                MsgBox(GetMultiString(789) & vbCrLf & GetMultiString(790) & vbCrLf & GetMultiString(791) & vbCrLf & GetMultiString(792), 64, GetMultiString(793))
+                                                MsgBox(GetMultiString(789) & vbCrLf & GetMultiString(790) & vbCrLf & GetMultiString(791) & vbCrLf & GetMultiString(792), MsgBoxStyle.Information, GetMultiString(793))
                                             Else
-                                                MsgBox(GetMultiString(794) & vbCrLf & GetMultiString(790) & vbCrLf & GetMultiString(791) & vbCrLf & GetMultiString(792), 64, GetMultiString(793))
+                                                MsgBox(GetMultiString(794) & vbCrLf & GetMultiString(790) & vbCrLf & GetMultiString(791) & vbCrLf & GetMultiString(792), MsgBoxStyle.Information, GetMultiString(793))
                                             End If
 
                                             CloseLockFile(mUnlockFN)
@@ -307,11 +307,11 @@ Friend Class clsPanel
                                     If sCategory = "T" Then
                                         BoxTxt = GetMultiString(796)
                                         BoxTxt = ReplaceVariable(BoxTxt, "OPERATOR", sOpName)
-                                        MsgBox(BoxTxt & vbCrLf & GetMultiString(797), 64, GetMultiString(793))
+                                        MsgBox(BoxTxt & vbCrLf & GetMultiString(797), MsgBoxStyle.Information, GetMultiString(793))
                                     Else
                                         BoxTxt = GetMultiString(798)
                                         BoxTxt = ReplaceVariable(BoxTxt, "OPERATOR", sOpName)
-                                        MsgBox(BoxTxt & vbCrLf & GetMultiString(799), 64, GetMultiString(793))
+                                        MsgBox(BoxTxt & vbCrLf & GetMultiString(799), MsgBoxStyle.Information, GetMultiString(793))
                                     End If
 
                                 End If
@@ -322,11 +322,11 @@ Friend Class clsPanel
                             If sCategory = "T" Then
                                 BoxTxt = GetMultiString(779)
                                 BoxTxt = ReplaceVariable(BoxTxt, "OPERATOR", sOpName)
-                                MsgBox(BoxTxt & vbCrLf & GetMultiString(797), 64, GetMultiString(783))
+                                MsgBox(BoxTxt & vbCrLf & GetMultiString(797), MsgBoxStyle.Information, GetMultiString(783))
                             Else
                                 BoxTxt = GetMultiString(784)
                                 BoxTxt = ReplaceVariable(BoxTxt, "OPERATOR", sOpName)
-                                MsgBox(BoxTxt & vbCrLf & GetMultiString(799), 64, GetMultiString(786))
+                                MsgBox(BoxTxt & vbCrLf & GetMultiString(799), MsgBoxStyle.Information, GetMultiString(786))
                             End If
 
                         End If
