@@ -26,27 +26,27 @@ Friend Class clsDList
 		Dim sKey As String
 		Dim iRet As Integer
 		Dim sText As String
-		Dim dd As clsDTable
+		Dim oTable As clsDTable
 		Dim iParmCount As Short
 		Dim iLoop As Short
 		
 		' With a table given, only that one definition is read. Its database name must match
 		' szDBNAME exactly, including case.
 		If Not IsNothing(sDbTable) Then
-			dd = New clsDTable
-			With dd
+			oTable = New clsDTable
+			With oTable
 				.DBTABLE = sDbTable
 				iRet = .Load(szFilePath)
                 If iRet Then Err.Raise(iRet)
 				If .DBNAME = szDBNAME Then
                     ' The table name is the collection key, so a name already present raises an
                     ' error and ends the load through LoadError.
-                    mCol.Add(dd, .DBTABLE)
+                    mCol.Add(oTable, .DBTABLE)
 				Else
 					'don't add...different database
 				End If
 				
-			End With 'dd
+			End With 'oTable
 		Else
 			'no table passed...assume this flow
 			'from Data_Migration class...read through
@@ -70,8 +70,8 @@ Friend Class clsDList
 					' skipped.
 					If Left(sKey, 1) <> "'" Then
 						'load up the table object
-						dd = New clsDTable
-						With dd
+						oTable = New clsDTable
+						With oTable
 							.DID = sKey
 							sText = Space(256)
 							' An empty value returns 0, so the entry is skipped. Values over 255
@@ -96,7 +96,7 @@ Friend Class clsDList
 									' Unlike the single-table path, this match ignores case.
 									If UCase(.DBNAME) = UCase(szDBNAME) Then
 										'add the new table def object to collection
-										mCol.Add(dd, .DBTABLE)
+										mCol.Add(oTable, .DBTABLE)
 									Else
 										'don't add...different database
 									End If
@@ -106,7 +106,7 @@ Friend Class clsDList
 							Else
 								'don't add anything...something's wrong.
 							End If
-						End With 'dd
+						End With 'oTable
                     End If
 				Next iLoop
 			Else
@@ -117,7 +117,7 @@ Friend Class clsDList
 LoadExit: 
 		' Errors during cleanup are ignored so the exit path cannot re-enter the handler.
 		On Error Resume Next
-        dd = Nothing
+        oTable = Nothing
         Exit Function
         
 LoadError: 
@@ -134,12 +134,12 @@ LoadError:
 	''' </summary>
 	Public Function Save(ByVal szFilePath As String, ByVal szWhere As String, ByVal szDBNAME As String, Optional ByRef iDbType As Short = 0, Optional ByRef sDbTable As Object = Nothing) As Integer
 		On Error GoTo SaveError
-		Dim dd As clsDTable
+		Dim oTable As clsDTable
 		Dim i As Short
 		Dim iRet As Integer
 		
-		dd = New clsDTable
-		With dd
+		oTable = New clsDTable
+		With oTable
 			Select Case iDbType
 				Case 0 'ACCESS
 					.DBTYPE = "ACCESS"
@@ -184,11 +184,11 @@ LoadError:
 				Next i
 			End If
 			
-		End With 'dd
+		End With 'oTable
 		Save = 0
 SaveExit: 
 		On Error Resume Next
-        dd = Nothing
+        oTable = Nothing
         Exit Function
         
 SaveError: 
