@@ -586,7 +586,7 @@ ProcError:
         ' Panel type IDs outside these groups get no names copied, but the panel row is still
         ' saved and the PIF is still written back.
         Select Case lPanelTypeID
-            Case 1, 2, 3, 4, 5, 6
+            Case ePanelType.pnl9412, ePanelType.pnl9112, ePanelType.pnl7412, ePanelType.pnl7212, ePanelType.pnl5800, ePanelType.pnl5900
                 ' MRX Series (incl. RP-1200)
                 If szPanelCityName = "" Then
                     rsPanel.Fields("Description").Value = GetMultiString(395)
@@ -595,7 +595,7 @@ ProcError:
                 ' The first 8 PART Zones must be ported to 16 zones, ignored otherwise.
                 Import9412(PIF)
 
-            Case 17, 18
+            Case ePanelType.pnl9112B1, ePanelType.pnl7212B1
                 ' RAM 3 Only (B-1 and B-2)
                 If szPanelCityName = "" Then
                     szPanelName = GetMultiString(396)
@@ -606,7 +606,7 @@ ProcError:
 
                 ' The first 8 PART Zones must be ported to 16 zones, ignored otherwise.
                 ImportB1(PIF)
-            Case 9, 11, 12, 14, 15, 16
+            Case ePanelType.pnl8112G2, ePanelType.pnl8112E1, ePanelType.pnl8112E, ePanelType.pnl8112G, ePanelType.pnl8112G1, ePanelType.pnl8112A
                 ' ADVANCED Series (8112, GCM, X-20, X-50, FSC, ACM)
                 If szPanelCityName = "" Then
                     szPanelName = GetMultiString(396)
@@ -616,7 +616,7 @@ ProcError:
 
 
                 Import8112(PIF, lPanelTypeID)
-            Case 21, 22, 23
+            Case ePanelType.pnl2212, ePanelType.pnl2112, ePanelType.pnl2012
                 ' Mk IV  (Part; Point, ADP)
                 If szPanelCityName = "" Then
                     szPanelName = GetMultiString(396)
@@ -698,13 +698,13 @@ ProcError:
         ' --------------------------------------------------------------------- User Names
         Select Case lPanelType
             ' Type 9 copies every field, starting at index 1.
-            Case 9  ' PowerSeries
+            Case ePanelType.pnl8112G2  ' PowerSeries
                 For wCount = 0 To lWmax - 1
                     szString = fieldx(sItem, wCount + 1, Chr(16))
                     PIF.SetParam(10, wCount + 1, 1, szString)
                 Next wCount
 
-            Case 11, 12, 14, 15, 16 ' Advanced
+            Case ePanelType.pnl8112E1, ePanelType.pnl8112E, ePanelType.pnl8112G, ePanelType.pnl8112G1, ePanelType.pnl8112A ' Advanced
                 wCount = 0
                 ' Fourteen names are always written, whatever the field count. Names 1 to 8 go to
                 ' indexes 1 to 8, and names 9 to 14 go to indexes 65 to 70 (wCount + 57, so 8
@@ -754,7 +754,7 @@ ProcError:
         '-------------------------------------------------------------------- (Card Users)
 
 
-        If lPanelType = 16 Then
+        If lPanelType = ePanelType.pnl8112A Then
             ' Card Users.
             lErr = ReadItemString(TOCIndex.Item("Card_Users").ItemNo, sItem)
             If lErr Then Err.Raise(lErr)
@@ -1005,11 +1005,11 @@ ProcError:
         ' We are only concerned with zones if the panel is a PowerSeries.
         Dim bIsPowerSeries As Boolean
         ' Types 9, 14 and 15 are capped at 144 zone texts; 11, 12 and 16 are capped at 8.
-        bIsPowerSeries = (lPanelType = 9) Or (lPanelType = 15) Or (lPanelType = 14)
+        bIsPowerSeries = (lPanelType = ePanelType.pnl8112G2) Or (lPanelType = ePanelType.pnl8112G1) Or (lPanelType = ePanelType.pnl8112G)
 
         Select Case lPanelType
             ' Reference Only PANEL TYPES go here ( ADVANCED )
-            Case 9, 11, 12, 14, 15, 16
+            Case ePanelType.pnl8112G2, ePanelType.pnl8112E1, ePanelType.pnl8112E, ePanelType.pnl8112G, ePanelType.pnl8112G1, ePanelType.pnl8112A
                 ' A missing item does not abort. Read errors are ignored here, and the loop runs
                 ' over whatever was read.
                 On Error Resume Next
@@ -1062,14 +1062,14 @@ ProcError:
                     End If
                 Next wCount
 
-            Case 17, 18
+            Case ePanelType.pnl9112B1, ePanelType.pnl7212B1
                 On Error Resume Next
                 lErr = ReadItemString(TOCIndex.Item("Point_Notes").ItemNo, sItem)
                 If lErr Then Err.Raise(lErr)
                 ' Notes delimeted by 0x10
                 wMax = FieldCount(sItem, Chr(16))
 
-                If lPanelType = 17 Then   ' B1 can have 136
+                If lPanelType = ePanelType.pnl9112B1 Then   ' B1 can have 136
                     If wMax > 136 Then wMax = 136
                 Else    ' B2 can have 48
                     If wMax > 48 Then wMax = 48
@@ -1088,15 +1088,15 @@ ProcError:
                         PIF.SetParam(35, wCount - 1, 1, 1)
                     End If
                 Next wCount
-            Case 21, 22, 23
+            Case ePanelType.pnl2212, ePanelType.pnl2112, ePanelType.pnl2012
                 On Error Resume Next
                 lErr = ReadItemString(TOCIndex.Item("Point_Notes").ItemNo, sItem)
                 If lErr Then Err.Raise(lErr)
                 wMax = FieldCount(sItem, Chr(16))
                 ' Mk IV P Part only supports up to 24.   ADP advanced only supports 8, convention is 6.
-                If lPanelType = 21 Then
+                If lPanelType = ePanelType.pnl2212 Then
                     If wMax > 24 Then wMax = 24
-                ElseIf lPanelType = 22 Then
+                ElseIf lPanelType = ePanelType.pnl2112 Then
                     If wMax > 8 Then wMax = 8
                 Else
                     If wMax > 6 Then wMax = 6
@@ -1113,7 +1113,7 @@ ProcError:
                         If Len(szString) > 64 Then szString = Mid(szString, 1, 61) & "..."
                         ' Type 22 keeps point texts in parameter 17, and the other types keep them
                         ' in 25.
-                        If lPanelType = 22 Then
+                        If lPanelType = ePanelType.pnl2112 Then
                             PIF.SetParam(17, wCount - 1, 1, szString)
                         Else
                             PIF.SetParam(25, wCount - 1, 1, szString)
@@ -1537,18 +1537,18 @@ ProcError:
         wMax = FieldCount(sItem, Chr(16))
 
         Select Case lPanelType
-            Case 21, 23     ' P - Part only has 32 names.
+            Case ePanelType.pnl2212, ePanelType.pnl2012     ' P - Part only has 32 names.
                 For wCount = 0 To wMax - 1
                     vData = fieldx(sItem, wCount + 1, Chr(16))
                     PIF.SetParam(22, wCount, 1, vData)
                 Next wCount
-            Case 22 ' ADP
+            Case ePanelType.pnl2112 ' ADP
                 For wCount = 0 To wMax - 1
                     vData = fieldx(sItem, wCount + 1, Chr(16))
                     PIF.SetParam(14, wCount, 1, vData)
                 Next wCount
         End Select
-        If lPanelType = 22 Then
+        If lPanelType = ePanelType.pnl2112 Then
             '--------------------------------------------------------------------- Point Names
             lErr = ReadItemString(TOCIndex.Item("Point_Text").ItemNo, sItem)
             If lErr Then Err.Raise(lErr)
@@ -2210,14 +2210,14 @@ ProcError:
 
         Select Case lPanelTypeID
             ' Import Part 1 - Basic Definition.
-            Case 1, 2, 3, 4, 5, 6         ' MRX Series (incl. RP-1200)
+            Case ePanelType.pnl9412, ePanelType.pnl9112, ePanelType.pnl7412, ePanelType.pnl7212, ePanelType.pnl5800, ePanelType.pnl5900         ' MRX Series (incl. RP-1200)
                 If szNewDescrip = "" Then
                     szNewDescrip = GetMultiString(395)
                 End If
                 ' The first 8 PART Zones must be ported to 16 zones, ignored otherwise.
                 Import9412(PIF)
 
-            Case 17, 18
+            Case ePanelType.pnl9112B1, ePanelType.pnl7212B1
                 ' RAM 3 Only (B-1 and B-2)
                 If szNewDescrip = "" Then
                     sName = GetMultiString(396)
@@ -2228,7 +2228,7 @@ ProcError:
 
                 ' The first 8 PART Zones must be ported to 16 zones, ignored otherwise.
                 ImportB1(PIF)
-            Case 9, 11, 12, 14, 15, 16
+            Case ePanelType.pnl8112G2, ePanelType.pnl8112E1, ePanelType.pnl8112E, ePanelType.pnl8112G, ePanelType.pnl8112G1, ePanelType.pnl8112A
                 ' ADVANCED Series (8112, GCM, X-20, X-50, FSC, ACM)
                 If szNewDescrip = "" Then
                     sName = GetMultiString(396)
@@ -2238,7 +2238,7 @@ ProcError:
 
 
                 Import8112(PIF, lPanelTypeID)
-            Case 21, 22, 23
+            Case ePanelType.pnl2212, ePanelType.pnl2112, ePanelType.pnl2012
                 ' Mk IV  (Part; Point, ADP)
                 If szNewDescrip = "" Then
                     sName = GetMultiString(396)
