@@ -1050,7 +1050,7 @@ ProcError:
 
                         ' The full text goes to the notes table; only the PIF copy is shortened
                         ' below.
-                        AddNote(rsPN, szPanelGUID, 1, sNoteText, szString)
+                        AddNote(rsPN, szPanelGUID, eNoteTypeID.ntidZONE_PT_NOTES, sNoteText, szString)
                         ' If More than 64 characters, shorten it in the item to prevent paramstring errors.
                         If Len(szString) > 64 Then
                             ' 61 characters plus "..." makes exactly 64.
@@ -1082,7 +1082,7 @@ ProcError:
                     If szString <> "" Then
                         sNoteText = GetMultiString(399)
                         sNoteText = ReplaceVariable(sNoteText, "NOTE", wCount)
-                        AddNote(rsPN, szPanelGUID, 1, sNoteText, szString)
+                        AddNote(rsPN, szPanelGUID, eNoteTypeID.ntidZONE_PT_NOTES, sNoteText, szString)
 
                         ' Always record data as point type = close.
                         PIF.SetParam(35, wCount - 1, 1, 1)
@@ -1109,7 +1109,7 @@ ProcError:
                     If szString <> "" Then
                         sNoteText = GetMultiString(400)
                         sNoteText = ReplaceVariable(sNoteText, "POINT", wCount)
-                        AddNote(rsPN, szPanelGUID, 1, sNoteText, szString)
+                        AddNote(rsPN, szPanelGUID, eNoteTypeID.ntidZONE_PT_NOTES, sNoteText, szString)
                         If Len(szString) > 64 Then szString = Mid(szString, 1, 61) & "..."
                         ' Type 22 keeps point texts in parameter 17, and the other types keep them
                         ' in 25.
@@ -1134,7 +1134,7 @@ ProcError:
         For wCount = 0 To wMax - 1
             szString = fieldx(sItem, wCount + 1, Chr(16))
             If szString <> "" Then
-                AddNote(rsPN, szPanelGUID, 2, GetMultiString(401), szString)
+                AddNote(rsPN, szPanelGUID, eNoteTypeID.ntidACCOUNT_NOTES, GetMultiString(401), szString)
             End If
         Next wCount
         ' The PIF is saved to the file it was loaded from, through its Datfile property.
@@ -1985,7 +1985,7 @@ ProcError:
             wNoteTypeID = CShort(fieldx(sItem, i + 1, Chr(16)))
             szNoteData = fieldx(sItem, i + 3, Chr(16))
             ' A type 1 note with an empty memo is not stored; empty notes of other types are.
-            If wNoteTypeID = 1 And szNoteData = "" Then GoTo NextNote
+            If wNoteTypeID = eNoteTypeID.ntidZONE_PT_NOTES And szNoteData = "" Then GoTo NextNote
             lErr = gDbObj.AddNewDsWise(rs, 2, "")
             If lErr Then Err.Raise(lErr)
             rs.Fields("PanelGUID").Value = szPanelGUID
