@@ -1385,8 +1385,8 @@ ProcError:
         Dim vErrData As Object
         Dim lAction As Object
         Dim lForm As frmCustInput
-        Dim bGoodName As Boolean
-        Dim lErr2 As Integer
+        Dim bDuplicate As Boolean
+        Dim lErr As Integer
 
 
         GetNewPanelName = eFileActions.FILE_NOACTION
@@ -1398,7 +1398,7 @@ ProcError:
         ' The dialog repeats until a non-empty name is given that is not flagged as a duplicate.
         ' Cancel and skip leave at once.
         Do
-            bGoodName = False
+            bDuplicate = False
             lForm = New frmCustInput
             lAction = lForm.GetFileName(sDupPanelName, Category)
             ' Skip-all is reduced to skip, so callers see only skip, cancel, overwrite or a new
@@ -1411,16 +1411,16 @@ ProcError:
                 If Not lAction = eFileActions.FILE_OVERWRITE Then
                     If Not bAllowDuplicate Then
                         If Category = "U" Then
-                            lErr2 = ChkForDuplicatePnlNames(sDupPanelName)
+                            lErr = ChkForDuplicatePnlNames(sDupPanelName)
                         Else
-                            lErr2 = ChkForDuplicateTempNames(sDupPanelName)
+                            lErr = ChkForDuplicateTempNames(sDupPanelName)
                         End If
-                        '------------------------------------------------------lErr2 is non-zero for a duplicate
-                        bGoodName = (lErr2 <> 0)
+                        '------------------------------------------------------lErr is non-zero for a duplicate
+                        bDuplicate = (lErr <> 0)
                     End If
                 End If
             End If
-        Loop Until (Len(sDupPanelName) > 0 And Not bGoodName)
+        Loop Until (Len(sDupPanelName) > 0 And Not bDuplicate)
         GetNewPanelName = lAction
 
 
