@@ -1743,7 +1743,7 @@ ProcError:
         Dim szNewField As String
         Dim szTemp As String
         Dim lLenLimit As Short
-        Dim tNot As Object
+        Dim vInfo As Object
         Dim i As Short
         Dim sNameField As String
         Dim lAction As eFileActions
@@ -1831,8 +1831,8 @@ ProcError:
                     Case "UnattendedStatus"
                         ' Element 8 of the array from RequestInfo for this panel type chooses
                         ' automatic or disabled. If the lookup fails, the status is disabled.
-                        lErr = RequestInfo(iPnlTypeID, tNot)
-                        If (lErr <> 0) OrElse Not tNot(8) Then
+                        lErr = RequestInfo(iPnlTypeID, vInfo)
+                        If (lErr <> 0) OrElse Not vInfo(8) Then
                             szNewField = CStr(eUnattendedStatusSpecial.USS_DISABLED)
                         Else
                             szNewField = CStr(eUnattendedStatusSpecial.USS_AUTOMATIC)
