@@ -1189,8 +1189,8 @@ ProcError:
         ' hold the TOC positions of account and note items, which are processed after all panels
         ' exist.
         Dim lcValid As New Collection
-        Dim lcSpecialData As New Collection
-        Dim lcUnSupported As New Collection
+        Dim lcAccountItems As New Collection
+        Dim lcNoteItems As New Collection
 
         Dim sData As String
         Dim sPanelKey As String
@@ -1237,9 +1237,9 @@ ProcError:
                             System.Windows.Forms.Application.DoEvents()
 
                         Case "PANEL-ACCOUNT"
-                            lcSpecialData.Add(iKey)
+                            lcAccountItems.Add(iKey)
                         Case "PANEL-NOTES"  ' Notes.
-                            lcUnSupported.Add(iKey)
+                            lcNoteItems.Add(iKey)
                         Case Else
                             ' Process of elimination.
                             If pbar.Value + 1 <= pbar.Maximum Then
@@ -1258,8 +1258,8 @@ ProcError:
         Dim lPanelIDIdx As Short
 
         ' Process the account data next.  It is only imported for panels that were imported.
-        For lPanelIDIdx = 1 To lcSpecialData.Count
-            lDataIdx = lcSpecialData.Item(lPanelIDIdx)
+        For lPanelIDIdx = 1 To lcAccountItems.Count
+            lDataIdx = lcAccountItems.Item(lPanelIDIdx)
             ' With ";" as the import delimiter, the old panel identifier is the first field of the
             ' account item. Otherwise it is the third part of the TOC key.
             If IMPORT_FIELD_DELIMITER = ";" Then
@@ -1289,8 +1289,8 @@ ProcError:
 
         '--------------------------------------------------
         ' Process the notes section.
-        For lPanelIDIdx = 1 To lcUnSupported.Count
-            lDataIdx = lcUnSupported.Item(lPanelIDIdx)
+        For lPanelIDIdx = 1 To lcNoteItems.Count
+            lDataIdx = lcNoteItems.Item(lPanelIDIdx)
             sData = fieldx(TOCIndex.Item(lDataIdx).Key, 3, ";")
             ' The 'ValidCollection' is keyed by the old panel identifier.
             On Error Resume Next
@@ -1313,8 +1313,8 @@ ProcExit:
         On Error Resume Next
         ' Exit gracefully.
         lcValid = Nothing
-        lcSpecialData = Nothing
-        lcUnSupported = Nothing
+        lcAccountItems = Nothing
+        lcNoteItems = Nothing
 
         Exit Function
 
