@@ -2066,8 +2066,6 @@ ProcError:
         On Error GoTo ProcError
 
 
-        Const FILE_DEFAULT_FORMAT As String = mcDATA_FILE_EXT
-
         Dim vErrData As Object
         Dim szPIFFullName As String
         Dim iFileNum As Short
@@ -2080,7 +2078,7 @@ ProcError:
 
         ' A unique name in gPIFDataDir is chosen. The Dir check below still refuses to overwrite a
         ' file and returns 58.
-        lErr = ObtainUniqueFileName(gPIFDataDir, FILE_DEFAULT_FORMAT, FileName)
+        lErr = ObtainUniqueFileName(gPIFDataDir, mcDATA_FILE_EXT, FileName)
         If lErr Then Err.Raise(lErr)
 
         szPIFFullName = gPIFDataDir & "\" & FileName
