@@ -73,11 +73,9 @@ Module modImport
         lErr = CleanPath(FileName)
         If lErr Then Err.Raise(lErr)
         miFileNum = FreeFile()
-        Dim szMMsg As String
         Dim iItem As Short
         Dim clsTOC As clsTOCEntry
         If lAccess = eFileAccessTypes.eFileRead Then
-            szMMsg = "Open File"
             FileOpen(miFileNum, FileName, OpenMode.Binary, OpenAccess.Read)
 
             ' Get file Descriptor and Header.
@@ -114,7 +112,6 @@ Module modImport
             Next iItem
         Else
             ' WRITE MODE!
-            szMMsg = "Open File for Write"
             FileOpen(miFileNum, FileName, OpenMode.Binary, OpenAccess.Write)
             ' Write mode starts with an empty index and reads nothing from the file.
             TOCIndex = New Collection
