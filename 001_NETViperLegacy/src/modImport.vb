@@ -1934,7 +1934,6 @@ ProcError:
                 ' record.
                 lLenLimit = rs.Fields(i).Size
 
-                szTemp = New String(" "c, 255)
                 szTemp = Mid(szNewField, 1, lLenLimit)
                 szNewField = Trim(szTemp)
                 Resume
