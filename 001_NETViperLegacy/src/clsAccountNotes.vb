@@ -21,7 +21,7 @@ Friend Class clsAccountNotes
 
         Display = OpenSecureDB("PanelNotes", db, True)
         If Display Then Err.Raise(Display)
-        If gDbObj.CreateDynaWise(db, rs, "PanelNotes", 2, "PanelNotes", 4) Then Err.Raise(-2147218902)
+        If gDbObj.CreateDynaWise(db, rs, "PanelNotes", DAO.RecordsetTypeEnum.dbOpenDynaset, "PanelNotes", DAO.RecordsetOptionEnum.dbReadOnly) Then Err.Raise(-2147218902)
         Do Until rs.EOF
             If "" & rs.Fields("PanelGUID").Value = szPanelGUID And Val("" & rs.Fields("NoteTypeID").Value) = eNoteTypeID.ntidACCOUNT_NOTES Then
                 sNotes &= rs.Fields("NoteHeader").Value & vbCrLf & rs.Fields("Memo").Value & vbCrLf & vbCrLf

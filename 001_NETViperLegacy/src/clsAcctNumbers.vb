@@ -52,7 +52,7 @@ ErrHandler:
 
 		FindAcctNumberDatabase = OpenSecureDB(TBL_PANELACCOUNTS, db, True)
 		If FindAcctNumberDatabase Then Err.Raise(FindAcctNumberDatabase)
-		If gDbObj.CreateDynaWise(db, rs, "SELECT * FROM tPnlActs ORDER BY AreaNumber", 2, TBL_PANELACCOUNTS, 4) Then Err.Raise(-2147218902)
+		If gDbObj.CreateDynaWise(db, rs, "SELECT * FROM tPnlActs ORDER BY AreaNumber", DAO.RecordsetTypeEnum.dbOpenDynaset, TBL_PANELACCOUNTS, DAO.RecordsetOptionEnum.dbReadOnly) Then Err.Raise(-2147218902)
 		Do Until rs.EOF
 			If rs.Fields("PanelGUID").Value = szGUID Then
 				sAcct = "" & rs.Fields("AccountID").Value
@@ -91,7 +91,7 @@ ErrHandler:
 		ElseIf Not IsArray(vList) Then
 			vList = New Object() {vList}
 		End If
-		If gDbObj.CreateDynaWise(db, rs, sTable, 2, sTable, 0) Then Err.Raise(-2147218902)
+		If gDbObj.CreateDynaWise(db, rs, sTable, DAO.RecordsetTypeEnum.dbOpenDynaset, sTable, 0) Then Err.Raise(-2147218902)
 		Do Until rs.EOF
 			If rs.Fields("PanelGUID").Value = szGUID Then
 				If gDbObj.DeleteDsWise(rs, 0, "") Then Err.Raise(-2147218903)

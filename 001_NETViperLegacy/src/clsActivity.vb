@@ -38,7 +38,7 @@ Friend Class clsActivity
 			szTable = "Activity"
 			lRetVal = OpenSecureDB(szTable, dbLocal, False)
 			If lRetVal Then Err.Raise(lRetVal)
-			lRetVal = gDbObj.CreateDynaWise(dbLocal, rsLclDbRecordset, "Activity", 2, "Activity", 4)
+			lRetVal = gDbObj.CreateDynaWise(dbLocal, rsLclDbRecordset, "Activity", DAO.RecordsetTypeEnum.dbOpenDynaset, "Activity", DAO.RecordsetOptionEnum.dbReadOnly)
 			If lRetVal Then Err.Raise(-2147218902)
 		Else
 			rsLclDbRecordset = rs
@@ -110,7 +110,7 @@ LocalErr:
         lRetVal = OpenSecureDB("ActivityTypes", dbLocal, False)
         If lRetVal Then Err.Raise(lRetVal)
 
-        lRetVal = gDbObj.CreateDynaWise(dbLocal, rsLclTypRecordset, "ActivityTypes", 2, "ActivityTypes", 4)
+        lRetVal = gDbObj.CreateDynaWise(dbLocal, rsLclTypRecordset, "ActivityTypes", DAO.RecordsetTypeEnum.dbOpenDynaset, "ActivityTypes", DAO.RecordsetOptionEnum.dbReadOnly)
         If lRetVal Then Err.Raise(-2147218902)
 
         rsLclTypRecordset.FindFirst("[ID] = " & lActivityTypeID)
@@ -142,7 +142,7 @@ LocalErr:
                     sSQL = "SELECT Panel.Name,PanelTypes.Name FROM Panel INNER JOIN " & _
                           "PanelTypes ON Panel.PanelType = PanelTypes.PanelTypeID WHERE Panel.GUID = '" & Replace(szPanelGUID, "'", "''") & "'"
 
-                    lRetVal = gDbObj.CreateDynaWise(dbLocal, rsLclDbRecordset, sSQL, 2, "Panel", 4)
+                    lRetVal = gDbObj.CreateDynaWise(dbLocal, rsLclDbRecordset, sSQL, DAO.RecordsetTypeEnum.dbOpenDynaset, "Panel", DAO.RecordsetOptionEnum.dbReadOnly)
                     If lRetVal Then Err.Raise(-2147218902)
 
                     If rsLclDbRecordset.RecordCount > 0 Then
@@ -168,7 +168,7 @@ LocalErr:
 				' Open activity table with our lock
 				If rs Is Nothing Then
 					sSQL = "SELECT * FROM Activity ORDER BY CreateDate"
-					lRetVal = gDbObj.CreateDynaWise(dbLocal, rsLclActRecordset, sSQL, 2, "Activity", 0)
+					lRetVal = gDbObj.CreateDynaWise(dbLocal, rsLclActRecordset, sSQL, DAO.RecordsetTypeEnum.dbOpenDynaset, "Activity", 0)
 					If lRetVal Then Err.Raise(-2147218902)
 				Else
 					rsLclActRecordset = rs
@@ -256,7 +256,7 @@ LocalErr:
 
 			' See if we need to remove any old one
 			sSQL = "SELECT * FROM [Activity] ORDER BY CreateDate"
-			lRetVal = gDbObj.CreateDynaWise(dbLocal, rsLclActRecordset, sSQL, 2, szTable, 0)
+			lRetVal = gDbObj.CreateDynaWise(dbLocal, rsLclActRecordset, sSQL, DAO.RecordsetTypeEnum.dbOpenDynaset, szTable, 0)
 			If lRetVal Then Err.Raise(-2147218902)
 		Else
 			rsLclActRecordset = rs
@@ -307,7 +307,7 @@ LocalErr:
         lRetVal = OpenSecureDB(szTable, dbLocal, False)
         If lRetVal Then Err.Raise(lRetVal)
 
-        lRetVal = gDbObj.CreateDynaWise(dbLocal, rsLclDbRecordset, szTable, 2, szTable, 4)
+        lRetVal = gDbObj.CreateDynaWise(dbLocal, rsLclDbRecordset, szTable, DAO.RecordsetTypeEnum.dbOpenDynaset, szTable, DAO.RecordsetOptionEnum.dbReadOnly)
         If lRetVal Then Err.Raise(-2147218902)
 
         ' The limit is the first column of the first row of tblActivityLogSize.

@@ -289,7 +289,7 @@ Err_Renamed:
 			End If
 			
 			eTType = 2
-			iStatus = gDbObj.CreateDynaWise(db, rsOp, szTName, eTType, szTName, 4)
+			iStatus = gDbObj.CreateDynaWise(db, rsOp, szTName, eTType, szTName, DAO.RecordsetOptionEnum.dbReadOnly)
 			If iStatus Then
 				Err.Raise(-2147218902)
 			End If

@@ -428,7 +428,7 @@ ProcError:
 
         ' Val turns the stored product text into a number, so only digits reach the SQL string.
         ' Text with no leading number gives 0.
-        lErr = gDbObj.CreateDynaWise(db, rsPT, "SELECT * FROM [PanelTypes] WHERE [ProductID] = " & CStr(Val(ProductID)) & " ORDER BY Name", 2, "PanelTypes", 4)
+        lErr = gDbObj.CreateDynaWise(db, rsPT, "SELECT * FROM [PanelTypes] WHERE [ProductID] = " & CStr(Val(ProductID)) & " ORDER BY Name", DAO.RecordsetTypeEnum.dbOpenDynaset, "PanelTypes", DAO.RecordsetOptionEnum.dbReadOnly)
         If lErr Then Err.Raise(-2147218902)
         ' DAO counts dynaset rows only as far as they have been visited, so the cursor moves to
         ' the end before RecordCount is read. An empty result has no last row to move to.
@@ -2134,7 +2134,7 @@ ProcError:
 
         Dim vErrData As Object
         Dim rs As DAO.Recordset
-        lErr = gDbObj.CreateDynaWise(db, rs, "SELECT PanelTypeID FROM [PanelTypes] WHERE [PanelTypeID] = " & CStr(PanelType), 2, "PanelTypes", 4)
+        lErr = gDbObj.CreateDynaWise(db, rs, "SELECT PanelTypeID FROM [PanelTypes] WHERE [PanelTypeID] = " & CStr(PanelType), DAO.RecordsetTypeEnum.dbOpenDynaset, "PanelTypes", DAO.RecordsetOptionEnum.dbReadOnly)
         If lErr Then Err.Raise(-2147218902)
         ' An empty result gives -1, and a query failure returns the error number, so any non-zero
         ' result counts as invalid.
@@ -2267,7 +2267,7 @@ ProcError:
                 If lErr <> 0 Then Err.Raise(lErr)
 
                 ' Construct a recordset of panel notes.
-                lErr = gDbObj.CreateDynaWise(db, rs, "PanelNotes", 2, "PanelNotes", 0)
+                lErr = gDbObj.CreateDynaWise(db, rs, "PanelNotes", DAO.RecordsetTypeEnum.dbOpenDynaset, "PanelNotes", 0)
                 If lErr <> 0 Then Err.Raise(-2147218902)
                 lErr = ImportRefOnly(rs, PIF, pbar, lPanelTypeID, szGUID)
                 If lErr <> 0 Then Err.Raise(-2147220303)
