@@ -28,14 +28,7 @@ Friend Class clsActivity
 	Public Function Load(Optional ByRef rs As DAO.Recordset = Nothing) As Integer
 
 		Dim lErrNum, lRetVal As Integer
-		Dim fRecordSetCreated As Boolean
 		Dim szTable As String
-		Dim nConnectionType As Short
-		Dim szConnect As String
-		Dim lOptions As Integer
-		Dim nLoginType, nSecurityLevel As Short
-		Dim sDatabase As String
-		Dim szPassword As String
 		Dim rsLclDbRecordset As DAO.Recordset
 		Dim dbLocal As DAO.Database
 
@@ -43,9 +36,9 @@ Friend Class clsActivity
 
 		If rs Is Nothing Then
 			szTable = "Activity"
-			lRetVal = OpenSecureDB(szTable, dbLocal, fRecordSetCreated)
+			lRetVal = OpenSecureDB(szTable, dbLocal, False)
 			If lRetVal Then Err.Raise(lRetVal)
-			lRetVal = gDbObj.CreateDynaWise(dbLocal, rsLclDbRecordset, "Activity", 2, "Activity", 4)
+			lRetVal = gDbObj.CreateDynaWise(dbLocal, rsLclDbRecordset, "Activity", DAO.RecordsetTypeEnum.dbOpenDynaset, "Activity", DAO.RecordsetOptionEnum.dbReadOnly)
 			If lRetVal Then Err.Raise(-2147218902)
 		Else
 			rsLclDbRecordset = rs
@@ -102,15 +95,6 @@ LocalErr:
 	Public Function AddEntry(Optional ByRef rs As DAO.Recordset = Nothing) As Integer
 
 		Dim lErrNum, lRetVal As Integer
-		Dim fRecordSetCreated As Boolean
-		Dim szTable As String
-		Dim nConnectionType As Short
-		Dim szConnect As String
-		Dim lOptions As Integer
-		Dim nLoginType As Short
-		Dim nSecurityLevel As Short
-		Dim sDatabase As String
-		Dim szPassword As String
 		Dim rsLclActRecordset As DAO.Recordset
 		Dim rsLclDbRecordset As DAO.Recordset
 		Dim rsLclTypRecordset As DAO.Recordset
@@ -119,14 +103,14 @@ LocalErr:
 		Dim lCatID As Integer
 		Dim oAcctNums As clsAcctNumbers
 		Dim nMaxEntries As Integer
-        Dim nType As Short
+        Dim nStatus As Short
 
         On Error GoTo LocalErr
 
-        lRetVal = OpenSecureDB("ActivityTypes", dbLocal, fRecordSetCreated)
+        lRetVal = OpenSecureDB("ActivityTypes", dbLocal, False)
         If lRetVal Then Err.Raise(lRetVal)
 
-        lRetVal = gDbObj.CreateDynaWise(dbLocal, rsLclTypRecordset, "ActivityTypes", 2, "ActivityTypes", 4)
+        lRetVal = gDbObj.CreateDynaWise(dbLocal, rsLclTypRecordset, "ActivityTypes", DAO.RecordsetTypeEnum.dbOpenDynaset, "ActivityTypes", DAO.RecordsetOptionEnum.dbReadOnly)
         If lRetVal Then Err.Raise(-2147218902)
 
         rsLclTypRecordset.FindFirst("[ID] = " & lActivityTypeID)
@@ -142,11 +126,11 @@ LocalErr:
         rsLclTypRecordset.FindFirst("[ID] = " & lCatID)
         If rsLclTypRecordset.NoMatch Then Err.Raise(-2147220498)
 
-        nType = rsLclTypRecordset.Fields.Item("Status").Value
+        nStatus = rsLclTypRecordset.Fields.Item("Status").Value
 
         rsLclTypRecordset.Close()
         ' Check if we really wanna log it
-        If nType = 1 Then
+        If nStatus = 1 Then
             ' Get a new GUID
             lRetVal = GetGUID(szGUID)
             If lRetVal Then Err.Raise(lRetVal)
@@ -158,7 +142,7 @@ LocalErr:
                     sSQL = "SELECT Panel.Name,PanelTypes.Name FROM Panel INNER JOIN " & _
                           "PanelTypes ON Panel.PanelType = PanelTypes.PanelTypeID WHERE Panel.GUID = '" & Replace(szPanelGUID, "'", "''") & "'"
 
-                    lRetVal = gDbObj.CreateDynaWise(dbLocal, rsLclDbRecordset, sSQL, 2, "Panel", 4)
+                    lRetVal = gDbObj.CreateDynaWise(dbLocal, rsLclDbRecordset, sSQL, DAO.RecordsetTypeEnum.dbOpenDynaset, "Panel", DAO.RecordsetOptionEnum.dbReadOnly)
                     If lRetVal Then Err.Raise(-2147218902)
 
                     If rsLclDbRecordset.RecordCount > 0 Then
@@ -184,7 +168,7 @@ LocalErr:
 				' Open activity table with our lock
 				If rs Is Nothing Then
 					sSQL = "SELECT * FROM Activity ORDER BY CreateDate"
-					lRetVal = gDbObj.CreateDynaWise(dbLocal, rsLclActRecordset, sSQL, 2, "Activity", 0)
+					lRetVal = gDbObj.CreateDynaWise(dbLocal, rsLclActRecordset, sSQL, DAO.RecordsetTypeEnum.dbOpenDynaset, "Activity", 0)
 					If lRetVal Then Err.Raise(-2147218902)
 				Else
 					rsLclActRecordset = rs
@@ -257,14 +241,7 @@ LocalErr:
 	Public Function RemoveOldestEntries(Optional ByRef rs As DAO.Recordset = Nothing) As Integer
 
 		Dim lErrNum, lRetVal As Integer
-		Dim fRecordSetCreated As Boolean
 		Dim szTable As String
-		Dim nConnectionType As Short
-		Dim szConnect As String
-		Dim lOptions As Integer
-		Dim nLoginType, nSecurityLevel As Short
-		Dim sDatabase As String
-		Dim szPassword As String
 		Dim rsLclActRecordset As DAO.Recordset
 		Dim dbLocal As DAO.Database
 		Dim sSQL As String
@@ -274,12 +251,12 @@ LocalErr:
 
 		If rs Is Nothing Then
 			szTable = "Activity"
-			lRetVal = OpenSecureDB(szTable, dbLocal, fRecordSetCreated)
+			lRetVal = OpenSecureDB(szTable, dbLocal, False)
 			If lRetVal Then Err.Raise(lRetVal)
 
 			' See if we need to remove any old one
 			sSQL = "SELECT * FROM [Activity] ORDER BY CreateDate"
-			lRetVal = gDbObj.CreateDynaWise(dbLocal, rsLclActRecordset, sSQL, 2, szTable, 0)
+			lRetVal = gDbObj.CreateDynaWise(dbLocal, rsLclActRecordset, sSQL, DAO.RecordsetTypeEnum.dbOpenDynaset, szTable, 0)
 			If lRetVal Then Err.Raise(-2147218902)
 		Else
 			rsLclActRecordset = rs
@@ -319,21 +296,18 @@ LocalErr:
 
     Private Function MaxEntries() As Integer
 
-        Dim lErrNum As Integer
         Dim szTable As String
-        Dim lOptions As Integer
         Dim rsLclDbRecordset As DAO.Recordset
         Dim dbLocal As DAO.Database
         Dim lRetVal As Long
 
-        On Error GoTo MaxEntriesErr
         On Error GoTo MaxEntriesErr
 
         szTable = "tblActivityLogSize"
         lRetVal = OpenSecureDB(szTable, dbLocal, False)
         If lRetVal Then Err.Raise(lRetVal)
 
-        lRetVal = gDbObj.CreateDynaWise(dbLocal, rsLclDbRecordset, szTable, 2, szTable, 4)
+        lRetVal = gDbObj.CreateDynaWise(dbLocal, rsLclDbRecordset, szTable, DAO.RecordsetTypeEnum.dbOpenDynaset, szTable, DAO.RecordsetOptionEnum.dbReadOnly)
         If lRetVal Then Err.Raise(-2147218902)
 
         ' The limit is the first column of the first row of tblActivityLogSize.

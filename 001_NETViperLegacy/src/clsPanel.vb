@@ -252,9 +252,9 @@ Friend Class clsPanel
                                             frmTemp.Close()
                                             System.Windows.Forms.Application.DoEvents()
                                             If sCategory = "T" Then
-                                                MsgBox(GetMultiString(789) & vbCrLf & GetMultiString(790) & vbCrLf & GetMultiString(791) & vbCrLf & GetMultiString(792), 64, GetMultiString(793))
+                                                MsgBox(GetMultiString(789) & vbCrLf & GetMultiString(790) & vbCrLf & GetMultiString(791) & vbCrLf & GetMultiString(792), MsgBoxStyle.Information, GetMultiString(793))
                                             Else
-                                                MsgBox(GetMultiString(794) & vbCrLf & GetMultiString(790) & vbCrLf & GetMultiString(791) & vbCrLf & GetMultiString(792), 64, GetMultiString(793))
+                                                MsgBox(GetMultiString(794) & vbCrLf & GetMultiString(790) & vbCrLf & GetMultiString(791) & vbCrLf & GetMultiString(792), MsgBoxStyle.Information, GetMultiString(793))
                                             End If
 
                                             CloseLockFile(mUnlockFN)
@@ -307,11 +307,11 @@ Friend Class clsPanel
                                     If sCategory = "T" Then
                                         BoxTxt = GetMultiString(796)
                                         BoxTxt = ReplaceVariable(BoxTxt, "OPERATOR", sOpName)
-                                        MsgBox(BoxTxt & vbCrLf & GetMultiString(797), 64, GetMultiString(793))
+                                        MsgBox(BoxTxt & vbCrLf & GetMultiString(797), MsgBoxStyle.Information, GetMultiString(793))
                                     Else
                                         BoxTxt = GetMultiString(798)
                                         BoxTxt = ReplaceVariable(BoxTxt, "OPERATOR", sOpName)
-                                        MsgBox(BoxTxt & vbCrLf & GetMultiString(799), 64, GetMultiString(793))
+                                        MsgBox(BoxTxt & vbCrLf & GetMultiString(799), MsgBoxStyle.Information, GetMultiString(793))
                                     End If
 
                                 End If
@@ -322,11 +322,11 @@ Friend Class clsPanel
                             If sCategory = "T" Then
                                 BoxTxt = GetMultiString(779)
                                 BoxTxt = ReplaceVariable(BoxTxt, "OPERATOR", sOpName)
-                                MsgBox(BoxTxt & vbCrLf & GetMultiString(797), 64, GetMultiString(783))
+                                MsgBox(BoxTxt & vbCrLf & GetMultiString(797), MsgBoxStyle.Information, GetMultiString(783))
                             Else
                                 BoxTxt = GetMultiString(784)
                                 BoxTxt = ReplaceVariable(BoxTxt, "OPERATOR", sOpName)
-                                MsgBox(BoxTxt & vbCrLf & GetMultiString(799), 64, GetMultiString(786))
+                                MsgBox(BoxTxt & vbCrLf & GetMultiString(799), MsgBoxStyle.Information, GetMultiString(786))
                             End If
 
                         End If
@@ -464,15 +464,15 @@ ErrorHandler:
     Public Function Save(Optional ByRef rs As DAO.Recordset = Nothing) As Integer
         Dim rsRef As DAO.Recordset 'temp recordset reference
         Dim db As DAO.Database
-        Dim temp As String
+        Dim sFileName As String
         Dim sTempSQL As String
         Dim bNew As Boolean
         Dim i As Integer
         Dim dNullDate As Date
         Dim TempDate As Date
         Dim AcctNums As clsAcctNumbers
-        Dim saPhone(0) As String
-        Dim bIsLonelyPhone As Boolean
+        Dim saAccts(0) As String
+        Dim bNoBlankAcct As Boolean
 
         On Error GoTo ErrorHandler
 
@@ -502,9 +502,9 @@ ErrorHandler:
             If i Then Err.Raise(i)
 
             'Make up a PIFDataFileName
-            i = ObtainUniqueFileName(gPIFDataDir, "dat", temp)
+            i = ObtainUniqueFileName(gPIFDataDir, "dat", sFileName)
             If i Then Err.Raise(i)
-            PIFDataFileName = gPIFDataDir & "\" & temp
+            PIFDataFileName = gPIFDataDir & "\" & sFileName
 
             'copy source pifdef to a PIFDataFileName if needed
             PIFDEFSourceFile = gPIFDataDir & "\" & PIFDEFSourceFile
@@ -514,15 +514,15 @@ ErrorHandler:
 
             'Call on the clsAcctNumbers class
             AcctNums = New clsAcctNumbers
-            ' For these panel types saPhone(0) is left unset instead of "0000".
-            bIsLonelyPhone = lPanelTypeID = PanelTypeEnum.CMC1 Or lPanelTypeID = PanelTypeEnum.ACR100E Or lPanelTypeID = PanelTypeEnum.ACR100IP Or lPanelTypeID = PanelTypeEnum.ACR50Plus Or lPanelTypeID = PanelTypeEnum.ACR50Total Or lPanelTypeID = PanelTypeEnum.SLT3_USC211
+            ' For these panel types saAccts(0) is left unset instead of "0000".
+            bNoBlankAcct = lPanelTypeID = PanelTypeEnum.CMC1 Or lPanelTypeID = PanelTypeEnum.ACR100E Or lPanelTypeID = PanelTypeEnum.ACR100IP Or lPanelTypeID = PanelTypeEnum.ACR50Plus Or lPanelTypeID = PanelTypeEnum.ACR50Total Or lPanelTypeID = PanelTypeEnum.SLT3_USC211
 
-            If Not bIsLonelyPhone Then
+            If Not bNoBlankAcct Then
                 'Create a blank account number array
-                saPhone(0) = "0000"
+                saAccts(0) = "0000"
             End If
             'To avoid picking up acct. numbers on cloned records
-            i = AcctNums.UpdateAcctNumberDatabase(szGUID, saPhone, Nothing)
+            i = AcctNums.UpdateAcctNumberDatabase(szGUID, saAccts, Nothing)
             If i Then Err.Raise(i)
 
             i = gDbObj.AddNewDsWise(rsRef, 2, "")
@@ -597,7 +597,7 @@ ErrorHandler:
         rsRef.Fields("DatalockID").Value = iDatalockID
         rsRef.Fields("ConnectionType").Value = iConnectionType
 
-        i = CInt(gDbObj.UpdateDsWise(rsRef, 2, ""))
+        i = gDbObj.UpdateDsWise(rsRef, 2, "")
         If i Then Err.Raise(-2147218901)
 
         rsRef.Close()
@@ -644,7 +644,7 @@ ErrorHandler:
 
         On Error GoTo ErrorHandler
 
-        Dim temp As String
+        Dim sSQL As String
         Dim sTempSQL As String
         Dim i As Integer
 
@@ -737,8 +737,8 @@ ErrorHandler:
             'Check to see if there are any time windows for the panel
             szTimeWindowGUID = ""
             lActionMask = 0
-            temp = "SELECT TimeWindowGUID,ActionMask FROM WorkList WHERE PanelGUID = '" & Replace(szGUID, "'", "''") & "'"
-            i = gDbObj.CreateDynaWise(db, rsRef, temp, DAO.RecordsetTypeEnum.dbOpenDynaset, "WorkList")
+            sSQL = "SELECT TimeWindowGUID,ActionMask FROM WorkList WHERE PanelGUID = '" & Replace(szGUID, "'", "''") & "'"
+            i = gDbObj.CreateDynaWise(db, rsRef, sSQL, DAO.RecordsetTypeEnum.dbOpenDynaset, "WorkList")
             If i Then Err.Raise(-2147218902)
             ' Only the first WorkList row for the panel is used.
             If rsRef.RecordCount > 0 Then
@@ -750,8 +750,8 @@ ErrorHandler:
                     'Don't store it unless it still exists
                     'the panel is a suspended panel.  If the time window for
                     'this panel is gone, then it is no longer suspended
-                    temp = "SELECT GUID FROM TimeWindows WHERE GUID = '" & Replace(rsRef.Fields("TimeWindowGUID").Value, "'", "''") & "'"
-                    i = gDbObj.CreateDynaWise(db, rsTW, temp, DAO.RecordsetTypeEnum.dbOpenDynaset, "TimeWindows", DAO.RecordsetOptionEnum.dbReadOnly)
+                    sSQL = "SELECT GUID FROM TimeWindows WHERE GUID = '" & Replace(rsRef.Fields("TimeWindowGUID").Value, "'", "''") & "'"
+                    i = gDbObj.CreateDynaWise(db, rsTW, sSQL, DAO.RecordsetTypeEnum.dbOpenDynaset, "TimeWindows", DAO.RecordsetOptionEnum.dbReadOnly)
                     If i Then Err.Raise(-2147218902)
                     ' A TimeWindowGUID that points to a deleted time window is cleared in WorkList
                     ' here. Load therefore writes to the database even though the panel row itself
@@ -780,8 +780,8 @@ ErrorHandler:
             rsRef.Close()
 
             'Get PIFDEF info
-            temp = "SELECT PifDefinition,PegDefinition,HelpFile FROM PanelTypes WHERE [PanelTypeID] = " & lPanelTypeID
-            i = gDbObj.CreateDynaWise(db, rsRef, temp, DAO.RecordsetTypeEnum.dbOpenDynaset, "PanelTypes", DAO.RecordsetOptionEnum.dbReadOnly)
+            sSQL = "SELECT PifDefinition,PegDefinition,HelpFile FROM PanelTypes WHERE [PanelTypeID] = " & lPanelTypeID
+            i = gDbObj.CreateDynaWise(db, rsRef, sSQL, DAO.RecordsetTypeEnum.dbOpenDynaset, "PanelTypes", DAO.RecordsetOptionEnum.dbReadOnly)
             If i Then Err.Raise(-2147218902)
             If Not rsRef.EOF Then
 
@@ -802,8 +802,8 @@ ErrorHandler:
             rsRef.Close()
 
 
-            temp = "SELECT Memo FROM PanelNotes WHERE PanelGUID = '" & Replace(szGUID, "'", "''") & "' AND [NoteTypeID] = 2"
-            i = gDbObj.CreateDynaWise(db, rsRef, temp, DAO.RecordsetTypeEnum.dbOpenDynaset, "PanelNotes", DAO.RecordsetOptionEnum.dbReadOnly)
+            sSQL = "SELECT Memo FROM PanelNotes WHERE PanelGUID = '" & Replace(szGUID, "'", "''") & "' AND [NoteTypeID] = 2"
+            i = gDbObj.CreateDynaWise(db, rsRef, sSQL, DAO.RecordsetTypeEnum.dbOpenDynaset, "PanelNotes", DAO.RecordsetOptionEnum.dbReadOnly)
             If i Then Err.Raise(-2147218902)
             If Not rsRef.EOF Then
                 sAcctNotes = "" & rsRef.Fields("Memo").Value
@@ -847,16 +847,16 @@ ErrorHandler:
     End Function
 
     ''' <summary>
-    ''' Values flow from pnlTarget into this instance. szGUID and the lock state are not copied, so
+    ''' Values flow from pnlSource into this instance. szGUID and the lock state are not copied, so
     ''' this instance keeps its own identity and lock files.
     ''' </summary>
-    Public Function Copy(ByRef pnlTarget As clsPanel) As Integer
+    Public Function Copy(ByRef pnlSource As clsPanel) As Integer
 
         On Error GoTo ErrorHandler
 
-        'Copies information in pnlTarget
+        'Copies information in pnlSource
 
-        With pnlTarget
+        With pnlSource
             Me.lPanelTypeID = .lPanelTypeID
             Me.sName = .sName
             Me.sDescription = .sDescription

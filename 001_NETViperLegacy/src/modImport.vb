@@ -73,11 +73,9 @@ Module modImport
         lErr = CleanPath(FileName)
         If lErr Then Err.Raise(lErr)
         miFileNum = FreeFile()
-        Dim szMMsg As String
         Dim iItem As Short
         Dim clsTOC As clsTOCEntry
         If lAccess = eFileAccessTypes.eFileRead Then
-            szMMsg = "Open File"
             FileOpen(miFileNum, FileName, OpenMode.Binary, OpenAccess.Read)
 
             ' Get file Descriptor and Header.
@@ -114,7 +112,6 @@ Module modImport
             Next iItem
         Else
             ' WRITE MODE!
-            szMMsg = "Open File for Write"
             FileOpen(miFileNum, FileName, OpenMode.Binary, OpenAccess.Write)
             ' Write mode starts with an empty index and reads nothing from the file.
             TOCIndex = New Collection
@@ -431,7 +428,7 @@ ProcError:
 
         ' Val turns the stored product text into a number, so only digits reach the SQL string.
         ' Text with no leading number gives 0.
-        lErr = gDbObj.CreateDynaWise(db, rsPT, "SELECT * FROM [PanelTypes] WHERE [ProductID] = " & CStr(Val(ProductID)) & " ORDER BY Name", 2, "PanelTypes", 4)
+        lErr = gDbObj.CreateDynaWise(db, rsPT, "SELECT * FROM [PanelTypes] WHERE [ProductID] = " & CStr(Val(ProductID)) & " ORDER BY Name", DAO.RecordsetTypeEnum.dbOpenDynaset, "PanelTypes", DAO.RecordsetOptionEnum.dbReadOnly)
         If lErr Then Err.Raise(-2147218902)
         ' DAO counts dynaset rows only as far as they have been visited, so the cursor moves to
         ' the end before RecordCount is read. An empty result has no last row to move to.
@@ -586,7 +583,7 @@ ProcError:
         ' Panel type IDs outside these groups get no names copied, but the panel row is still
         ' saved and the PIF is still written back.
         Select Case lPanelTypeID
-            Case 1, 2, 3, 4, 5, 6
+            Case ePanelType.pnl9412, ePanelType.pnl9112, ePanelType.pnl7412, ePanelType.pnl7212, ePanelType.pnl5800, ePanelType.pnl5900
                 ' MRX Series (incl. RP-1200)
                 If szPanelCityName = "" Then
                     rsPanel.Fields("Description").Value = GetMultiString(395)
@@ -595,7 +592,7 @@ ProcError:
                 ' The first 8 PART Zones must be ported to 16 zones, ignored otherwise.
                 Import9412(PIF)
 
-            Case 17, 18
+            Case ePanelType.pnl9112B1, ePanelType.pnl7212B1
                 ' RAM 3 Only (B-1 and B-2)
                 If szPanelCityName = "" Then
                     szPanelName = GetMultiString(396)
@@ -606,7 +603,7 @@ ProcError:
 
                 ' The first 8 PART Zones must be ported to 16 zones, ignored otherwise.
                 ImportB1(PIF)
-            Case 9, 11, 12, 14, 15, 16
+            Case ePanelType.pnl8112G2, ePanelType.pnl8112E1, ePanelType.pnl8112E, ePanelType.pnl8112G, ePanelType.pnl8112G1, ePanelType.pnl8112A
                 ' ADVANCED Series (8112, GCM, X-20, X-50, FSC, ACM)
                 If szPanelCityName = "" Then
                     szPanelName = GetMultiString(396)
@@ -616,7 +613,7 @@ ProcError:
 
 
                 Import8112(PIF, lPanelTypeID)
-            Case 21, 22, 23
+            Case ePanelType.pnl2212, ePanelType.pnl2112, ePanelType.pnl2012
                 ' Mk IV  (Part; Point, ADP)
                 If szPanelCityName = "" Then
                     szPanelName = GetMultiString(396)
@@ -698,13 +695,13 @@ ProcError:
         ' --------------------------------------------------------------------- User Names
         Select Case lPanelType
             ' Type 9 copies every field, starting at index 1.
-            Case 9  ' PowerSeries
+            Case ePanelType.pnl8112G2  ' PowerSeries
                 For wCount = 0 To lWmax - 1
                     szString = fieldx(sItem, wCount + 1, Chr(16))
                     PIF.SetParam(10, wCount + 1, 1, szString)
                 Next wCount
 
-            Case 11, 12, 14, 15, 16 ' Advanced
+            Case ePanelType.pnl8112E1, ePanelType.pnl8112E, ePanelType.pnl8112G, ePanelType.pnl8112G1, ePanelType.pnl8112A ' Advanced
                 wCount = 0
                 ' Fourteen names are always written, whatever the field count. Names 1 to 8 go to
                 ' indexes 1 to 8, and names 9 to 14 go to indexes 65 to 70 (wCount + 57, so 8
@@ -754,7 +751,7 @@ ProcError:
         '-------------------------------------------------------------------- (Card Users)
 
 
-        If lPanelType = 16 Then
+        If lPanelType = ePanelType.pnl8112A Then
             ' Card Users.
             lErr = ReadItemString(TOCIndex.Item("Card_Users").ItemNo, sItem)
             If lErr Then Err.Raise(lErr)
@@ -1005,11 +1002,11 @@ ProcError:
         ' We are only concerned with zones if the panel is a PowerSeries.
         Dim bIsPowerSeries As Boolean
         ' Types 9, 14 and 15 are capped at 144 zone texts; 11, 12 and 16 are capped at 8.
-        bIsPowerSeries = (lPanelType = 9) Or (lPanelType = 15) Or (lPanelType = 14)
+        bIsPowerSeries = (lPanelType = ePanelType.pnl8112G2) Or (lPanelType = ePanelType.pnl8112G1) Or (lPanelType = ePanelType.pnl8112G)
 
         Select Case lPanelType
             ' Reference Only PANEL TYPES go here ( ADVANCED )
-            Case 9, 11, 12, 14, 15, 16
+            Case ePanelType.pnl8112G2, ePanelType.pnl8112E1, ePanelType.pnl8112E, ePanelType.pnl8112G, ePanelType.pnl8112G1, ePanelType.pnl8112A
                 ' A missing item does not abort. Read errors are ignored here, and the loop runs
                 ' over whatever was read.
                 On Error Resume Next
@@ -1050,7 +1047,7 @@ ProcError:
 
                         ' The full text goes to the notes table; only the PIF copy is shortened
                         ' below.
-                        AddNote(rsPN, szPanelGUID, 1, sNoteText, szString)
+                        AddNote(rsPN, szPanelGUID, eNoteTypeID.ntidZONE_PT_NOTES, sNoteText, szString)
                         ' If More than 64 characters, shorten it in the item to prevent paramstring errors.
                         If Len(szString) > 64 Then
                             ' 61 characters plus "..." makes exactly 64.
@@ -1062,14 +1059,14 @@ ProcError:
                     End If
                 Next wCount
 
-            Case 17, 18
+            Case ePanelType.pnl9112B1, ePanelType.pnl7212B1
                 On Error Resume Next
                 lErr = ReadItemString(TOCIndex.Item("Point_Notes").ItemNo, sItem)
                 If lErr Then Err.Raise(lErr)
                 ' Notes delimeted by 0x10
                 wMax = FieldCount(sItem, Chr(16))
 
-                If lPanelType = 17 Then   ' B1 can have 136
+                If lPanelType = ePanelType.pnl9112B1 Then   ' B1 can have 136
                     If wMax > 136 Then wMax = 136
                 Else    ' B2 can have 48
                     If wMax > 48 Then wMax = 48
@@ -1082,21 +1079,21 @@ ProcError:
                     If szString <> "" Then
                         sNoteText = GetMultiString(399)
                         sNoteText = ReplaceVariable(sNoteText, "NOTE", wCount)
-                        AddNote(rsPN, szPanelGUID, 1, sNoteText, szString)
+                        AddNote(rsPN, szPanelGUID, eNoteTypeID.ntidZONE_PT_NOTES, sNoteText, szString)
 
                         ' Always record data as point type = close.
                         PIF.SetParam(35, wCount - 1, 1, 1)
                     End If
                 Next wCount
-            Case 21, 22, 23
+            Case ePanelType.pnl2212, ePanelType.pnl2112, ePanelType.pnl2012
                 On Error Resume Next
                 lErr = ReadItemString(TOCIndex.Item("Point_Notes").ItemNo, sItem)
                 If lErr Then Err.Raise(lErr)
                 wMax = FieldCount(sItem, Chr(16))
                 ' Mk IV P Part only supports up to 24.   ADP advanced only supports 8, convention is 6.
-                If lPanelType = 21 Then
+                If lPanelType = ePanelType.pnl2212 Then
                     If wMax > 24 Then wMax = 24
-                ElseIf lPanelType = 22 Then
+                ElseIf lPanelType = ePanelType.pnl2112 Then
                     If wMax > 8 Then wMax = 8
                 Else
                     If wMax > 6 Then wMax = 6
@@ -1109,11 +1106,11 @@ ProcError:
                     If szString <> "" Then
                         sNoteText = GetMultiString(400)
                         sNoteText = ReplaceVariable(sNoteText, "POINT", wCount)
-                        AddNote(rsPN, szPanelGUID, 1, sNoteText, szString)
+                        AddNote(rsPN, szPanelGUID, eNoteTypeID.ntidZONE_PT_NOTES, sNoteText, szString)
                         If Len(szString) > 64 Then szString = Mid(szString, 1, 61) & "..."
                         ' Type 22 keeps point texts in parameter 17, and the other types keep them
                         ' in 25.
-                        If lPanelType = 22 Then
+                        If lPanelType = ePanelType.pnl2112 Then
                             PIF.SetParam(17, wCount - 1, 1, szString)
                         Else
                             PIF.SetParam(25, wCount - 1, 1, szString)
@@ -1134,7 +1131,7 @@ ProcError:
         For wCount = 0 To wMax - 1
             szString = fieldx(sItem, wCount + 1, Chr(16))
             If szString <> "" Then
-                AddNote(rsPN, szPanelGUID, 2, GetMultiString(401), szString)
+                AddNote(rsPN, szPanelGUID, eNoteTypeID.ntidACCOUNT_NOTES, GetMultiString(401), szString)
             End If
         Next wCount
         ' The PIF is saved to the file it was loaded from, through its Datfile property.
@@ -1189,8 +1186,8 @@ ProcError:
         ' hold the TOC positions of account and note items, which are processed after all panels
         ' exist.
         Dim lcValid As New Collection
-        Dim lcSpecialData As New Collection
-        Dim lcUnSupported As New Collection
+        Dim lcAccountItems As New Collection
+        Dim lcNoteItems As New Collection
 
         Dim sData As String
         Dim sPanelKey As String
@@ -1237,9 +1234,9 @@ ProcError:
                             System.Windows.Forms.Application.DoEvents()
 
                         Case "PANEL-ACCOUNT"
-                            lcSpecialData.Add(iKey)
+                            lcAccountItems.Add(iKey)
                         Case "PANEL-NOTES"  ' Notes.
-                            lcUnSupported.Add(iKey)
+                            lcNoteItems.Add(iKey)
                         Case Else
                             ' Process of elimination.
                             If pbar.Value + 1 <= pbar.Maximum Then
@@ -1258,8 +1255,8 @@ ProcError:
         Dim lPanelIDIdx As Short
 
         ' Process the account data next.  It is only imported for panels that were imported.
-        For lPanelIDIdx = 1 To lcSpecialData.Count
-            lDataIdx = lcSpecialData.Item(lPanelIDIdx)
+        For lPanelIDIdx = 1 To lcAccountItems.Count
+            lDataIdx = lcAccountItems.Item(lPanelIDIdx)
             ' With ";" as the import delimiter, the old panel identifier is the first field of the
             ' account item. Otherwise it is the third part of the TOC key.
             If IMPORT_FIELD_DELIMITER = ";" Then
@@ -1289,8 +1286,8 @@ ProcError:
 
         '--------------------------------------------------
         ' Process the notes section.
-        For lPanelIDIdx = 1 To lcUnSupported.Count
-            lDataIdx = lcUnSupported.Item(lPanelIDIdx)
+        For lPanelIDIdx = 1 To lcNoteItems.Count
+            lDataIdx = lcNoteItems.Item(lPanelIDIdx)
             sData = fieldx(TOCIndex.Item(lDataIdx).Key, 3, ";")
             ' The 'ValidCollection' is keyed by the old panel identifier.
             On Error Resume Next
@@ -1313,8 +1310,8 @@ ProcExit:
         On Error Resume Next
         ' Exit gracefully.
         lcValid = Nothing
-        lcSpecialData = Nothing
-        lcUnSupported = Nothing
+        lcAccountItems = Nothing
+        lcNoteItems = Nothing
 
         Exit Function
 
@@ -1385,8 +1382,8 @@ ProcError:
         Dim vErrData As Object
         Dim lAction As Object
         Dim lForm As frmCustInput
-        Dim bGoodName As Boolean
-        Dim lErr2 As Integer
+        Dim bDuplicate As Boolean
+        Dim lErr As Integer
 
 
         GetNewPanelName = eFileActions.FILE_NOACTION
@@ -1398,7 +1395,7 @@ ProcError:
         ' The dialog repeats until a non-empty name is given that is not flagged as a duplicate.
         ' Cancel and skip leave at once.
         Do
-            bGoodName = False
+            bDuplicate = False
             lForm = New frmCustInput
             lAction = lForm.GetFileName(sDupPanelName, Category)
             ' Skip-all is reduced to skip, so callers see only skip, cancel, overwrite or a new
@@ -1411,16 +1408,16 @@ ProcError:
                 If Not lAction = eFileActions.FILE_OVERWRITE Then
                     If Not bAllowDuplicate Then
                         If Category = "U" Then
-                            lErr2 = ChkForDuplicatePnlNames(sDupPanelName)
+                            lErr = ChkForDuplicatePnlNames(sDupPanelName)
                         Else
-                            lErr2 = ChkForDuplicateTempNames(sDupPanelName)
+                            lErr = ChkForDuplicateTempNames(sDupPanelName)
                         End If
-                        '------------------------------------------------------lErr2 is non-zero for a duplicate
-                        bGoodName = (lErr2 <> 0)
+                        '------------------------------------------------------lErr is non-zero for a duplicate
+                        bDuplicate = (lErr <> 0)
                     End If
                 End If
             End If
-        Loop Until (Len(sDupPanelName) > 0 And Not bGoodName)
+        Loop Until (Len(sDupPanelName) > 0 And Not bDuplicate)
         GetNewPanelName = lAction
 
 
@@ -1537,18 +1534,18 @@ ProcError:
         wMax = FieldCount(sItem, Chr(16))
 
         Select Case lPanelType
-            Case 21, 23     ' P - Part only has 32 names.
+            Case ePanelType.pnl2212, ePanelType.pnl2012     ' P - Part only has 32 names.
                 For wCount = 0 To wMax - 1
                     vData = fieldx(sItem, wCount + 1, Chr(16))
                     PIF.SetParam(22, wCount, 1, vData)
                 Next wCount
-            Case 22 ' ADP
+            Case ePanelType.pnl2112 ' ADP
                 For wCount = 0 To wMax - 1
                     vData = fieldx(sItem, wCount + 1, Chr(16))
                     PIF.SetParam(14, wCount, 1, vData)
                 Next wCount
         End Select
-        If lPanelType = 22 Then
+        If lPanelType = ePanelType.pnl2112 Then
             '--------------------------------------------------------------------- Point Names
             lErr = ReadItemString(TOCIndex.Item("Point_Text").ItemNo, sItem)
             If lErr Then Err.Raise(lErr)
@@ -1743,7 +1740,7 @@ ProcError:
         Dim szNewField As String
         Dim szTemp As String
         Dim lLenLimit As Short
-        Dim tNot As Object
+        Dim vInfo As Object
         Dim i As Short
         Dim sNameField As String
         Dim lAction As eFileActions
@@ -1831,8 +1828,8 @@ ProcError:
                     Case "UnattendedStatus"
                         ' Element 8 of the array from RequestInfo for this panel type chooses
                         ' automatic or disabled. If the lookup fails, the status is disabled.
-                        lErr = RequestInfo(iPnlTypeID, tNot)
-                        If (lErr <> 0) OrElse Not tNot(8) Then
+                        lErr = RequestInfo(iPnlTypeID, vInfo)
+                        If (lErr <> 0) OrElse Not vInfo(8) Then
                             szNewField = CStr(eUnattendedStatusSpecial.USS_DISABLED)
                         Else
                             szNewField = CStr(eUnattendedStatusSpecial.USS_AUTOMATIC)
@@ -1937,7 +1934,6 @@ ProcError:
                 ' record.
                 lLenLimit = rs.Fields(i).Size
 
-                szTemp = New String(" "c, 255)
                 szTemp = Mid(szNewField, 1, lLenLimit)
                 szNewField = Trim(szTemp)
                 Resume
@@ -1985,7 +1981,7 @@ ProcError:
             wNoteTypeID = CShort(fieldx(sItem, i + 1, Chr(16)))
             szNoteData = fieldx(sItem, i + 3, Chr(16))
             ' A type 1 note with an empty memo is not stored; empty notes of other types are.
-            If wNoteTypeID = 1 And szNoteData = "" Then GoTo NextNote
+            If wNoteTypeID = eNoteTypeID.ntidZONE_PT_NOTES And szNoteData = "" Then GoTo NextNote
             lErr = gDbObj.AddNewDsWise(rs, 2, "")
             If lErr Then Err.Raise(lErr)
             rs.Fields("PanelGUID").Value = szPanelGUID
@@ -2066,8 +2062,6 @@ ProcError:
         On Error GoTo ProcError
 
 
-        Const FILE_DEFAULT_FORMAT As String = mcDATA_FILE_EXT
-
         Dim vErrData As Object
         Dim szPIFFullName As String
         Dim iFileNum As Short
@@ -2080,7 +2074,7 @@ ProcError:
 
         ' A unique name in gPIFDataDir is chosen. The Dir check below still refuses to overwrite a
         ' file and returns 58.
-        lErr = ObtainUniqueFileName(gPIFDataDir, FILE_DEFAULT_FORMAT, FileName)
+        lErr = ObtainUniqueFileName(gPIFDataDir, mcDATA_FILE_EXT, FileName)
         If lErr Then Err.Raise(lErr)
 
         szPIFFullName = gPIFDataDir & "\" & FileName
@@ -2140,7 +2134,7 @@ ProcError:
 
         Dim vErrData As Object
         Dim rs As DAO.Recordset
-        lErr = gDbObj.CreateDynaWise(db, rs, "SELECT PanelTypeID FROM [PanelTypes] WHERE [PanelTypeID] = " & CStr(PanelType), 2, "PanelTypes", 4)
+        lErr = gDbObj.CreateDynaWise(db, rs, "SELECT PanelTypeID FROM [PanelTypes] WHERE [PanelTypeID] = " & CStr(PanelType), DAO.RecordsetTypeEnum.dbOpenDynaset, "PanelTypes", DAO.RecordsetOptionEnum.dbReadOnly)
         If lErr Then Err.Raise(-2147218902)
         ' An empty result gives -1, and a query failure returns the error number, so any non-zero
         ' result counts as invalid.
@@ -2210,14 +2204,14 @@ ProcError:
 
         Select Case lPanelTypeID
             ' Import Part 1 - Basic Definition.
-            Case 1, 2, 3, 4, 5, 6         ' MRX Series (incl. RP-1200)
+            Case ePanelType.pnl9412, ePanelType.pnl9112, ePanelType.pnl7412, ePanelType.pnl7212, ePanelType.pnl5800, ePanelType.pnl5900         ' MRX Series (incl. RP-1200)
                 If szNewDescrip = "" Then
                     szNewDescrip = GetMultiString(395)
                 End If
                 ' The first 8 PART Zones must be ported to 16 zones, ignored otherwise.
                 Import9412(PIF)
 
-            Case 17, 18
+            Case ePanelType.pnl9112B1, ePanelType.pnl7212B1
                 ' RAM 3 Only (B-1 and B-2)
                 If szNewDescrip = "" Then
                     sName = GetMultiString(396)
@@ -2228,7 +2222,7 @@ ProcError:
 
                 ' The first 8 PART Zones must be ported to 16 zones, ignored otherwise.
                 ImportB1(PIF)
-            Case 9, 11, 12, 14, 15, 16
+            Case ePanelType.pnl8112G2, ePanelType.pnl8112E1, ePanelType.pnl8112E, ePanelType.pnl8112G, ePanelType.pnl8112G1, ePanelType.pnl8112A
                 ' ADVANCED Series (8112, GCM, X-20, X-50, FSC, ACM)
                 If szNewDescrip = "" Then
                     sName = GetMultiString(396)
@@ -2238,7 +2232,7 @@ ProcError:
 
 
                 Import8112(PIF, lPanelTypeID)
-            Case 21, 22, 23
+            Case ePanelType.pnl2212, ePanelType.pnl2112, ePanelType.pnl2012
                 ' Mk IV  (Part; Point, ADP)
                 If szNewDescrip = "" Then
                     sName = GetMultiString(396)
@@ -2273,7 +2267,7 @@ ProcError:
                 If lErr <> 0 Then Err.Raise(lErr)
 
                 ' Construct a recordset of panel notes.
-                lErr = gDbObj.CreateDynaWise(db, rs, "PanelNotes", 2, "PanelNotes", 0)
+                lErr = gDbObj.CreateDynaWise(db, rs, "PanelNotes", DAO.RecordsetTypeEnum.dbOpenDynaset, "PanelNotes", 0)
                 If lErr <> 0 Then Err.Raise(-2147218902)
                 lErr = ImportRefOnly(rs, PIF, pbar, lPanelTypeID, szGUID)
                 If lErr <> 0 Then Err.Raise(-2147220303)
